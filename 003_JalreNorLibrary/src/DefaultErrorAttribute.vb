@@ -1,0 +1,236 @@
+Imports JalreNor.Library.RegistryFunctions
+Imports System.Configuration
+
+''' <summary>
+''' Holds the default display attributes for error text. It is marked as a child, so a parent calls
+''' Insert, Update or DeleteSelf to persist it.
+''' </summary>
+<Serializable()> _
+Public Class DefaultErrorAttribute
+  Inherits Csla.BusinessBase(Of DefaultErrorAttribute)
+
+#Region "Business Methods"
+
+  ' Boolean attribute properties on text
+  Private mhalfbright As Boolean = False
+  ''' <summary>
+  ''' The True argument makes a denied read or write throw rather than return False.
+  ''' </summary>
+  Public Property Halfbright() As Boolean
+    Get
+      CanReadProperty("Halfbright", True)
+      Return mhalfbright
+    End Get
+    Set(ByVal Value As Boolean)
+      CanWriteProperty("Halfbright", True)
+      ' PropertyHasChanged runs only on a real change, so setting the same value leaves IsDirty as
+      ' it was.
+      If Not mhalfbright.Equals(Value) Then
+        mhalfbright = Value
+        PropertyHasChanged("Halfbright")
+      End If
+    End Set
+  End Property
+  Private minverse As Boolean = False
+  Public Property Inverse() As Boolean
+    Get
+      CanReadProperty("Inverse", True)
+      Return minverse
+    End Get
+    Set(ByVal Value As Boolean)
+      CanWriteProperty("Inverse", True)
+      If Not minverse.Equals(Value) Then
+        minverse = Value
+        PropertyHasChanged("Inverse")
+      End If
+    End Set
+  End Property
+  Private munderline As Boolean = False
+  Public Property Underline() As Boolean
+    Get
+      CanReadProperty("Underline", True)
+      Return munderline
+    End Get
+    Set(ByVal Value As Boolean)
+      CanWriteProperty("Underline", True)
+      If Not munderline.Equals(Value) Then
+        munderline = Value
+        PropertyHasChanged("Underline")
+      End If
+    End Set
+  End Property
+  Private mblink As Boolean = False
+  Public Property Blink() As Boolean
+    Get
+      CanReadProperty("Blink", True)
+      Return mblink
+    End Get
+    Set(ByVal Value As Boolean)
+      CanWriteProperty("Blink", True)
+      If Not mblink.Equals(Value) Then
+        mblink = Value
+        PropertyHasChanged("Blink")
+      End If
+    End Set
+  End Property
+#End Region
+
+#Region "Validation Rules"
+
+  ''' <summary>
+  ''' Every instance reports the same id, 1, so instances cannot be told apart by id.
+  ''' </summary>
+  Protected Overrides Function GetIdValue() As Object
+    Return 1
+  End Function
+
+  Private Sub AddCustomRules()
+  End Sub
+  Private Sub AddSharedCustomRules()
+    ' AddCustomRules above, instead of adding custom rules here
+  End Sub
+
+  Protected Overrides Sub AddInstanceBusinessRules()
+    AddCustomRules()
+    MyBase.AddBusinessRules()
+  End Sub
+  Private Sub AddSharedCommonRules()
+  End Sub
+  Protected Overrides Sub AddBusinessRules()
+    AddSharedCommonRules()
+    AddSharedCustomRules()
+    MyBase.AddBusinessRules()
+  End Sub
+
+  Protected Overrides Sub AddAuthorizationRules()
+  End Sub
+
+#End Region
+
+#Region "Factory Methods"
+
+  ''' <summary>
+  ''' New objects always take their values from the config file.
+  ''' </summary>
+  Friend Shared Function NewDefaultErrorAttribute() As DefaultErrorAttribute
+    Dim ReadFromConfig As Boolean = True
+    ' create a new object, using the appropriate criteria
+    Return New DefaultErrorAttribute(New Criteria(ReadFromConfig))
+  End Function
+
+  Friend Shared Function GetDefaultErrorAttribute(ByVal ReadFromConfig As Boolean) As DefaultErrorAttribute
+    ' create an object, using the appropriate criteria
+    Return New DefaultErrorAttribute(New Criteria(ReadFromConfig))
+  End Function
+
+  ''' <summary>
+  ''' Fetch marks the object old, so a freshly built object is not dirty. Update then writes nothing
+  ''' unless TransferToRegistry is set.
+  ''' </summary>
+  Private Sub New(ByVal Criteria As Criteria)
+    Fetch(Criteria)
+    ValidationRules.CheckRules()
+    MarkAsChild()
+  End Sub
+
+  Private Overloads Sub Fetch(ByVal Criteria As Criteria)
+    FetchObject(Criteria.ReadFromConfig)
+    MarkOld()
+    ValidationRules.CheckRules()
+  End Sub
+
+  Private Sub FetchObject(ByVal ReadFromConfig As Boolean)
+    ' if ReadFromConfig is true - read values from .config file
+    ' else read values from the Registry
+    If ReadFromConfig Then
+      ' Each setting must be text convertible to Boolean, such as True or False. Anything else
+      ' throws InvalidCastException.
+      mhalfbright = CType(ConfigurationManager.AppSettings.Item("error_halfbright"), Boolean)
+      minverse = CType(ConfigurationManager.AppSettings.Item("error_inverse"), Boolean)
+      munderline = CType(ConfigurationManager.AppSettings.Item("error_underline"), Boolean)
+      mblink = CType(ConfigurationManager.AppSettings.Item("error_blink"), Boolean)
+    Else
+      mhalfbright = GetBoolean("Error Attribute", "Halfbright", "")
+      minverse = GetBoolean("Error Attribute", "Inverse", "")
+      munderline = GetBoolean("Error Attribute", "Underline", "")
+      mblink = GetBoolean("Error Attribute", "Blink", "")
+    End If
+  End Sub
+
+  Friend Sub Insert()
+    ExecuteInsert()
+    MarkOld()
+    ' update child objects
+    UpdateChildren(True)
+
+  End Sub
+
+  Private Sub ExecuteInsert()
+    SetBooleanAttribute("Error Attribute", "Halfbright", mhalfbright, "")
+    SetBooleanAttribute("Error Attribute", "Inverse", minverse, "")
+    SetBooleanAttribute("Error Attribute", "Underline", munderline, "")
+    SetBooleanAttribute("Error Attribute", "Blink", mblink, "")
+  End Sub
+
+  ''' <summary>
+  ''' TransferToRegistry forces a write even when nothing has changed, which lets values read from
+  ''' the config file be copied into the registry as they stand.
+  ''' </summary>
+  Friend Sub Update(ByVal TransferToRegistry As Boolean)
+    If Not IsDirty AndAlso Not TransferToRegistry Then Exit Sub
+
+    If MyBase.IsDirty OrElse TransferToRegistry Then
+      ExecuteUpdate()
+      MarkOld()
+    End If
+
+    UpdateChildren(TransferToRegistry)
+  End Sub
+
+  Private Sub ExecuteUpdate()
+    SetBooleanAttribute("Error Attribute", "Halfbright", mhalfbright, "")
+    SetBooleanAttribute("Error Attribute", "Inverse", minverse, "")
+    SetBooleanAttribute("Error Attribute", "Underline", munderline, "")
+    SetBooleanAttribute("Error Attribute", "Blink", mblink, "")
+  End Sub
+
+  Private Sub UpdateChildren(ByVal TransferToRegistry As Boolean)
+  End Sub
+
+  ''' <summary>
+  ''' Clean or new objects have nothing stored to clear. Registry values are reset to False rather
+  ''' than removed, and MarkNew lets a later Insert write them again.
+  ''' </summary>
+  Friend Sub DeleteSelf()
+    If Not IsDirty Then Exit Sub
+
+    If Me.IsNew Then Exit Sub
+
+    ' tell the object to delete itself
+    ExecuteDelete()
+    MarkNew()
+  End Sub
+
+  Private Sub ExecuteDelete()
+    SetBooleanAttribute("Error Attribute", "Halfbright", False, "")
+    SetBooleanAttribute("Error Attribute", "Inverse", False, "")
+    SetBooleanAttribute("Error Attribute", "Underline", False, "")
+    SetBooleanAttribute("Error Attribute", "Blink", False, "")
+  End Sub
+
+#End Region
+
+#Region "Nested Class Criteria"
+
+  <Serializable()> _
+  Private Class Criteria
+    Public ReadFromConfig As Boolean = False
+    Public Sub New(ByVal ReadFromConfig As Boolean)
+      Me.ReadFromConfig = ReadFromConfig
+    End Sub
+
+  End Class
+
+#End Region
+
+End Class
