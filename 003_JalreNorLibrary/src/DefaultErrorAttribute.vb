@@ -150,10 +150,10 @@ Public Class DefaultErrorAttribute
       munderline = CType(ConfigurationManager.AppSettings.Item("error_underline"), Boolean)
       mblink = CType(ConfigurationManager.AppSettings.Item("error_blink"), Boolean)
     Else
-      mhalfbright = GetBoolean("Error Attribute", "Halfbright", "")
-      minverse = GetBoolean("Error Attribute", "Inverse", "")
-      munderline = GetBoolean("Error Attribute", "Underline", "")
-      mblink = GetBoolean("Error Attribute", "Blink", "")
+      mhalfbright = RegistryFunctions.GetBoolean("Error Attribute", "Halfbright", "")
+      minverse = RegistryFunctions.GetBoolean("Error Attribute", "Inverse", "")
+      munderline = RegistryFunctions.GetBoolean("Error Attribute", "Underline", "")
+      mblink = RegistryFunctions.GetBoolean("Error Attribute", "Blink", "")
     End If
   End Sub
 
@@ -166,10 +166,10 @@ Public Class DefaultErrorAttribute
   End Sub
 
   Private Sub ExecuteInsert()
-    SetBooleanAttribute("Error Attribute", "Halfbright", mhalfbright, "")
-    SetBooleanAttribute("Error Attribute", "Inverse", minverse, "")
-    SetBooleanAttribute("Error Attribute", "Underline", munderline, "")
-    SetBooleanAttribute("Error Attribute", "Blink", mblink, "")
+    RegistryFunctions.SetBooleanAttribute("Error Attribute", "Halfbright", mhalfbright, "")
+    RegistryFunctions.SetBooleanAttribute("Error Attribute", "Inverse", minverse, "")
+    RegistryFunctions.SetBooleanAttribute("Error Attribute", "Underline", munderline, "")
+    RegistryFunctions.SetBooleanAttribute("Error Attribute", "Blink", mblink, "")
   End Sub
 
   ''' <summary>
@@ -188,10 +188,10 @@ Public Class DefaultErrorAttribute
   End Sub
 
   Private Sub ExecuteUpdate()
-    SetBooleanAttribute("Error Attribute", "Halfbright", mhalfbright, "")
-    SetBooleanAttribute("Error Attribute", "Inverse", minverse, "")
-    SetBooleanAttribute("Error Attribute", "Underline", munderline, "")
-    SetBooleanAttribute("Error Attribute", "Blink", mblink, "")
+    RegistryFunctions.SetBooleanAttribute("Error Attribute", "Halfbright", mhalfbright, "")
+    RegistryFunctions.SetBooleanAttribute("Error Attribute", "Inverse", minverse, "")
+    RegistryFunctions.SetBooleanAttribute("Error Attribute", "Underline", munderline, "")
+    RegistryFunctions.SetBooleanAttribute("Error Attribute", "Blink", mblink, "")
   End Sub
 
   Private Sub UpdateChildren(ByVal TransferToRegistry As Boolean)
@@ -212,10 +212,10 @@ Public Class DefaultErrorAttribute
   End Sub
 
   Private Sub ExecuteDelete()
-    SetBooleanAttribute("Error Attribute", "Halfbright", False, "")
-    SetBooleanAttribute("Error Attribute", "Inverse", False, "")
-    SetBooleanAttribute("Error Attribute", "Underline", False, "")
-    SetBooleanAttribute("Error Attribute", "Blink", False, "")
+    RegistryFunctions.SetBooleanAttribute("Error Attribute", "Halfbright", False, "")
+    RegistryFunctions.SetBooleanAttribute("Error Attribute", "Inverse", False, "")
+    RegistryFunctions.SetBooleanAttribute("Error Attribute", "Underline", False, "")
+    RegistryFunctions.SetBooleanAttribute("Error Attribute", "Blink", False, "")
   End Sub
 
 #End Region

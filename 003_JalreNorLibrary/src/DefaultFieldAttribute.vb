@@ -169,11 +169,11 @@ Public Class DefaultFieldAttribute
       mblink = CType(ConfigurationManager.AppSettings.Item("field_blink"), Boolean)
       msecurity = CType(ConfigurationManager.AppSettings.Item("field_security"), Boolean)
     Else
-      mhalfbright = GetBoolean("Field Attribute", "Halfbright", "")
-      minverse = GetBoolean("Field Attribute", "Inverse", "")
-      munderline = GetBoolean("Field Attribute", "Underline", "")
-      mblink = GetBoolean("Field Attribute", "Blink", "")
-      msecurity = GetBoolean("Field Attribute", "Security", "")
+      mhalfbright = RegistryFunctions.GetBoolean("Field Attribute", "Halfbright", "")
+      minverse = RegistryFunctions.GetBoolean("Field Attribute", "Inverse", "")
+      munderline = RegistryFunctions.GetBoolean("Field Attribute", "Underline", "")
+      mblink = RegistryFunctions.GetBoolean("Field Attribute", "Blink", "")
+      msecurity = RegistryFunctions.GetBoolean("Field Attribute", "Security", "")
     End If
   End Sub
 
@@ -188,11 +188,11 @@ Public Class DefaultFieldAttribute
   Private Sub ExecuteInsert()
     ' Registry value names ignore case, so these lower-case names write the same values that
     ' ExecuteUpdate writes.
-    SetBooleanAttribute("Field Attribute", "halfbright", mhalfbright, "")
-    SetBooleanAttribute("Field Attribute", "inverse", minverse, "")
-    SetBooleanAttribute("Field Attribute", "underline", munderline, "")
-    SetBooleanAttribute("Field Attribute", "blink", mblink, "")
-    SetBooleanAttribute("Field Attribute", "Security", msecurity, "")
+    RegistryFunctions.SetBooleanAttribute("Field Attribute", "halfbright", mhalfbright, "")
+    RegistryFunctions.SetBooleanAttribute("Field Attribute", "inverse", minverse, "")
+    RegistryFunctions.SetBooleanAttribute("Field Attribute", "underline", munderline, "")
+    RegistryFunctions.SetBooleanAttribute("Field Attribute", "blink", mblink, "")
+    RegistryFunctions.SetBooleanAttribute("Field Attribute", "Security", msecurity, "")
   End Sub
 
   ''' <summary>
@@ -212,11 +212,11 @@ Public Class DefaultFieldAttribute
   End Sub
 
   Private Sub ExecuteUpdate()
-    SetBooleanAttribute("Field Attribute", "Halfbright", mhalfbright, "")
-    SetBooleanAttribute("Field Attribute", "Inverse", minverse, "")
-    SetBooleanAttribute("Field Attribute", "Underline", munderline, "")
-    SetBooleanAttribute("Field Attribute", "Blink", mblink, "")
-    SetBooleanAttribute("Field Attribute", "Security", msecurity, "")
+    RegistryFunctions.SetBooleanAttribute("Field Attribute", "Halfbright", mhalfbright, "")
+    RegistryFunctions.SetBooleanAttribute("Field Attribute", "Inverse", minverse, "")
+    RegistryFunctions.SetBooleanAttribute("Field Attribute", "Underline", munderline, "")
+    RegistryFunctions.SetBooleanAttribute("Field Attribute", "Blink", mblink, "")
+    RegistryFunctions.SetBooleanAttribute("Field Attribute", "Security", msecurity, "")
   End Sub
 
   Private Sub UpdateChildren(ByVal TransferToRegistry As Boolean)
@@ -237,11 +237,11 @@ Public Class DefaultFieldAttribute
   End Sub
 
   Private Sub ExecuteDelete()
-    SetBooleanAttribute("Field Attribute", "Halfbright", False, "")
-    SetBooleanAttribute("Field Attribute", "Inverse", False, "")
-    SetBooleanAttribute("Field Attribute", "Underline", False, "")
-    SetBooleanAttribute("Field Attribute", "Blink", False, "")
-    SetBooleanAttribute("Field Attribute", "Security", False, "")
+    RegistryFunctions.SetBooleanAttribute("Field Attribute", "Halfbright", False, "")
+    RegistryFunctions.SetBooleanAttribute("Field Attribute", "Inverse", False, "")
+    RegistryFunctions.SetBooleanAttribute("Field Attribute", "Underline", False, "")
+    RegistryFunctions.SetBooleanAttribute("Field Attribute", "Blink", False, "")
+    RegistryFunctions.SetBooleanAttribute("Field Attribute", "Security", False, "")
   End Sub
 
 #End Region

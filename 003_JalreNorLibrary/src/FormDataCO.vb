@@ -105,7 +105,7 @@ Public Class FormDataCO
             mExists = False
             If nodes.Count > 0 Then
                 For Each node As XmlNode In nodes
-                    Dim sName As String = GetString(node, "name")
+                    Dim sName As String = XMLFunctions.GetString(node, "name")
 
                     If sName = mName Then
                         mExists = True
@@ -115,7 +115,7 @@ Public Class FormDataCO
                         nodes = doc.SelectNodes("beltevan/design/forms/form[@name=" & XPathLiteral(mName) & "]")
                         If nodes.Count > 0 Then
                             For Each element In nodes
-                                sName = GetString(node, "name")
+                                sName = XMLFunctions.GetString(node, "name")
 
                                 If sName = mName AndAlso element.HasAttribute("logically_deleted") Then
                                     mDeleted = True

@@ -91,10 +91,10 @@ Public Class FormDataInfo
     End Sub
 
     Private Sub FetchObject(ByVal node As XmlNode)
-        mid = GetShort(node, "id")
-        mname = GetString(node, "name")
-        mChangeAlias = GetString(node, "change_alias")
-        mChangePointer = GetString(node, "change_pointer")
+        mid = XMLFunctions.GetShort(node, "id")
+        mname = XMLFunctions.GetString(node, "name")
+        mChangeAlias = XMLFunctions.GetString(node, "change_alias")
+        mChangePointer = XMLFunctions.GetString(node, "change_pointer")
     End Sub
 
     Private Sub FetchChildren(ByVal node As XmlNode)

@@ -533,7 +533,7 @@ Imports Csla.Validation
 
     Public Shared Function NewFormData() As FormDataMaintenance
         If Not CanAddObject() Then
-            Throw New Security.SecurityException("User not authorized to add a Form")
+            Throw New System.Security.SecurityException("User not authorized to add a Form")
         End If
 
         Return DataPortal.Create(Of FormDataMaintenance)(New Criteria)
@@ -541,7 +541,7 @@ Imports Csla.Validation
 
     Public Shared Function GetFormData(ByVal id As Short) As FormDataMaintenance
         If Not CanGetObject() Then
-            Throw New Security.SecurityException("User not authorized to view a Form")
+            Throw New System.Security.SecurityException("User not authorized to view a Form")
         End If
 
         Return DataPortal.Fetch(Of FormDataMaintenance)(New Criteria(id))
@@ -551,21 +551,21 @@ Imports Csla.Validation
         ' Deleting is never allowed, since CanDeleteObject returns False. Any save that is not
         ' a delete, new ones included, also needs CanEditObject.
         If Me.IsDeleted AndAlso Not CanDeleteObject() Then
-            Throw New Security.SecurityException("User not authorized to remove a FormData")
+            Throw New System.Security.SecurityException("User not authorized to remove a FormData")
         ElseIf Me.IsNew AndAlso Not CanAddObject() Then
-            Throw New Security.SecurityException("User not authorized to add a FormData")
+            Throw New System.Security.SecurityException("User not authorized to add a FormData")
         ElseIf Not CanEditObject() Then
-            Throw New Security.SecurityException("User not authorized to update a FormData")
+            Throw New System.Security.SecurityException("User not authorized to update a FormData")
         End If
         Return MyBase.Save
     End Function
     Public Function SaveField() As FormDataMaintenance
         If Me.IsDeleted AndAlso Not CanDeleteObject() Then
-            Throw New Security.SecurityException("User not authorized to remove a FormData")
+            Throw New System.Security.SecurityException("User not authorized to remove a FormData")
         ElseIf Me.IsNew AndAlso Not CanAddObject() Then
-            Throw New Security.SecurityException("User not authorized to add a FormData")
+            Throw New System.Security.SecurityException("User not authorized to add a FormData")
         ElseIf Not CanEditObject() Then
-            Throw New Security.SecurityException("User not authorized to update a FormData")
+            Throw New System.Security.SecurityException("User not authorized to update a FormData")
         End If
         ' Must be set before MyBase.Save, which refuses to save an invalid object. With the
         ' flag set, IsValid returns True, so fields can be stored while other rules are still

@@ -81,12 +81,12 @@ Public Class UndeleteFormData
 
                 ' Only the first match supplies the id. If several forms share the name, all are
                 ' reinstated but only this id is returned. A missing id attribute gives 0.
-                mID = GetShort(nodes.Item(0), "id")
+                mID = XMLFunctions.GetShort(nodes.Item(0), "id")
                 ' Setting a boolean attribute to False removes it, so a reinstated form carries no
                 ' logically_deleted attribute at all.
                 For Each node In nodes
                     ' reinstate the form
-                    SetBooleanAttribute(node, doc, "logically_deleted", False)
+                    XMLFunctions.SetBooleanAttribute(node, doc, "logically_deleted", False)
                 Next
                 ' The file is saved only when a form matched. Otherwise the stored document is
                 ' left untouched.

@@ -165,10 +165,10 @@ Public Class WindowAttribute
     Private Sub FetchObject(ByVal node As XmlNode)
 
         If node IsNot Nothing Then
-            mhalfbright = GetBoolean(node, "halfbright")
-            minverse = GetBoolean(node, "inverse")
-            munderline = GetBoolean(node, "underline")
-            mblink = GetBoolean(node, "blink")
+            mhalfbright = XMLFunctions.GetBoolean(node, "halfbright")
+            minverse = XMLFunctions.GetBoolean(node, "inverse")
+            munderline = XMLFunctions.GetBoolean(node, "underline")
+            mblink = XMLFunctions.GetBoolean(node, "blink")
         End If
     End Sub
 
@@ -229,10 +229,10 @@ Public Class WindowAttribute
         If subnode IsNot Nothing Then
             ' False values remove their attribute, keeping the same present-only-when-set form
             ' that Insert produces.
-            SetBooleanAttribute(subnode, document, "halfbright", mhalfbright)
-            SetBooleanAttribute(subnode, document, "inverse", minverse)
-            SetBooleanAttribute(subnode, document, "underline", munderline)
-            SetBooleanAttribute(subnode, document, "blink", mblink)
+            XMLFunctions.SetBooleanAttribute(subnode, document, "halfbright", mhalfbright)
+            XMLFunctions.SetBooleanAttribute(subnode, document, "inverse", minverse)
+            XMLFunctions.SetBooleanAttribute(subnode, document, "underline", munderline)
+            XMLFunctions.SetBooleanAttribute(subnode, document, "blink", mblink)
         Else
             subnode = document.CreateElement("window_attribute")
             AddBooleanAttribute(subnode, document, "halfbright", mhalfbright)
