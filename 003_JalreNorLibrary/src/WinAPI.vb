@@ -7,7 +7,7 @@ Public Class WinAPI
     ' set focus to a window from its caption
     ' Api functions
 
-    Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
+    Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (<Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
 
     Private Declare Function BringWindowToTop Lib "user32" (ByVal Hwnd As Long) As Long
 
