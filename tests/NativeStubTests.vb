@@ -35,8 +35,9 @@ Public Class NativeStubTests
                 Threading.Thread.Sleep(20)
             Next
             WinAPI.SetWindowToTop(target.Text)
-            For i As Integer = 1 To 20
+            For i As Integer = 1 To 100
                 Application.DoEvents()
+                If Form.ActiveForm Is target Then Exit For
                 Threading.Thread.Sleep(20)
             Next
             Assert.Same(target, Form.ActiveForm)
