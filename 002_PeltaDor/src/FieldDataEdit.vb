@@ -5,7 +5,6 @@ Imports System.Runtime.InteropServices
 Imports Csla
 Imports System.Threading
 Imports System.Text
-Imports PeltaDor.My
 
 
 ''' <summary>
@@ -261,7 +260,7 @@ Public Class FieldDataEdit
         Dim RegData As RegistryData = RegistryData.GetRegistryData
         With Me.mReflectionHP
             ' This loads the Reflection for Windows Profile settings
-            .OpenSettings(IO.Path.GetDirectoryName(Application.ExecutablePath) & "\Data\BELTEVANSettings.r1w", Reflection1.Constants.r1wSETTINGS)
+            .OpenSettings(IO.Path.GetDirectoryName(Application.ExecutablePath) & "\Data\BELTEVANSettings.r1w", Reflection1.Constants.rcSettings)
             .Caption = "BELTEVAN Processing Specs - " & mFormField.Name
             .BlockMode = True
             .LocalEcho = False

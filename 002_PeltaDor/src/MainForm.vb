@@ -1,7 +1,6 @@
 Imports System.IO
 Imports System.Configuration
 Imports System.Security.Principal
-Imports Interop.ReflectionIT.Reflection
 Imports JalreNor
 Imports JalreNor.Library
 Imports JalreNor.Library.Security
@@ -33,7 +32,7 @@ Public Class MainForm
 
         ' The label is blank until a file is opened, and EnableMenus("") blanks it again, so this
         ' asks only while a file is open.
-        If Not tslFormFileURI.Text.Equals(String.Empty) Then
+        If Not String.IsNullOrEmpty(tslFormFileURI.Text) Then
             Dim GlobalData As GlobalData = Library.GlobalData.GetGlobalData
             ' Empty or "0" means the file was modified since its last compile, while any stamp
             ' counts as compiled.
@@ -56,6 +55,7 @@ Public Class MainForm
     Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
         Dim h As ThreadExceptionHandler = New ThreadExceptionHandler
+        AddHandler Application.ThreadException, AddressOf h.Application_ThreadException
 
 
         DoLogin()

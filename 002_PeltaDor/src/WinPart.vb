@@ -1,0 +1,38 @@
+Imports System.ComponentModel
+
+''' <summary>
+''' Base of the windows that MainForm hosts in its panel (FormDataEdit, FieldDataEdit,
+''' GlobalDataEdit, RegistryDataEdit). Close asks MainForm, through CloseWinPart, to remove the
+''' window; MainForm passes a sign-in change on through OnCurrentPrincipalChanged.
+''' </summary>
+Public Class WinPart
+    Inherits UserControl
+
+    Public Event CloseWinPart As EventHandler
+    Public Event CurrentPrincipalChanged As EventHandler
+
+    Protected Overridable Function GetIdValue() As Object
+        Return Nothing
+    End Function
+
+    Protected Sub Close()
+        RaiseEvent CloseWinPart(Me, EventArgs.Empty)
+    End Sub
+
+    Friend Sub OnCurrentPrincipalChanged(ByVal sender As Object, ByVal e As EventArgs)
+        RaiseEvent CurrentPrincipalChanged(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' Ends (apply) or cancels the edit of the source's current object; a root source is
+    ''' detached from its object first.
+    ''' </summary>
+    Protected Sub UnbindBindingSource(ByVal source As BindingSource, ByVal apply As Boolean, ByVal isRoot As Boolean)
+        Dim current As IEditableObject = TryCast(source.Current, IEditableObject)
+        If isRoot Then source.DataSource = Nothing
+        If current IsNot Nothing Then
+            If apply Then current.EndEdit() Else current.CancelEdit()
+        End If
+    End Sub
+
+End Class
