@@ -174,8 +174,9 @@ Namespace TCPServer
             Connected = True
 
             ClientThread = New Thread(AddressOf Me.DoClientListen)
-            ' Built from unpadded time parts, so 9:05:07 gives "Client Thread 957".
-            ClientThread.Name = "Client Thread " & Hour(Now) & Minute(Now) & Second(Now)
+            ' Built from unpadded time parts and the thread's id, so 9:05:07 on thread 12 gives
+            ' "Client Thread 957.12".
+            ClientThread.Name = "Client Thread " & Hour(Now) & Minute(Now) & Second(Now) & "." & ClientThread.ManagedThreadId
         End Sub
 
         Private Sub DoClientListen()
