@@ -46,7 +46,8 @@ Namespace TCPServer
             'Close Clients connection if connected or disconnect them
 
             Dim ClientObject As ThreadedClient
-            For Each Details As DictionaryEntry In Clients
+            ' A copy is enumerated, because each closed client's own thread removes it from Clients.
+            For Each Details As DictionaryEntry In New Hashtable(Clients)
 
                 ClientObject = Details.Value
 
@@ -66,7 +67,6 @@ Namespace TCPServer
             cClient.Client.Close()
             tempNetStream.Flush()
             tempNetStream.Close()
-            cClient.ClientThread.Abort()
             If RemoveClient Then Clients.Remove(cClient.ClientThread.Name)
             RaiseEvent ClientDisConnected(cClient)
         End Sub
@@ -103,6 +103,7 @@ Namespace TCPServer
                     Case Else
                         Throw
                 End Select
+            Catch ex As InvalidOperationException 'Server Shutdown- listener stopped between two accepts
             Catch ex As Exception
                 Throw
             End Try
