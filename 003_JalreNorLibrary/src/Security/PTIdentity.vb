@@ -130,6 +130,7 @@ Namespace Security
 
             ' if user found, add its role list
             If lNameNode IsNot Nothing Then
+                mIsAuthenticated = True
                 Dim lUserNode As XmlNode = lNameNode.ParentNode
                 For i As Integer = 0 To lUserNode.ChildNodes.Count - 1
                     Select Case lUserNode.ChildNodes(i).Name
