@@ -46,7 +46,8 @@ Namespace TCPServer
             'Close Clients connection if connected or disconnect them
 
             Dim ClientObject As ThreadedClient
-            For Each Details As DictionaryEntry In Clients
+            ' A copy is enumerated, because each closed client's own thread removes it from Clients.
+            For Each Details As DictionaryEntry In New Hashtable(Clients)
 
                 ClientObject = Details.Value
 
@@ -66,7 +67,6 @@ Namespace TCPServer
             cClient.Client.Close()
             tempNetStream.Flush()
             tempNetStream.Close()
-            cClient.ClientThread.Abort()
             If RemoveClient Then Clients.Remove(cClient.ClientThread.Name)
             RaiseEvent ClientDisConnected(cClient)
         End Sub
@@ -103,6 +103,7 @@ Namespace TCPServer
                     Case Else
                         Throw
                 End Select
+            Catch ex As InvalidOperationException 'Server Shutdown- listener stopped between two accepts
             Catch ex As Exception
                 Throw
             End Try
@@ -174,8 +175,9 @@ Namespace TCPServer
             Connected = True
 
             ClientThread = New Thread(AddressOf Me.DoClientListen)
-            ' Built from unpadded time parts, so 9:05:07 gives "Client Thread 957".
-            ClientThread.Name = "Client Thread " & Hour(Now) & Minute(Now) & Second(Now)
+            ' Built from unpadded time parts and the thread's id, so 9:05:07 on thread 12 gives
+            ' "Client Thread 957.12".
+            ClientThread.Name = "Client Thread " & Hour(Now) & Minute(Now) & Second(Now) & "." & ClientThread.ManagedThreadId
         End Sub
 
         Private Sub DoClientListen()
