@@ -201,10 +201,11 @@ Public Class FileCompileCO
             EZVC.VOPENFORMF(CF.VPlusComarea, msg)
 
             ' Finally still runs after Exit Sub. FileClosed is still False, so the close is
-            ' skipped.
+            ' skipped, and ErrorDetected stops the rebuild.
             If Not CF.GoodCall() Then
                 mErrorMessage = CF.ErrorMessage
                 mStatus = CF.BELTEVANStatus
+                ErrorDetected = True
                 CF.ResetStatus()
                 Exit Sub
             End If
