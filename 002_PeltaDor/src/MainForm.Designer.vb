@@ -161,7 +161,6 @@ Partial Class MainForm
         Me.tsmiFileExportASPNet.Name = "tsmiFileExportASPNet"
         Me.tsmiFileExportASPNet.Size = New System.Drawing.Size(152, 22)
         Me.tsmiFileExportASPNet.Text = "ASP.Net"
-        Me.tsmiFileExportASPNet.Visible = False
         '
         'tsmiFileExportASCII
         '
