@@ -26,8 +26,8 @@ Public Class MRUList
         mFiles.Remove(fileName)
         mFiles.Insert(0, fileName)
         If mFiles.Count > max Then mFiles.RemoveRange(max, mFiles.Count - max)
-        For index As Integer = 1 To max
-            RegistryFunctions.SetStringAttribute("MRUList", "File" & index, If(index <= mFiles.Count, mFiles(index - 1), String.Empty))
+        For index As Integer = 1 To mFiles.Count
+            RegistryFunctions.SetStringAttribute("MRUList", "File" & index, mFiles(index - 1))
         Next
         ShowFiles()
     End Sub
