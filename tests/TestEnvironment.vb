@@ -2,8 +2,8 @@ Imports System.IO
 Imports JalreNor.Library
 
 ''' <summary>
-''' Shared set-up of the tests: a HOME of their own (Mono keeps the registry under it) and forms
-''' files made for them.
+''' Shared set-up of the tests: a folder for their files, in the HOME of their own that
+''' test.runsettings gives the test host (Mono keeps the registry under it), and forms files.
 ''' </summary>
 Public Module TestEnvironment
 
@@ -12,9 +12,14 @@ Public Module TestEnvironment
     Public ReadOnly Property TestHome() As String
         Get
             If mHome Is Nothing Then
-                mHome = Path.Combine(Path.GetTempPath(), "beltevan-tests-" & Guid.NewGuid.ToString("N"))
+                ' test.runsettings gives the test host a HOME of its own; the files of earlier runs go.
+                Dim home As String = Environment.GetEnvironmentVariable("HOME")
+                If Path.GetFileName(home) <> "beltevan-tests-home" Then Throw New InvalidOperationException("Run the tests with tests/test.runsettings")
+                For Each folder As String In Directory.GetDirectories(home, "files-*")
+                    Directory.Delete(folder, True)
+                Next
+                mHome = Path.Combine(home, "files-" & Guid.NewGuid.ToString("N"))
                 Directory.CreateDirectory(mHome)
-                Environment.SetEnvironmentVariable("HOME", mHome)
             End If
             Return mHome
         End Get
