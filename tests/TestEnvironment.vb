@@ -15,6 +15,8 @@ Public Module TestEnvironment
                 ' test.runsettings gives the test host a HOME of its own; the files of earlier runs go.
                 Dim home As String = Environment.GetEnvironmentVariable("HOME")
                 If Path.GetFileName(home) <> "beltevan-tests-home" Then Throw New InvalidOperationException("Run the tests with tests/test.runsettings")
+                ' Mono's file dialogs start on the Desktop.
+                Directory.CreateDirectory(Path.Combine(home, "Desktop"))
                 For Each folder As String In Directory.GetDirectories(home, "files-*")
                     Directory.Delete(folder, True)
                 Next
