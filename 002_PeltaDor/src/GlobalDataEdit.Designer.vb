@@ -364,7 +364,7 @@ Partial Class GlobalDataEdit
         '
         'chkWABlink
         '
-        Me.chkWABlink.DataBindings.Add(New System.Windows.Forms.Binding("CheckState", Me.GlobalDataBindingSource, "Windowattributes.Blink", True))
+        Me.chkWABlink.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.GlobalDataBindingSource, "Windowattributes.Blink", True))
         Me.chkWABlink.Location = New System.Drawing.Point(7, 17)
         Me.chkWABlink.Margin = New System.Windows.Forms.Padding(2)
         Me.chkWABlink.Name = "chkWABlink"
@@ -374,7 +374,7 @@ Partial Class GlobalDataEdit
         '
         'chkWAHalfbright
         '
-        Me.chkWAHalfbright.DataBindings.Add(New System.Windows.Forms.Binding("CheckState", Me.GlobalDataBindingSource, "Windowattributes.Halfbright", True))
+        Me.chkWAHalfbright.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.GlobalDataBindingSource, "Windowattributes.Halfbright", True))
         Me.chkWAHalfbright.Location = New System.Drawing.Point(7, 40)
         Me.chkWAHalfbright.Margin = New System.Windows.Forms.Padding(2)
         Me.chkWAHalfbright.Name = "chkWAHalfbright"
@@ -384,7 +384,7 @@ Partial Class GlobalDataEdit
         '
         'chkWAInverse
         '
-        Me.chkWAInverse.DataBindings.Add(New System.Windows.Forms.Binding("CheckState", Me.GlobalDataBindingSource, "Windowattributes.Inverse", True))
+        Me.chkWAInverse.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.GlobalDataBindingSource, "Windowattributes.Inverse", True))
         Me.chkWAInverse.Location = New System.Drawing.Point(7, 64)
         Me.chkWAInverse.Margin = New System.Windows.Forms.Padding(2)
         Me.chkWAInverse.Name = "chkWAInverse"
@@ -394,7 +394,7 @@ Partial Class GlobalDataEdit
         '
         'chkWAUnderline
         '
-        Me.chkWAUnderline.DataBindings.Add(New System.Windows.Forms.Binding("CheckState", Me.GlobalDataBindingSource, "Windowattributes.Underline", True))
+        Me.chkWAUnderline.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.GlobalDataBindingSource, "Windowattributes.Underline", True))
         Me.chkWAUnderline.Location = New System.Drawing.Point(7, 88)
         Me.chkWAUnderline.Margin = New System.Windows.Forms.Padding(2)
         Me.chkWAUnderline.Name = "chkWAUnderline"
@@ -435,7 +435,7 @@ Partial Class GlobalDataEdit
         '
         'chkFABlink
         '
-        Me.chkFABlink.DataBindings.Add(New System.Windows.Forms.Binding("CheckState", Me.GlobalDataBindingSource, "Fieldattributes.Blink", True))
+        Me.chkFABlink.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.GlobalDataBindingSource, "Fieldattributes.Blink", True))
         Me.chkFABlink.Location = New System.Drawing.Point(4, 17)
         Me.chkFABlink.Margin = New System.Windows.Forms.Padding(2)
         Me.chkFABlink.Name = "chkFABlink"
@@ -445,7 +445,7 @@ Partial Class GlobalDataEdit
         '
         'chkFAHalfbright
         '
-        Me.chkFAHalfbright.DataBindings.Add(New System.Windows.Forms.Binding("CheckState", Me.GlobalDataBindingSource, "Fieldattributes.Halfbright", True))
+        Me.chkFAHalfbright.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.GlobalDataBindingSource, "Fieldattributes.Halfbright", True))
         Me.chkFAHalfbright.Location = New System.Drawing.Point(4, 41)
         Me.chkFAHalfbright.Margin = New System.Windows.Forms.Padding(2)
         Me.chkFAHalfbright.Name = "chkFAHalfbright"
@@ -455,7 +455,7 @@ Partial Class GlobalDataEdit
         '
         'chkFAInverse
         '
-        Me.chkFAInverse.DataBindings.Add(New System.Windows.Forms.Binding("CheckState", Me.GlobalDataBindingSource, "Fieldattributes.Inverse", True))
+        Me.chkFAInverse.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.GlobalDataBindingSource, "Fieldattributes.Inverse", True))
         Me.chkFAInverse.Location = New System.Drawing.Point(4, 63)
         Me.chkFAInverse.Margin = New System.Windows.Forms.Padding(2)
         Me.chkFAInverse.Name = "chkFAInverse"
@@ -465,7 +465,7 @@ Partial Class GlobalDataEdit
         '
         'chkFASecurity
         '
-        Me.chkFASecurity.DataBindings.Add(New System.Windows.Forms.Binding("CheckState", Me.GlobalDataBindingSource, "Fieldattributes.Security", True))
+        Me.chkFASecurity.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.GlobalDataBindingSource, "Fieldattributes.Security", True))
         Me.chkFASecurity.Location = New System.Drawing.Point(4, 111)
         Me.chkFASecurity.Margin = New System.Windows.Forms.Padding(2)
         Me.chkFASecurity.Name = "chkFASecurity"
@@ -475,7 +475,7 @@ Partial Class GlobalDataEdit
         '
         'chkFAUnderline
         '
-        Me.chkFAUnderline.DataBindings.Add(New System.Windows.Forms.Binding("CheckState", Me.GlobalDataBindingSource, "Fieldattributes.Underline", True))
+        Me.chkFAUnderline.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.GlobalDataBindingSource, "Fieldattributes.Underline", True))
         Me.chkFAUnderline.Location = New System.Drawing.Point(4, 88)
         Me.chkFAUnderline.Margin = New System.Windows.Forms.Padding(2)
         Me.chkFAUnderline.Name = "chkFAUnderline"
@@ -485,7 +485,7 @@ Partial Class GlobalDataEdit
         '
         'chkEABlink
         '
-        Me.chkEABlink.DataBindings.Add(New System.Windows.Forms.Binding("CheckState", Me.GlobalDataBindingSource, "Errorattributes.Blink", True))
+        Me.chkEABlink.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.GlobalDataBindingSource, "Errorattributes.Blink", True))
         Me.chkEABlink.Location = New System.Drawing.Point(4, 17)
         Me.chkEABlink.Margin = New System.Windows.Forms.Padding(2)
         Me.chkEABlink.Name = "chkEABlink"
@@ -495,7 +495,7 @@ Partial Class GlobalDataEdit
         '
         'chkEAHalfbright
         '
-        Me.chkEAHalfbright.DataBindings.Add(New System.Windows.Forms.Binding("CheckState", Me.GlobalDataBindingSource, "Errorattributes.Halfbright", True))
+        Me.chkEAHalfbright.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.GlobalDataBindingSource, "Errorattributes.Halfbright", True))
         Me.chkEAHalfbright.Location = New System.Drawing.Point(4, 41)
         Me.chkEAHalfbright.Margin = New System.Windows.Forms.Padding(2)
         Me.chkEAHalfbright.Name = "chkEAHalfbright"
@@ -505,7 +505,7 @@ Partial Class GlobalDataEdit
         '
         'chkEAInverse
         '
-        Me.chkEAInverse.DataBindings.Add(New System.Windows.Forms.Binding("CheckState", Me.GlobalDataBindingSource, "Errorattributes.Inverse", True))
+        Me.chkEAInverse.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.GlobalDataBindingSource, "Errorattributes.Inverse", True))
         Me.chkEAInverse.Location = New System.Drawing.Point(4, 64)
         Me.chkEAInverse.Margin = New System.Windows.Forms.Padding(2)
         Me.chkEAInverse.Name = "chkEAInverse"
@@ -515,7 +515,7 @@ Partial Class GlobalDataEdit
         '
         'chkEAUnderline
         '
-        Me.chkEAUnderline.DataBindings.Add(New System.Windows.Forms.Binding("CheckState", Me.GlobalDataBindingSource, "Errorattributes.Underline", True))
+        Me.chkEAUnderline.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.GlobalDataBindingSource, "Errorattributes.Underline", True))
         Me.chkEAUnderline.Location = New System.Drawing.Point(4, 88)
         Me.chkEAUnderline.Margin = New System.Windows.Forms.Padding(2)
         Me.chkEAUnderline.Name = "chkEAUnderline"

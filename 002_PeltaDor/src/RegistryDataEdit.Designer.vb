@@ -338,7 +338,7 @@
         '
         'XMLFileBackupCheckBox
         '
-        Me.XMLFileBackupCheckBox.DataBindings.Add(New System.Windows.Forms.Binding("CheckState", Me.RegistryDataBindingSource, "XMLFileBackup", True))
+        Me.XMLFileBackupCheckBox.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.RegistryDataBindingSource, "XMLFileBackup", True))
         Me.XMLFileBackupCheckBox.Location = New System.Drawing.Point(187, 260)
         Me.XMLFileBackupCheckBox.Margin = New System.Windows.Forms.Padding(2)
         Me.XMLFileBackupCheckBox.Name = "XMLFileBackupCheckBox"
@@ -369,7 +369,7 @@
         '
         'FieldFillerDotsCheckBox
         '
-        Me.FieldFillerDotsCheckBox.DataBindings.Add(New System.Windows.Forms.Binding("CheckState", Me.RegistryDataBindingSource, "FieldFillerDots", True))
+        Me.FieldFillerDotsCheckBox.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.RegistryDataBindingSource, "FieldFillerDots", True))
         Me.FieldFillerDotsCheckBox.Location = New System.Drawing.Point(187, 329)
         Me.FieldFillerDotsCheckBox.Margin = New System.Windows.Forms.Padding(2)
         Me.FieldFillerDotsCheckBox.Name = "FieldFillerDotsCheckBox"
