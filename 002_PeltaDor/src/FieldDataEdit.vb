@@ -79,6 +79,8 @@ Public Class FieldDataEdit
         mFormField = FormField
         mParentForm = ParentForm
         Me.FormFieldBindingSource.DataSource = mFormField
+        ' Mono drops the member while the field source has no object yet, so it is named here.
+        Me.ProcspeclistBindingSource.DataMember = "Procspeclist"
         Me.lblFormID.Text = mFormData.Id.ToString
         ApplyAuthorizationRules()
         SetRadioButtons()

@@ -351,6 +351,10 @@ Public Class FormDataEdit
       ' form is rebound as it stands.
       If rebind Then
         FormDataBindingSource.DataSource = mFormDataMaint
+        ' Detaching the form above cleared the child sources' members; they are named again.
+        FieldsBindingSource.DataMember = "Fields"
+        FunctionKeysBindingSource.DataMember = "FunctionKeys"
+        ARBFieldsBindingSource.DataMember = "ARBItems"
         ComboFormDataListBindingSource.DataSource = mComboFormdata
         FormDataBindingSource.RaiseListChangedEvents = True
         FunctionKeysBindingSource.RaiseListChangedEvents = True
@@ -1456,6 +1460,10 @@ Public Class FormDataEdit
 
     mLastSavedChangeAlias = mFormDataMaint.ChangeAlias
     FormDataBindingSource.DataSource = mFormDataMaint
+    ' Mono drops a child source's member while the form has no object yet, so it is named here.
+    FieldsBindingSource.DataMember = "Fields"
+    FunctionKeysBindingSource.DataMember = "FunctionKeys"
+    ARBFieldsBindingSource.DataMember = "ARBItems"
     ComboFormDataListBindingSource.DataSource = mComboFormdata
     NameTextBox.ReadOnly = Not mFormDataMaint.IsNew
     If mFormDataMaint.IsNew Then
