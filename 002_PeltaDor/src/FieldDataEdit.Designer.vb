@@ -479,7 +479,7 @@ Partial Class FieldDataEdit
         '
         'TransmitOnlyCheckBox
         '
-        Me.TransmitOnlyCheckBox.DataBindings.Add(New System.Windows.Forms.Binding("CheckState", Me.FormFieldBindingSource, "TransmitOnly", True))
+        Me.TransmitOnlyCheckBox.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.FormFieldBindingSource, "TransmitOnly", True))
         Me.TransmitOnlyCheckBox.Enabled = False
         Me.TransmitOnlyCheckBox.Location = New System.Drawing.Point(102, 118)
         Me.TransmitOnlyCheckBox.Margin = New System.Windows.Forms.Padding(2)
