@@ -474,6 +474,15 @@ Public Class FieldDataEdit
         mInEdit = True
         SetPrevNext(False)
     End Sub
+
+    ''' <summary>
+    ''' Each field bound here is put into edit, so Cancel undoes back to it; Mono's data binding
+    ''' does this only for the first field the source shows.
+    ''' </summary>
+    Private Sub FormFieldBindingSource_CurrentChanged(ByVal sender As Object, ByVal e As EventArgs) Handles FormFieldBindingSource.CurrentChanged
+        Dim current As IEditableObject = TryCast(FormFieldBindingSource.Current, IEditableObject)
+        If current IsNot Nothing Then current.BeginEdit()
+    End Sub
 #End Region
 
 #Region "Other Methods"
