@@ -678,9 +678,10 @@ Public Class ScreenDesign
         Dim enhanceText As String
         Dim numToAdd As Integer
         With sb
-            ' Graphic text is wrapped in shift-out here and shift-in in EndTextEnhancement. The
-            ' reader ends a graphic text at that shift-in.
-            If TextToGenerate.Graphic Then .Append(Chr(mShiftOut))
+            ' Graphic text is wrapped in ESC ) B (the line drawing set) and shift-out here, the
+            ' sequence the reader takes as a graphic start, and shift-in in EndTextEnhancement.
+            ' The reader ends a graphic text at that shift-in.
+            If TextToGenerate.Graphic Then .Append(mEscapeChar & Chr(mClosingParenthesis) & Chr(mUpperCaseB) & Chr(mShiftOut))
             If TextToGenerate.Blink OrElse TextToGenerate.Halfbright _
             OrElse TextToGenerate.Inverse OrElse TextToGenerate.Underline Then
                 .Append(mEscapeChar & "&d")
@@ -780,7 +781,7 @@ Public Class ScreenDesign
 
         'save memory by deleting Data contents as they are no longer necessary,
         'later add the text controls to the form design.
-        Data.Remove(0, Data.Length - 1)
+        Data.Remove(0, Data.Length)
 
         'goes through the entire array with the data
         While Not endOfScreen
@@ -809,9 +810,10 @@ Public Class ScreenDesign
                     currentPosition += 1
                     'End of Line
                     endOfLine = True
-                ElseIf dataArray(currentPosition) = mFieldEnd Then
+                ElseIf dataArray(currentPosition) = mFieldEnd OrElse _
+                    (dataArray(currentPosition) = mEscape AndAlso dataArray(currentPosition + 1) = mFieldEnd) Then
                     ' ESC ] with no open field is an error. A bare ] is ordinary text.
-                    If dataArray(currentPosition - 1) = mEscape Then
+                    If dataArray(currentPosition) = mEscape OrElse dataArray(currentPosition - 1) = mEscape Then
                         Throw New ScreenDesignException(currentRow, currentColumn, "A Field End must have a matching Field Start")
                     Else
                         'a field end without a field start is processed as text
@@ -821,9 +823,9 @@ Public Class ScreenDesign
                     End If
 
                 Else
-                    ' A field starts at a bare '[' (boxed), at ESC [ or ESC {, or at a shift-out
-                    ' followed within two bytes by '[' or '{'.
-                    If dataArray(currentPosition) = mFieldStart OrElse _
+                    ' A field starts at a bare '[' or '{' (boxed), at ESC [ or ESC {, or at a
+                    ' shift-out followed within two bytes by '[' or '{'.
+                    If dataArray(currentPosition) = mFieldStart OrElse dataArray(currentPosition) = mXmitFieldStart OrElse _
                        (dataArray(currentPosition) = mEscape AndAlso (dataArray(currentPosition + 1) = mFieldStart OrElse _
                        dataArray(currentPosition + 1) = mXmitFieldStart)) OrElse _
                        (dataArray(currentPosition) = mShiftOut AndAlso (dataArray(currentPosition + 1) = mFieldStart OrElse _
@@ -1090,6 +1092,7 @@ Public Class ScreenDesign
                         'we are done with the overlap
                         fieldAttributeEnhancement = True
                         mOverlap = False
+                        TurnEnhancementOff()
                         currPosition += 3
                         'add a field or field text
                         Me.AddTextStructure(startTextOverlapPosX, startTextOverlapPosY, fieldAttrholdblink, fieldAttrholdhalfbright, _
@@ -1563,7 +1566,7 @@ Public Class ScreenDesign
                 If attrGraphics AndAlso dataArray(currPosition) = mShiftIn Then
                     endOfText = True
                 End If
-                If dataArray(currPosition) = mFieldStart Then
+                If dataArray(currPosition) = mFieldStart OrElse dataArray(currPosition) = mXmitFieldStart Then
                     endOfText = True
                     TurnEnhancementOff()
                 End If
