@@ -127,7 +127,7 @@ Imports Csla
 
         For Each item As FormItem In Me
             'is logically deleted if the name matches.  Use this in case design changes when the field exists in a logically deleted state
-            If LogicallyDeleted Then
+            If LogicallyDeleted AndAlso item.ItemType = ItemType Then
                 If item.FormField.Name = [Alias] Then
                     Return True
                 End If
@@ -274,8 +274,7 @@ Imports Csla
 
                     If e.HasAttribute("logically_deleted") Then
                         If e.Attributes("logically_deleted").Value = "1" Then
-                            RaiseListChangedEvents = True
-                            Exit Sub
+                            Continue For
                         End If
                     End If
                 End If
