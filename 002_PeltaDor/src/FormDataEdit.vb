@@ -1124,13 +1124,14 @@ Public Class FormDataEdit
     Dim ls As Integer
     Dim fi As Integer = childForm.ScreenItems.AssignField(ParentItem.FormField.X, ParentItem.FormField.Y, ParentItem.FormField.Alias, _
                                                            False, False, False)
-    ' Matching against the child's own field is by alias, not by Id. Id, Box and Length always
-    ' come from the parent, even when a match is found.
+    ' Matching against the child's own field is by alias, not by Id. Id, Box, TransmitOnly and
+    ' Length always come from the parent, even when a match is found.
     Dim cloneField As FormItem = cloneForm.ScreenItems.GetItem(ParentItem.FormField.Alias)
     With childForm.ScreenItems(fi).FormField
       .Id = ParentItem.FormField.Id
       .Name = ParentItem.FormField.Name
       .Box = ParentItem.FormField.Box
+      .TransmitOnly = ParentItem.FormField.TransmitOnly
       .Length = ParentItem.FormField.Length
       .LogicallyDeleted = LogicallyDeleted
       If cloneField IsNot Nothing Then
