@@ -62,6 +62,8 @@ Namespace Reflection1
             If mText.Modified Then mScreen.Rows = FromDisplay(mText.Lines)
             mScreen.Receive(data)
             Render()
+            ' The cursor the host placed shows in the screen, whichever button was pressed last.
+            ActiveControl = mText
         End Sub
 
         Public Sub ClearScreen()
