@@ -79,6 +79,8 @@ Public Class FieldDataEdit
         mFormField = FormField
         mParentForm = ParentForm
         Me.FormFieldBindingSource.DataSource = mFormField
+        ' Mono drops the member while the field source has no object yet, so it is named here.
+        Me.ProcspeclistBindingSource.DataMember = "Procspeclist"
         Me.lblFormID.Text = mFormData.Id.ToString
         ApplyAuthorizationRules()
         SetRadioButtons()
@@ -471,6 +473,15 @@ Public Class FieldDataEdit
     Private Sub FormDataIsDirty(ByVal Sender As Object, ByVal e As PropertyChangedEventArgs) Handles mFormField.PropertyChanged
         mInEdit = True
         SetPrevNext(False)
+    End Sub
+
+    ''' <summary>
+    ''' Each field bound here is put into edit, so Cancel undoes back to it; Mono's data binding
+    ''' does this only for the first field the source shows.
+    ''' </summary>
+    Private Sub FormFieldBindingSource_CurrentChanged(ByVal sender As Object, ByVal e As EventArgs) Handles FormFieldBindingSource.CurrentChanged
+        Dim current As IEditableObject = TryCast(FormFieldBindingSource.Current, IEditableObject)
+        If current IsNot Nothing Then current.BeginEdit()
     End Sub
 #End Region
 

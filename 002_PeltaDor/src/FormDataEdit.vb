@@ -351,6 +351,10 @@ Public Class FormDataEdit
       ' form is rebound as it stands.
       If rebind Then
         FormDataBindingSource.DataSource = mFormDataMaint
+        ' Detaching the form above cleared the child sources' members; they are named again.
+        FieldsBindingSource.DataMember = "Fields"
+        FunctionKeysBindingSource.DataMember = "FunctionKeys"
+        ARBFieldsBindingSource.DataMember = "ARBItems"
         ComboFormDataListBindingSource.DataSource = mComboFormdata
         FormDataBindingSource.RaiseListChangedEvents = True
         FunctionKeysBindingSource.RaiseListChangedEvents = True
@@ -1120,13 +1124,14 @@ Public Class FormDataEdit
     Dim ls As Integer
     Dim fi As Integer = childForm.ScreenItems.AssignField(ParentItem.FormField.X, ParentItem.FormField.Y, ParentItem.FormField.Alias, _
                                                            False, False, False)
-    ' Matching against the child's own field is by alias, not by Id. Id, Box and Length always
-    ' come from the parent, even when a match is found.
+    ' Matching against the child's own field is by alias, not by Id. Id, Box, TransmitOnly and
+    ' Length always come from the parent, even when a match is found.
     Dim cloneField As FormItem = cloneForm.ScreenItems.GetItem(ParentItem.FormField.Alias)
     With childForm.ScreenItems(fi).FormField
       .Id = ParentItem.FormField.Id
       .Name = ParentItem.FormField.Name
       .Box = ParentItem.FormField.Box
+      .TransmitOnly = ParentItem.FormField.TransmitOnly
       .Length = ParentItem.FormField.Length
       .LogicallyDeleted = LogicallyDeleted
       If cloneField IsNot Nothing Then
@@ -1456,6 +1461,10 @@ Public Class FormDataEdit
 
     mLastSavedChangeAlias = mFormDataMaint.ChangeAlias
     FormDataBindingSource.DataSource = mFormDataMaint
+    ' Mono drops a child source's member while the form has no object yet, so it is named here.
+    FieldsBindingSource.DataMember = "Fields"
+    FunctionKeysBindingSource.DataMember = "FunctionKeys"
+    ARBFieldsBindingSource.DataMember = "ARBItems"
     ComboFormDataListBindingSource.DataSource = mComboFormdata
     NameTextBox.ReadOnly = Not mFormDataMaint.IsNew
     If mFormDataMaint.IsNew Then
