@@ -427,9 +427,7 @@ Imports Csla.Validation
     Public Sub GenerateARB()
         ' Existing entries are deleted first, so the list is rebuilt entirely from the current
         ' fields and global settings.
-        For Each item As FormARB In mFormARBList
-            item.Delete()
-        Next
+        mFormARBList.Clear()
         Dim gd As GlobalData = GlobalData.GetGlobalData
         For Each item As FormField In Me.mfieldlist
             Dim conversion As String
