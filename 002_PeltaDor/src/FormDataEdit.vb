@@ -319,7 +319,7 @@ Public Class FormDataEdit
       FieldsBindingSource.RaiseListChangedEvents = False
       ComboFormDataListBindingSource.RaiseListChangedEvents = False
 
-      ' Child binding sources are detached before FormDataBindingSource, because their DataSource
+      ' Child binding sources are unbound before FormDataBindingSource, because their DataSource
       ' is that parent source.
       UnbindBindingSource(FunctionKeysBindingSource, saveObject, False)
       UnbindBindingSource(ARBFieldsBindingSource, saveObject, False)
@@ -1456,6 +1456,10 @@ Public Class FormDataEdit
 
     mLastSavedChangeAlias = mFormDataMaint.ChangeAlias
     FormDataBindingSource.DataSource = mFormDataMaint
+    ' Mono drops a child source's member while the form has no object yet, so it is named here.
+    FieldsBindingSource.DataMember = "Fields"
+    FunctionKeysBindingSource.DataMember = "FunctionKeys"
+    ARBFieldsBindingSource.DataMember = "ARBItems"
     ComboFormDataListBindingSource.DataSource = mComboFormdata
     NameTextBox.ReadOnly = Not mFormDataMaint.IsNew
     If mFormDataMaint.IsNew Then

@@ -24,12 +24,13 @@ Public Class WinPart
     End Sub
 
     ''' <summary>
-    ''' Ends (apply) or cancels the edit of the source's current object; a root source is
-    ''' detached from its object first.
+    ''' Ends (apply) or cancels the edit of the source's current object. A root source stays bound:
+    ''' Mono's BindingSource passes its list changes on even with RaiseListChangedEvents off, so
+    ''' detaching it would clear the DataMember of the child sources bound to it and reset their
+    ''' grids against an empty list.
     ''' </summary>
     Protected Sub UnbindBindingSource(ByVal source As BindingSource, ByVal apply As Boolean, ByVal isRoot As Boolean)
         Dim current As IEditableObject = TryCast(source.Current, IEditableObject)
-        If isRoot Then source.DataSource = Nothing
         If current IsNot Nothing Then
             If apply Then current.EndEdit() Else current.CancelEdit()
         End If
