@@ -357,11 +357,12 @@ Public Class FormDataEdit
         ARBFieldsBindingSource.RaiseListChangedEvents = True
         FieldsBindingSource.RaiseListChangedEvents = True
         ComboFormDataListBindingSource.RaiseListChangedEvents = True
+        ' The next form list first: resetting it after the form leaves its combo box blank.
+        ComboFormDataListBindingSource.ResetBindings(False)
         FormDataBindingSource.ResetBindings(False)
         FunctionKeysBindingSource.ResetBindings(False)
         ARBFieldsBindingSource.ResetBindings(False)
         FieldsBindingSource.ResetBindings(False)
-        ComboFormDataListBindingSource.ResetBindings(False)
 
         ' These assignments raise CheckedChanged. mInDatabind is True here, so FormDataUpdated
         ' ignores them and the form is not marked dirty.
@@ -1406,6 +1407,12 @@ Public Class FormDataEdit
     SaveButton.Enabled = CanEdit
     ApplyButton.Enabled = CanEdit
     CancelButton.Enabled = CanEdit
+  End Sub
+
+  Private Sub FormDataEdit_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    ' Under Mono the combo box can select its first entry when MainForm places this window, after
+    ' the binding has shown the next form, so the binding reads the value again.
+    ComboFormDataListComboBox.DataBindings("SelectedValue").ReadValue()
   End Sub
 
   Private Sub FormDataEdit_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
