@@ -690,7 +690,7 @@ Public Class FormDataEdit
     btnMoveDownARB.Enabled = False
     btnMoveUpARB.Enabled = False
     If mFormDataMaint.ARBItems.Count > 1 Then
-      If Not SelectedIndexSet Then
+      If Not SelectedIndexSet AndAlso dgvARBFields.CurrentRow IsNot Nothing Then
         SelectedIndex = dgvARBFields.CurrentRow.Index
       End If
       btnMoveUpARB.Enabled = Not SelectedIndex = 0
