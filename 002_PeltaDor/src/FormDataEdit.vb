@@ -319,7 +319,7 @@ Public Class FormDataEdit
       FieldsBindingSource.RaiseListChangedEvents = False
       ComboFormDataListBindingSource.RaiseListChangedEvents = False
 
-      ' Child binding sources are detached before FormDataBindingSource, because their DataSource
+      ' Child binding sources are unbound before FormDataBindingSource, because their DataSource
       ' is that parent source.
       UnbindBindingSource(FunctionKeysBindingSource, saveObject, False)
       UnbindBindingSource(ARBFieldsBindingSource, saveObject, False)
@@ -361,11 +361,12 @@ Public Class FormDataEdit
         ARBFieldsBindingSource.RaiseListChangedEvents = True
         FieldsBindingSource.RaiseListChangedEvents = True
         ComboFormDataListBindingSource.RaiseListChangedEvents = True
+        ' The next form list first: resetting it after the form leaves its combo box blank.
+        ComboFormDataListBindingSource.ResetBindings(False)
         FormDataBindingSource.ResetBindings(False)
         FunctionKeysBindingSource.ResetBindings(False)
         ARBFieldsBindingSource.ResetBindings(False)
         FieldsBindingSource.ResetBindings(False)
-        ComboFormDataListBindingSource.ResetBindings(False)
 
         ' These assignments raise CheckedChanged. mInDatabind is True here, so FormDataUpdated
         ' ignores them and the form is not marked dirty.
@@ -693,7 +694,7 @@ Public Class FormDataEdit
     btnMoveDownARB.Enabled = False
     btnMoveUpARB.Enabled = False
     If mFormDataMaint.ARBItems.Count > 1 Then
-      If Not SelectedIndexSet Then
+      If Not SelectedIndexSet AndAlso dgvARBFields.CurrentRow IsNot Nothing Then
         SelectedIndex = dgvARBFields.CurrentRow.Index
       End If
       btnMoveUpARB.Enabled = Not SelectedIndex = 0
@@ -1411,6 +1412,12 @@ Public Class FormDataEdit
     SaveButton.Enabled = CanEdit
     ApplyButton.Enabled = CanEdit
     CancelButton.Enabled = CanEdit
+  End Sub
+
+  Private Sub FormDataEdit_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    ' Under Mono the combo box can select its first entry when MainForm places this window, after
+    ' the binding has shown the next form, so the binding reads the value again.
+    ComboFormDataListComboBox.DataBindings("SelectedValue").ReadValue()
   End Sub
 
   Private Sub FormDataEdit_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
