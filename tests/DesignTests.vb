@@ -46,15 +46,8 @@ Public Class DesignTests
     Private WithEvents mCloser As New Timer With {.Interval = 100}
 
     Public Sub New()
-        Dim home As String = TestHome
-        Dim registry As RegistryData = RegistryData.GetRegistryData
-        registry.PortNumber = ProgramStartTests.FreePort()
-        registry.Save()
+        mMain = StartMain()
         mFile = OpenFormsFile(Forms)
-        ' MainForm's default instance, which the editors call.
-        Dim myForms As Object = GetType(PeltaDor.MainForm).Assembly.GetType("PeltaDor.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
-        mMain = CType(myForms.GetType.GetProperty("MainForm").GetValue(myForms), PeltaDor.MainForm)
-        mMain.Show()
         ' The session reads host and port from Data beside the running exe.
         mDataDir = Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "Data")
         mMadeDataDir = Not Directory.Exists(mDataDir)
@@ -72,8 +65,7 @@ Public Class DesignTests
         For Each window As Form In Application.OpenForms.Cast(Of Form).ToList
             If window IsNot mMain Then window.Dispose()
         Next
-        mMain.Close()
-        mMain.Dispose()
+        CloseMain()
         If mMadeDataDir Then
             Directory.Delete(mDataDir, True)
         ElseIf mShippedSettings IsNot Nothing Then

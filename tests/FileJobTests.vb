@@ -49,18 +49,6 @@ Public Class FileJobTests
         End Sub
     End Class
 
-    Private Shared Function StartMain() As PeltaDor.MainForm
-        Dim home As String = TestHome
-        Dim registry As RegistryData = RegistryData.GetRegistryData
-        registry.PortNumber = ProgramStartTests.FreePort()
-        registry.Save()
-        ConnectionManager.RemoveAllConnections()
-        Dim main As New PeltaDor.MainForm
-        main.Show()
-        Application.DoEvents()
-        Return main
-    End Function
-
     ''' <summary>A Friend part of MainForm (a menu item, the file name label).</summary>
     Private Shared Function Part(ByVal main As PeltaDor.MainForm, ByVal name As String) As Object
         Return GetType(PeltaDor.MainForm).GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(main)

@@ -43,25 +43,14 @@ Public Class FormJobTests
         mFile = fileName
     End Sub
 
-    ''' <summary>My.Forms.MainForm, the main window the program's windows reach; a new one gets a free port.</summary>
-    Private Shared Function Main(Optional ByVal close As Boolean = False) As PeltaDor.MainForm
-        Dim forms As Object = GetType(PeltaDor.MainForm).Assembly.GetType("PeltaDor.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
-        Dim running As PeltaDor.MainForm = CType(forms.GetType.GetField("m_MainForm").GetValue(forms), PeltaDor.MainForm)
-        If close Then
-            If running IsNot Nothing Then running.Close() : forms.GetType.GetProperty("MainForm").SetValue(forms, Nothing)
-            Return Nothing
-        End If
-        If running Is Nothing Then
-            Dim home As String = TestHome
-            Dim registry As RegistryData = RegistryData.GetRegistryData
-            registry.PortNumber = ProgramStartTests.FreePort()
-            registry.Save()
-            running = CType(forms.GetType.GetProperty("MainForm").GetValue(forms), PeltaDor.MainForm)
-            running.Show()
-            Application.DoEvents()
-        End If
-        Return running
-    End Function
+    Private Shared mMain As PeltaDor.MainForm
+
+    ''' <summary>My.Forms.MainForm, the main window the program's windows reach.</summary>
+    Private Shared ReadOnly Property Main() As PeltaDor.MainForm
+        Get
+            Return mMain
+        End Get
+    End Property
 
     Private Shared Sub Menu(ByVal handler As String)
         GetType(PeltaDor.MainForm).GetField("mCurrentFile", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Main, mFile)
@@ -126,11 +115,12 @@ Public Class FormJobTests
     End Class
 
     Public Sub New()
+        mMain = StartMain()
         OpenFile("MAIN")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Main(close:=True)
+        CloseMain()
         BELTEVANDefinitions.SetBELTEVANDefinitions(15S, 15S, 15S)
     End Sub
 

@@ -128,13 +128,9 @@ Public Class SettingsTests
 
     <Fact>
     Public Sub GlobalSettingsComeForwardOnASecondClickAndDocumentsSwitchesWindows()
-        Dim registry As RegistryData = RegistryData.GetRegistryData
-        registry.PortNumber = ProgramStartTests.FreePort()
-        registry.Save()
+        Dim main As PeltaDor.MainForm = StartMain()
         OpenFormsFile()
-        Dim main As New PeltaDor.MainForm
         Try
-            main.Show()
             Dim menu As ToolStripItemCollection = CType(main.Controls.Find("MenuStrip1", True)(0), MenuStrip).Items
             menu("tsmiGlobalSettings").Enabled = True
             menu("tsmiGlobalSettings").PerformClick()
@@ -151,7 +147,7 @@ Public Class SettingsTests
             Assert.Equal("BELTEVAN Designer - Registry Data", main.Text)
             Assert.IsType(Of PeltaDor.RegistryDataEdit)(panel.Controls(0))
         Finally
-            main.Close()
+            CloseMain()
         End Try
     End Sub
 

@@ -11,14 +11,6 @@ Public Class TcpServerTests
 
     Private Shared ReadOnly Latin1 As Encoding = Encoding.GetEncoding(28591)
 
-    Private Shared Function FreePort() As Integer
-        Dim probe As New TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
-        probe.Stop()
-        Return port
-    End Function
-
     ' The server opens its listener on its own thread, so the first tries may be refused.
     Private Shared Function Connect(ByVal port As Integer) As TcpClient
         Dim giveUp As DateTime = DateTime.UtcNow.AddSeconds(5)

@@ -1,4 +1,7 @@
 Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Reflection
 Imports JalreNor.Library
 
 ''' <summary>
@@ -42,5 +45,45 @@ Public Module TestEnvironment
         ConnectionManager.OpenConnection(fileName)
         Return fileName
     End Function
+
+    Public Function FreePort() As Integer
+        Dim probe As New TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
+        probe.Stop()
+        Return port
+    End Function
+
+    ''' <summary>My.Forms, whose MainForm is the program's main window and the one its windows reach.</summary>
+    Private ReadOnly Property MyForms() As Object
+        Get
+            Return GetType(PeltaDor.MainForm).Assembly.GetType("PeltaDor.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Shows the main window as the program starts it (My.Forms.MainForm), its server on a free
+    ''' port; a main window an earlier test left goes first.
+    ''' </summary>
+    Public Function StartMain() As PeltaDor.MainForm
+        CloseMain()
+        Dim home As String = TestHome
+        Dim registry As RegistryData = RegistryData.GetRegistryData
+        registry.PortNumber = FreePort()
+        registry.Save()
+        Dim main As PeltaDor.MainForm = CType(MyForms.GetType.GetProperty("MainForm").GetValue(MyForms), PeltaDor.MainForm)
+        main.Show()
+        Windows.Forms.Application.DoEvents()
+        Return main
+    End Function
+
+    ''' <summary>Stops the main window's server, closes its files and disposes it, without its closing questions.</summary>
+    Public Sub CloseMain()
+        Dim main As PeltaDor.MainForm = CType(MyForms.GetType.GetField("m_MainForm").GetValue(MyForms), PeltaDor.MainForm)
+        If main Is Nothing Then Return
+        main.stopServer()
+        ConnectionManager.RemoveAllConnections()
+        MyForms.GetType.GetProperty("MainForm").SetValue(MyForms, Nothing)
+    End Sub
 
 End Module
