@@ -351,10 +351,6 @@ Public Class FormDataEdit
       ' form is rebound as it stands.
       If rebind Then
         FormDataBindingSource.DataSource = mFormDataMaint
-        ' Detaching the form above cleared the child sources' members; they are named again.
-        FieldsBindingSource.DataMember = "Fields"
-        FunctionKeysBindingSource.DataMember = "FunctionKeys"
-        ARBFieldsBindingSource.DataMember = "ARBItems"
         ComboFormDataListBindingSource.DataSource = mComboFormdata
         FormDataBindingSource.RaiseListChangedEvents = True
         FunctionKeysBindingSource.RaiseListChangedEvents = True
