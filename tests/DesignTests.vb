@@ -249,23 +249,4 @@ Public Class DesignTests
         Next
     End Sub
 
-    ''' <summary>The first control of the type, with the name or text when one is given.</summary>
-    Private Shared Function Find(Of T As Control)(ByVal parent As Control, Optional ByVal name As String = Nothing) As T
-        For Each child As Control In parent.Controls
-            If TypeOf child Is T AndAlso (name Is Nothing OrElse child.Name = name OrElse child.Text = name) Then Return CType(child, T)
-            Dim found As T = Find(Of T)(child, name)
-            If found IsNot Nothing Then Return found
-        Next
-        Return Nothing
-    End Function
-
-    ''' <summary>Runs the window messages until the condition holds, twenty seconds at most.</summary>
-    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
-        Dim until As Date = Now.AddSeconds(20)
-        Do Until condition() OrElse Now > until
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-    End Sub
-
 End Class

@@ -41,11 +41,11 @@ Public Class ReflectionSessionTests
             Dim screenBox As TextBox = window.Controls.OfType(Of TextBox).First
             WaitFor(Function() screenBox.TextLength > 0)
 
-            ButtonOf(window, "Enter").PerformClick()
+            Find(Of Button)(window, "Enter").PerformClick()
             WaitFor(Function() String.Concat(received).EndsWith(ChrW(30)))
             Assert.Equal(vbCrLf & "     NAM" & ChrW(201) & vbCrLf & "  " & Esc & "[F1...." & Esc & "]" & vbCrLf & ChrW(30), String.Concat(received))
 
-            ButtonOf(window, "Exit").PerformClick()
+            Find(Of Button)(window, "Exit").PerformClick()
             WaitFor(Function() commands.Count > 0)
             Assert.Equal(Esc & "w", String.Concat(commands))
         Finally
@@ -55,22 +55,5 @@ Public Class ReflectionSessionTests
         End Try
     End Sub
 
-    Private Shared Function ButtonOf(ByVal parent As Control, ByVal text As String) As Button
-        For Each child As Control In parent.Controls
-            If TypeOf child Is Button AndAlso child.Text = text Then Return CType(child, Button)
-            Dim found As Button = ButtonOf(child, text)
-            If found IsNot Nothing Then Return found
-        Next
-        Return Nothing
-    End Function
-
-    ''' <summary>Runs the window's messages until the condition holds, ten seconds at most.</summary>
-    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
-        Dim until As Date = Now.AddSeconds(10)
-        Do Until condition() OrElse Now > until
-            Application.DoEvents()
-            Thread.Sleep(20)
-        Loop
-    End Sub
 
 End Class

@@ -86,4 +86,23 @@ Public Module TestEnvironment
         MyForms.GetType.GetProperty("MainForm").SetValue(MyForms, Nothing)
     End Sub
 
+    ''' <summary>The first control of the type under parent, with the name or text when one is given.</summary>
+    Public Function Find(Of T As Windows.Forms.Control)(ByVal parent As Windows.Forms.Control, Optional ByVal name As String = Nothing) As T
+        For Each child As Windows.Forms.Control In parent.Controls
+            If TypeOf child Is T AndAlso (name Is Nothing OrElse child.Name = name OrElse child.Text = name) Then Return CType(child, T)
+            Dim found As T = Find(Of T)(child, name)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Runs the window messages until the condition holds, twenty seconds at most.</summary>
+    Public Sub WaitFor(ByVal condition As Func(Of Boolean))
+        Dim until As Date = Now.AddSeconds(20)
+        Do Until condition() OrElse Now > until
+            Windows.Forms.Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
 End Module
