@@ -55,5 +55,4 @@ Public Class ReflectionSessionTests
         End Try
     End Sub
 
-
 End Class
