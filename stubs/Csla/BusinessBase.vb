@@ -88,12 +88,6 @@ Namespace Csla
             End Get
         End Property
 
-        Friend ReadOnly Property IsChild() As Boolean
-            Get
-                Return mIsChild
-            End Get
-        End Property
-
         Public Overridable ReadOnly Property BrokenRulesCollection() As Validation.BrokenRulesCollection
             Get
                 Return mValidationRules.GetBrokenRules

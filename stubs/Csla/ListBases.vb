@@ -10,7 +10,6 @@ Namespace Csla
         Inherits BindingList(Of C)
 
         Private mDeletedList As New List(Of C)
-        Private mIsChild As Boolean = False
 
         Protected ReadOnly Property DeletedList() As List(Of C)
             Get
@@ -18,8 +17,8 @@ Namespace Csla
             End Get
         End Property
 
+        ' A list is saved by its parent whether marked or not, so this keeps nothing.
         Protected Sub MarkAsChild()
-            mIsChild = True
         End Sub
 
         Public Overridable ReadOnly Property IsDirty() As Boolean
