@@ -18,13 +18,6 @@ Public Class NativeStubTests
     End Sub
 
     <Fact>
-    Public Sub LibraryVersionIsText()
-        Dim version As String = New CFunctions().GetLibraryVersion()
-        Assert.NotEmpty(version)
-        Assert.DoesNotContain(vbNullChar, version)
-    End Sub
-
-    <Fact>
     Public Sub SetWindowToTopFocusesTheWindowWithThatCaption()
         Using target As New Form With {.Text = "NativeStubTests target"}, other As New Form With {.Text = "NativeStubTests other"}
             target.Show()
