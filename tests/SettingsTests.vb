@@ -53,6 +53,40 @@ Public Class SettingsTests
         Assert.Equal(10, design.SelectNodes("arb/*/convert").Count)
     End Sub
 
+    ''' <summary>Each Save keeps the window open on the saved object, so a second change is saved too.</summary>
+    <Fact>
+    Public Sub SaveThatKeepsTheWindowOpenSavesTheNextChangeToo()
+        Dim fileName As String = OpenFormsFile()
+        Dim original As RegistryData = RegistryData.GetRegistryData
+        Try
+            Using host As New Form
+                host.Controls.Add(New PeltaDor.GlobalDataEdit(GlobalData.GetGlobalData))
+                host.Controls.Add(New PeltaDor.RegistryDataEdit(RegistryData.GetRegistryData))
+                host.Show()
+                For Each line As Integer In {3, 5}
+                    CType(host.Controls.Find("WindowLineNumericUpDown", True)(0), NumericUpDown).Value = line
+                    For Each box As Control In host.Controls.Find("chkEABlink", True)
+                        CType(box, CheckBox).Checked = (line = 5)
+                    Next
+                    host.ValidateChildren()
+                    For Each button As Control In host.Controls.Find("ApplyButton", True)
+                        CType(button, Button).PerformClick()
+                    Next
+                Next
+            End Using
+            Dim saved As New XmlDocument
+            saved.Load(fileName)
+            Dim design As XmlNode = saved.SelectSingleNode("beltevan/design/global")
+            Assert.Equal("5", design.SelectSingleNode("@window_line").Value)
+            Assert.Equal("1", design.SelectSingleNode("error_attribute/@blink").Value)
+            Assert.True(RegistryData.GetRegistryData.Errorattributes.Blink)
+        Finally
+            Dim options As RegistryData = RegistryData.GetRegistryData
+            options.Errorattributes.Blink = original.Errorattributes.Blink
+            options.Save()
+        End Try
+    End Sub
+
     ''' <summary>Sets every option to the original's value, or (change) to another one.</summary>
     Private Shared Sub SetOptions(ByVal options As RegistryData, ByVal original As RegistryData, ByVal change As Boolean)
         options.MRUFileList = original.MRUFileList + If(change, 3, 0)

@@ -127,6 +127,7 @@ Public Class GlobalDataEdit
                     FunctionkeylistBindingSource.DataSource = mGlobalData.Functionkeylist
                     GlobalFieldListBindingSource.DataSource = mGlobalData.Globalfieldlist
                     GlobalARBBindingSource.DataSource = mGlobalData.Globalarblist
+                    RebindParts(GlobalDataBindingSource, "Fieldattributes", "Windowattributes", "Errorattributes")
                 End If
                 success = True
             Catch ex As Csla.DataPortalException

@@ -116,6 +116,7 @@ Public Class RegistryDataEdit
                     ' rather than the old one.
                     RegistryDataBindingSource.DataSource = Nothing
                     RegistryDataBindingSource.DataSource = mRegistryData
+                    RebindParts(RegistryDataBindingSource, "Fieldattributes", "Windowattributes", "Errorattributes")
                     ' Resets the baseline so the next save detects a port change against the value
                     ' just saved.
                     mPortNumber = mRegistryData.PortNumber

@@ -36,4 +36,18 @@ Public Class WinPart
         End If
     End Sub
 
+    ''' <summary>
+    ''' Points the binding source of each nested member (the part in Errorattributes.Blink) at that
+    ''' part of the source's object again. Under Mono these sources keep the part of the object first
+    ''' bound, so after a rebind to a saved object the controls would still write to the old one.
+    ''' </summary>
+    Protected Sub RebindParts(ByVal source As BindingSource, ByVal ParamArray parts() As String)
+        For Each part As String In parts
+            With CType(source.GetRelatedCurrencyManager(part).List, BindingSource)
+                .DataMember = String.Empty
+                .DataMember = part
+            End With
+        Next
+    End Sub
+
 End Class
