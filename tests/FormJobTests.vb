@@ -197,6 +197,10 @@ Public Class FormJobTests
 
     <Fact>
     Public Sub CopyFormCopiesTheChosenFormUnderANewName()
+        Dim source As FormDataMaintenance = FormDataMaintenance.GetFormData(1)
+        source.FieldTypeDefault = "R"
+        source.DataTypeDefault = "DIG"
+        source.Save()
         ConnectionManager.OpenConnection(mFile, "CopyForm")
         Using copy As New PeltaDor.CopyForm
             copy.Show()
@@ -206,6 +210,7 @@ Public Class FormJobTests
             Press(copy, "btnCopy")
             Dim copied As FormData = FormData.GetFormData(CShort(copy.FormID), False, False)
             Assert.Equal("MAINCOPY", copied.Name)
+            Assert.Equal({"R", "DIG"}, {copied.FieldTypeDefault, copied.DataTypeDefault})
             Assert.Equal("MINLEN 1", copied.ScreenItems.GetItem("cust").FormField.Procspeclist(0).Ascii)
             Assert.Equal(3, copied.ARBItems.Count)
         End Using

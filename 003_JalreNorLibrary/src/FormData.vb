@@ -460,6 +460,8 @@ Public Class FormData
             .Repeat = mrepeat
             .NextOption = mnextOption
             .NextForm = mnextForm
+            .FieldTypeDefault = mfieldTypeDef
+            .DataTypeDefault = mdataTypeDef
             .ReproducedFrom = mreproducedFrom
             .Height = mheight
             .Width = mwidth
