@@ -182,7 +182,7 @@ Public Class MainForm
 
 
         Catch ex As Exception
-            MessageBox.Show(Me, "Open of formsfile " & ofdFormsFile.FileName & " failed: " & vbCrLf & ex.Message, "Forms file open error", MessageBoxButtons.OK, MessageBoxIcon.Hand, MessageBoxDefaultButton.Button1)
+            MessageBox.Show(Me, "Open of formsfile " & file_name & " failed: " & vbCrLf & ex.Message, "Forms file open error", MessageBoxButtons.OK, MessageBoxIcon.Hand, MessageBoxDefaultButton.Button1)
 
         End Try
     End Sub
@@ -245,6 +245,7 @@ Public Class MainForm
             CheckLicenceFile("")
         Catch ex As Exception
             MessageBox.Show(Me, "Open of Edwin formsfile " & ofdFormsFile.FileName & " failed: " & vbCrLf & ex.Message, "Forms file import error", MessageBoxButtons.OK, MessageBoxIcon.Hand, MessageBoxDefaultButton.Button1)
+            Exit Sub
         End Try
 
         NewFileName = String.Empty
