@@ -7,7 +7,7 @@ Namespace Csla
 
     <Serializable()> _
     Public MustInherit Class BusinessBase(Of T As BusinessBase(Of T))
-        Implements INotifyPropertyChanged, IEditableObject, IFetchedObject
+        Implements INotifyPropertyChanged, IEditableObject, IFetchedObject, IUndoableObject
 
         Private mIsNew As Boolean = True
         Private mIsDirty As Boolean = True
@@ -197,6 +197,11 @@ Namespace Csla
             If mEditState Is Nothing Then Return
             Dim saved As Object = ObjectCloner.Deserialize(mEditState)
             mEditState = Nothing
+            UndoFrom(saved)
+        End Sub
+
+        ' Child objects and lists are undone in place, so whatever is bound to them stays bound.
+        Private Sub UndoFrom(ByVal saved As Object) Implements IUndoableObject.UndoFrom
             ObjectCloner.CopyFields(saved, Me)
             AddRules(mBrokenRules)
             RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(String.Empty))

@@ -8,6 +8,7 @@ Namespace Csla
     <Serializable()> _
     Public MustInherit Class BusinessListBase(Of T As BusinessListBase(Of T, C), C As BusinessBase(Of C))
         Inherits BindingList(Of C)
+        Implements IUndoableObject
 
         Private mDeletedList As New List(Of C)
 
@@ -52,6 +53,20 @@ Namespace Csla
                 RemoveItem(Count - 1)
             Loop
             MyBase.ClearItems()
+        End Sub
+
+        ' The list takes back the saved copy's children and removed children; nothing is marked deleted.
+        Private Sub UndoFrom(ByVal saved As Object) Implements IUndoableObject.UndoFrom
+            Dim original As BusinessListBase(Of T, C) = CType(saved, BusinessListBase(Of T, C))
+            Dim raise As Boolean = RaiseListChangedEvents
+            RaiseListChangedEvents = False
+            MyBase.ClearItems()
+            For Each child As C In original
+                Add(child)
+            Next
+            mDeletedList = original.mDeletedList
+            RaiseListChangedEvents = raise
+            ResetBindings()
         End Sub
 
     End Class

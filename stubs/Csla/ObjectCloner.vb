@@ -28,16 +28,28 @@ Namespace Csla
         End Function
 
         ' Copies every serialized instance field of source into target (same type), base classes included.
+        ' A child object or list that target holds is undone in place from source's copy of it.
         Public Sub CopyFields(ByVal source As Object, ByVal target As Object)
             Dim type As Type = target.GetType
             Do While type IsNot Nothing
                 For Each field As FieldInfo In type.GetFields(BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly)
-                    If Not field.IsNotSerialized Then field.SetValue(target, field.GetValue(source))
+                    If field.IsNotSerialized Then Continue For
+                    Dim child As IUndoableObject = TryCast(field.GetValue(target), IUndoableObject)
+                    If child IsNot Nothing AndAlso field.GetValue(source) IsNot Nothing Then
+                        child.UndoFrom(field.GetValue(source))
+                    Else
+                        field.SetValue(target, field.GetValue(source))
+                    End If
                 Next
                 type = type.BaseType
             Loop
         End Sub
 
     End Module
+
+    ''' <summary>A business object or list that takes back, in place, the state of its saved copy.</summary>
+    Friend Interface IUndoableObject
+        Sub UndoFrom(ByVal saved As Object)
+    End Interface
 
 End Namespace
