@@ -159,6 +159,18 @@ Public Class DesignTests
     End Sub
 
     <Fact>
+    Public Sub ProcessingSpecsClearedAfterTheFieldEditorWasLeftWithExit()
+        Find(Of Button)(OpenFieldEditor(), "CancelButton").PerformClick()
+        Dim field As PeltaDor.FieldDataEdit = OpenFieldEditor()
+        Dim window As Form = OpenSession(field, "btnDisplayProcessingSpecs", "BELTEVAN Processing Specs - AMT")
+        Submit(window, {""}, 1)
+        Assert.True(window.IsDisposed)
+        Assert.Equal(0, field.FormField.Procspeclist.Count)
+        Find(Of Button)(field, "ApplyButton").PerformClick()
+        Assert.Equal(0, FormData.GetFormData(1, False, True).ScreenItems.GetItem("AMT").FormField.Procspeclist.Count)
+    End Sub
+
+    <Fact>
     Public Sub ParserReadsOverlapsBoxesAndEnhancementsRestoresDeletedFieldsAndRefusesAFieldEndAlone()
         Const Gone As String = "F 30,1 GONE 6 0100001|"
         ' Text under a field keeps its attribute; the text after the field is plain.

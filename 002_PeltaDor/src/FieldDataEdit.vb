@@ -190,6 +190,12 @@ Public Class FieldDataEdit
         Me.Close()
     End Sub
 
+    Private Sub FieldDataEdit_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        ' Mono's BindingSource keeps its list when it is disposed, so the grid of a closed editor
+        ' would still take the changes of the field's processing specs made in the next one.
+        ProcspeclistBindingSource.DataSource = Nothing
+    End Sub
+
 #End Region
 
 #Region "Processing Specifications"
