@@ -34,11 +34,12 @@ Namespace Csla
             Do While type IsNot Nothing
                 For Each field As FieldInfo In type.GetFields(BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly)
                     If field.IsNotSerialized Then Continue For
+                    Dim saved As Object = field.GetValue(source)
                     Dim child As IUndoableObject = TryCast(field.GetValue(target), IUndoableObject)
-                    If child IsNot Nothing AndAlso field.GetValue(source) IsNot Nothing Then
-                        child.UndoFrom(field.GetValue(source))
+                    If child IsNot Nothing AndAlso saved IsNot Nothing Then
+                        child.UndoFrom(saved)
                     Else
-                        field.SetValue(target, field.GetValue(source))
+                        field.SetValue(target, saved)
                     End If
                 Next
                 type = type.BaseType
