@@ -53,7 +53,10 @@ Public Class SettingsTests
         Assert.Equal(10, design.SelectNodes("arb/*/convert").Count)
     End Sub
 
-    ''' <summary>Each Save keeps the window open on the saved object, so a second change is saved too.</summary>
+    ''' <summary>
+    ''' Each Save keeps the window open on the saved object, so a second change is saved too, a
+    ''' second typed number as well.
+    ''' </summary>
     <Fact>
     Public Sub SaveThatKeepsTheWindowOpenSavesTheNextChangeToo()
         Dim fileName As String = OpenFormsFile()
@@ -64,7 +67,8 @@ Public Class SettingsTests
                 host.Controls.Add(New PeltaDor.RegistryDataEdit(RegistryData.GetRegistryData))
                 host.Show()
                 For Each line As Integer In {3, 5}
-                    CType(host.Controls.Find("WindowLineNumericUpDown", True)(0), NumericUpDown).Value = line
+                    host.Controls.Find("WindowLineNumericUpDown", True)(0).Text = line.ToString
+                    host.Controls.Find("MRUFileListNumericUpDown", True)(0).Text = (line + 2).ToString
                     For Each box As Control In host.Controls.Find("chkEABlink", True)
                         CType(box, CheckBox).Checked = (line = 5)
                     Next
@@ -80,9 +84,11 @@ Public Class SettingsTests
             Assert.Equal("5", design.SelectSingleNode("@window_line").Value)
             Assert.Equal("1", design.SelectSingleNode("error_attribute/@blink").Value)
             Assert.True(RegistryData.GetRegistryData.Errorattributes.Blink)
+            Assert.Equal(7, RegistryData.GetRegistryData.MRUFileList)
         Finally
             Dim options As RegistryData = RegistryData.GetRegistryData
             options.Errorattributes.Blink = original.Errorattributes.Blink
+            options.MRUFileList = original.MRUFileList
             options.Save()
         End Try
     End Sub

@@ -67,6 +67,10 @@ Public Class GlobalDataEdit
         CancelButton.Enabled = CanWrite
     End Sub
 
+    Private Sub WindowLineNumericUpDown_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles WindowLineNumericUpDown.Validating
+        TakeTypedNumber(WindowLineNumericUpDown)
+    End Sub
+
     ''' <summary>
     ''' Handler for the Save & Exit Button
     ''' </summary>

@@ -64,6 +64,11 @@ Public Class RegistryDataEdit
     End Sub
 
 
+    Private Sub NumericUpDown_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) _
+        Handles MRUFileListNumericUpDown.Validating, BELTEVANTraceLevelNumericUpDown.Validating, PortNumericUpDown.Validating
+        TakeTypedNumber(CType(sender, NumericUpDown))
+    End Sub
+
     Private Sub SaveButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveButton.Click
 
         ' The panel closes only if the save succeeded.

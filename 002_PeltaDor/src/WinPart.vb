@@ -50,4 +50,16 @@ Public Class WinPart
         Next
     End Sub
 
+    ''' <summary>
+    ''' Puts the number typed into the box into its Value. Mono's NumericUpDown writes its own text
+    ''' back unchanged after each edit and takes the next change of the text for that write, so every
+    ''' other typed number would never reach Value. The windows call it from the box's Validating
+    ''' handler, which Handles hooks up before InitializeComponent adds the binding, so it runs
+    ''' before the binding reads Value.
+    ''' </summary>
+    Protected Sub TakeTypedNumber(ByVal box As NumericUpDown)
+        Dim typed As Decimal
+        If Decimal.TryParse(box.Text, typed) Then box.Value = Math.Min(box.Maximum, Math.Max(box.Minimum, typed))
+    End Sub
+
 End Class
