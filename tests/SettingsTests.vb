@@ -214,12 +214,12 @@ Public Class SettingsTests
         field.Type = "CHAR"
         field.Length = 6
         Assert.True(field.IsValid, field.BrokenRulesCollection.ToString)
-        For Each name As String In {"1CUST", "cust", "CUSTOMER_NUMBER1", ""}
+        For Each name As String In {"1CUST", "cust", "CUSTOMER_NUMBER1", "", "-CUSTID", " CUSTID"}
             field.FieldName = name
             Assert.False(field.IsValid, name)
         Next
         field.FieldName = "CUSTID"
-        For Each type As String In {"", "BOOL", "NUM1234"}
+        For Each type As String In {"", "BOOL", "NUM1234", "NUM12", "XCHAR"}
             field.Type = type
             Assert.False(field.IsValid, type)
         Next
@@ -247,6 +247,37 @@ Public Class SettingsTests
         Assert.Equal("  EXIT  ", keys(0).Label1)
         Assert.Equal("  ABC   ", keys(1).Label2)
         Assert.Equal(String.Empty, keys(1).Label1)
+        ' A label longer than the centring width is left as it is.
+        keys(0).Label1 = "CANCELORDER"
+        keys.CenterLabels()
+        Assert.Equal("CANCELORDER", keys(0).Label1)
+    End Sub
+
+    <Fact>
+    Public Sub GlobalARBRefusesASecondMappingOfASourceAndTargetsOutsideTheList()
+        OpenFormsFile()
+        Dim arbs As GlobalARBList = GlobalData.GetGlobalData.Globalarblist
+        arbs.Assign(GlobalARB.ConvType.AppToScreen, "DIG", "CHAR")
+        arbs.Assign(GlobalARB.ConvType.ScreenToApp, "DIG", "CHAR")
+        Assert.Throws(Of InvalidOperationException)(Sub() arbs.Assign(GlobalARB.ConvType.AppToScreen, "DIG", "NUM"))
+        Assert.Equal(2, arbs.Count)
+        Assert.Same(arbs(1), arbs.GetItem(GlobalARB.ConvType.ScreenToApp, "DIG"))
+        For Each target As String In {"NUM2", "IMP0", "YMD"}
+            arbs(0).ConversionTo = target
+            Assert.True(arbs(0).IsValid, target)
+        Next
+        For Each target As String In {"XCHAR", "NUM12", "CHARX"}
+            arbs(0).ConversionTo = target
+            Assert.False(arbs(0).IsValid, target)
+        Next
+        For Each target As String In {"SPACK9", "ZONE1", "YYMMDD"}
+            arbs(1).ConversionTo = target
+            Assert.True(arbs(1).IsValid, target)
+        Next
+        For Each target As String In {"XINT", "PACK10", "REALS"}
+            arbs(1).ConversionTo = target
+            Assert.False(arbs(1).IsValid, target)
+        Next
     End Sub
 
 End Class

@@ -9,14 +9,14 @@ Friend Module CustomRules
   Public Class RegExConsts
     Public Const RepeatOption As String = "N|A|R"
     Public Const NextOption As String = "C|A|F"
-    Public Const ARBAppTo As String = "CHAR|DIG|DMY|MDY|YMD|NUM|NUM\d|IMP\d"
-    Public Const ARBScrTo As String = "CHAR|INT|DINT|REAL|LONG|YYMMDD|SPACK\d|PACK\d|ZONE\d"
-    Public Const FieldType As String = "CHAR|DIG|DMY|MDY|YMD|NUM|NUM\d|IMP\d"
+    Public Const ARBAppTo As String = "^(CHAR|DIG|DMY|MDY|YMD|NUM|NUM\d|IMP\d)$"
+    Public Const ARBScrTo As String = "^(CHAR|INT|DINT|REAL|LONG|YYMMDD|SPACK\d|PACK\d|ZONE\d)$"
+    Public Const FieldType As String = "^(CHAR|DIG|DMY|MDY|YMD|NUM|NUM\d|IMP\d)$"
     ''' <summary>
     ''' A name is a letter followed by up to 14 letters, digits or underscores, giving 15 characters
     ''' at most.
     ''' </summary>
-    Public Const NameChars As String = "\b[A-Z][A-Z0-9_]{0,14}$"
+    Public Const NameChars As String = "^[A-Z][A-Z0-9_]{0,14}$"
     ''' <summary>
     ''' The empty alternative lets a blank form name pass this pattern.
     ''' </summary>

@@ -19,7 +19,7 @@ Public Class FunctionKey
   Private mlabel1 As String = String.Empty
   Private mlabel2 As String = String.Empty
   ''' <summary>
-  ''' This is the width of a label in characters. CenterFKeyLabel pads every label to this length.
+  ''' This is the width of a label in characters. CenterFKeyLabel pads every shorter label to this length.
   ''' </summary>
   Private mFkeyLabelLen As Byte = 8
 
@@ -106,9 +106,9 @@ Public Class FunctionKey
     ' trailing, and 8 - (3 + 3) = 2 leading, giving "  ABC   ".
     [rem] = Math.Round((mFkeyLabelLen - value.Length) / 2, 0, MidpointRounding.AwayFromZero)
     half = mFkeyLabelLen - ([rem] + value.Length)
-    ' A label longer than 8 characters after trimming gives a negative count. With 9 characters,
-    ' -0.5 rounds to -1, and Space raises ArgumentException.
-    Return Space(CInt(half)) & value & Space(CInt([rem]))
+    ' A label longer than 8 characters after trimming gives a negative count, which pads nothing,
+    ' so such a label is returned trimmed.
+    Return Space(Math.Max(CInt(half), 0)) & value & Space(Math.Max(CInt([rem]), 0))
   End Function
 
 #End Region

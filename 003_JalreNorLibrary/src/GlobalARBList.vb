@@ -30,7 +30,7 @@ Public Class GlobalARBList
   Public Overloads Function GetItem(ByVal ConversionType As GlobalARB.ConvType, _
                                     ByVal ConversionFrom As String) As GlobalARB
     For Each arb As GlobalARB In Me
-      If arb.ConversionType.Equals(ConversionType) AndAlso _
+      If arb.Conversion.Equals(CInt(ConversionType)) AndAlso _
           arb.ConversionFrom.Equals(ConversionFrom) Then
         Return arb
       End If
@@ -42,7 +42,7 @@ Public Class GlobalARBList
                               ByVal ConversionFrom As String)
 
     For Each arb As GlobalARB In Me
-      If arb.ConversionType.Equals(ConversionType) AndAlso _
+      If arb.Conversion.Equals(CInt(ConversionType)) AndAlso _
           arb.ConversionFrom.Equals(ConversionFrom) Then
         ' Leave the loop right after removing, because changing the list ends the For Each
         ' enumeration.
@@ -56,7 +56,7 @@ Public Class GlobalARBList
                                      ByVal ConversionFrom As String) As Boolean
 
     For Each arb As GlobalARB In Me
-      If arb.ConversionType.Equals(ConversionType) AndAlso _
+      If arb.Conversion.Equals(CInt(ConversionType)) AndAlso _
           arb.ConversionFrom.Equals(ConversionFrom) Then
         Return True
       End If
@@ -71,7 +71,7 @@ Public Class GlobalARBList
                                             ByVal ConversionFrom As String) As Boolean
 
     For Each arb As GlobalARB In DeletedList
-      If arb.ConversionType.Equals(ConversionType) AndAlso _
+      If arb.Conversion.Equals(CInt(ConversionType)) AndAlso _
           arb.ConversionFrom.Equals(ConversionFrom) Then
         Return True
       End If
