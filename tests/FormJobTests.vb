@@ -193,6 +193,9 @@ Public Class FormJobTests
         ' Generating replaces the ARB items there are with one per field.
         form.GenerateARB()
         Assert.Equal({"CUSTNO", "AMOUNT", "ODATE"}, form.ARBItems.Select(Function(item) item.Name))
+        ' A filler goes at the end with its length, and its index comes back.
+        Assert.Equal(3, form.ARBItems.AssignFiller(5))
+        Assert.Equal({"FILLER", "5", "3"}, {form.ARBItems(3).Name, form.ARBItems(3).Length.ToString, form.ARBItems(3).SequenceNo.ToString})
     End Sub
 
     <Fact>

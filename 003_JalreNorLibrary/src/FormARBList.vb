@@ -30,11 +30,12 @@ Public Class FormARBList
 
     Public Function AssignFiller(ByVal length As Int16) As Integer
         Dim FARB As FormARB
-        ' Seq is read before the add, so with three items it is 2.
-        Dim Seq As Integer = Me.Count - 1
+        ' Seq is read before the add, so with three items it is 3, the new filler's index.
+        Dim Seq As Integer = Me.Count
         ' Fillers are named FILLER, which Contains(ID, Name) ignores, so any number of them can be
         ' added.
         FARB = FormARB.NewFormARB(Seq, "CHAR", "FILLER", 0)
+        FARB.Length = length
         Me.Add(FARB)
 
         Return Seq
