@@ -91,4 +91,14 @@ Public Class CompileExportTests
                      File.ReadAllLines(Path.Combine(dir, "ORDERS.aspx.vb")))
     End Sub
 
+    <Fact>
+    Public Sub TheCompileErrorListTakesAnEntryPerFormAndFindsItByIndex()
+        Dim list As ErrorList = ErrorList.NewErrorList
+        list.Assign("ORDERS", "ORDERNO", "Field type")
+        list.Assign("STOCK", "QTY", "Field type")
+        Assert.Equal(2, list.Count)
+        Assert.Equal(1, list.Contains("STOCK", "QTY"))
+        Assert.Equal(-1, list.Contains("PARTS", String.Empty))
+    End Sub
+
 End Class

@@ -40,7 +40,7 @@ Public Class ErrorList
             End If
         Next
 
-        Return 0
+        Return -1
     End Function
 
 
@@ -50,7 +50,7 @@ Public Class ErrorList
     ''' </summary>
     Public Sub Assign(ByVal FormName As String, ByVal FieldName As String, ByVal ErrorMessage As String)
 
-        If Me.Contains(FormName) > 0 Then
+        If Me.Contains(FormName) < 0 Then
             Dim NewErrorInfo As ErrorInfo = ErrorInfo.NewErrorInfo(FormName, FieldName, ErrorMessage)
             Me.Add(NewErrorInfo)
         Else
