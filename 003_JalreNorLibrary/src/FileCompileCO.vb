@@ -222,11 +222,11 @@ Public Class FileCompileCO
                 EZVC.EZVALIDATEFORM(CF.VPlusComarea, FormNum, FieldNum, ErrLine, ErrPosition)
                 If Not CF.GoodCall() Then
                     CF.ResetStatus()
-                    ErrorDetected = CompileFormsIndividually(CF, FormsToCompile, FormNum, FieldNum, ErrLine, ErrPosition)
+                    ErrorDetected = CompileFormsIndividually(CF, FormsToCompile, FormNum, FieldNum, ErrLine, ErrPosition) Or ErrorDetected
                     Exit Sub
                 End If
             Else
-                ErrorDetected = CompileFormsIndividually(CF, FormsToCompile, FormNum, FieldNum, ErrLine, ErrPosition)
+                ErrorDetected = CompileFormsIndividually(CF, FormsToCompile, FormNum, FieldNum, ErrLine, ErrPosition) Or ErrorDetected
                 Exit Sub
             End If
 
@@ -270,6 +270,7 @@ Public Class FileCompileCO
                                               ByVal ErrLine As Integer, ByVal ErrPosition As Integer) As Boolean
         Dim f As Boolean = False
         Dim p As Short = 0
+        Dim FirstFormNum As Integer = FormNum
 
         For Each datainfo As FormDataInfo In FormsToCompile
             p = CType(Math.Round((datainfo.Id / FormsToCompile.Count) * 100), Short)
@@ -278,9 +279,9 @@ Public Class FileCompileCO
             End If
             OnProgressNotice(New ProgressEventArgs(p, "Compiling formsfile ... " & datainfo.Name))
 
-            ' Only forms whose Id is at least FormNum are compiled. FormNum starts from the
-            ' caller's value and is raised to each compiled form's Id.
-            If datainfo.Id >= FormNum Then
+            ' Only forms whose Id is at least the caller's FormNum are compiled. FormNum is set
+            ' to each compiled form's Id.
+            If datainfo.Id >= FirstFormNum Then
                 FormNum = datainfo.Id
                 EZVC.EZVALIDATEFORM(CF.VPlusComarea, FormNum, FieldNum, ErrLine, ErrPosition)
                 If Not CF.GoodCall() Then
