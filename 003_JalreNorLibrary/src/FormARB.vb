@@ -33,12 +33,13 @@ Public Class FormARB
     Private mconvert As String = String.Empty
     Private mlength As Integer = 0
     Private moldname As String = String.Empty
+    Private mkey As Guid = Guid.NewGuid
 
 #Region " Attributes "
 
     ''' <summary>
     ''' Both SequenceNo and Id are marked as key fields for data binding, but GetIdValue returns
-    ''' only Id. Every filler has Id 0.
+    ''' a key of each entry's own, because every filler has Id 0.
     ''' </summary>
     <System.ComponentModel.DataObjectFieldAttribute(True, False)> _
     Public Property SequenceNo() As Short
@@ -138,7 +139,7 @@ Public Class FormARB
 
     Protected Overrides Function GetIdValue() As Object
 
-        Return mid
+        Return mkey
 
     End Function
 

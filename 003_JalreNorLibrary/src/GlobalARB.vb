@@ -95,7 +95,7 @@ Public Class GlobalARB
   End Property
 
   Protected Overrides Function GetIdValue() As Object
-    Return 1
+    Return mConversionType.ToString & mConvFrom
   End Function
 
   Protected Overrides Sub AddBusinessRules()
@@ -347,6 +347,7 @@ Public Class GlobalARB
       If node Is Nothing Then Exit Sub
 
       ExecuteDelete(node)
+      ConnectionManager.SaveDocument("FormsFile")
 
     Catch
       Throw
