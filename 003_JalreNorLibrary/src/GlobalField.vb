@@ -220,6 +220,7 @@ Public Class GlobalField
         ' require use of factory methods
         MarkAsChild()
         mFieldName = fieldName
+        ValidationRules.CheckRules()
     End Sub
 
     Private Sub New(ByVal node As XmlNode)
@@ -233,7 +234,7 @@ Public Class GlobalField
     End Function
 
     Friend Shared Function NewGlobalFieldChild() As GlobalField
-        Return New GlobalField()
+        Return New GlobalField(String.Empty)
     End Function
 
     Friend Shared Function GetGlobalFieldChild(ByVal node As XmlNode) As GlobalField
