@@ -140,7 +140,7 @@ Public Class ErrorAttribute
         AddCustomRules()
 
         ' add rules specific to just this object instance
-        MyBase.AddBusinessRules()
+        MyBase.AddInstanceBusinessRules()
 
     End Sub
 

@@ -118,62 +118,65 @@ Public Class ExportToASCII
 
         ' Passing False overwrites an existing listing instead of appending to it.
         sampleOutputStream = My.Computer.FileSystem.OpenTextFileWriter(asciiFileName, False)
-        sampleOutputStream.WriteLine("#<forms>")
+        Try
+            sampleOutputStream.WriteLine("#<forms>")
 
-        Dim frmdl As FormDataList = FormDataList.GetFormDataList
-        Dim frmd As FormData
-        Dim labelCounter As Integer
+            Dim frmdl As FormDataList = FormDataList.GetFormDataList
+            Dim frmd As FormData
+            Dim labelCounter As Integer
 
-        For Each frmdi As FormDataInfo In frmdl
-            ' Each form is loaded in full by its id, because the list entries only give the
-            ' id.
-            frmd = FormData.GetFormData(frmdi.Id, False, False)
-            sampleOutputStream.WriteLine("#<form>")
-            sampleOutputStream.WriteLine("form name=" & cQT & frmd.Name & cQT)
-            sampleOutputStream.WriteLine("#<functionkeys>")
-            For Each pf As FunctionKey In frmd.FunctionKeys
-                ' Key names are "FK" plus the key number, so key 3 is written as "FK3".
-                sampleOutputStream.WriteLine("functionkey name=" & cQT & "FK" & pf.FKeyNum & cQT & " label1=" & cQT & pf.Label1 & cQT & " label2=" & cQT & pf.Label2 & cQT)
+            For Each frmdi As FormDataInfo In frmdl
+                ' Each form is loaded in full by its id, because the list entries only give the
+                ' id.
+                frmd = FormData.GetFormData(frmdi.Id, False, False)
+                sampleOutputStream.WriteLine("#<form>")
+                sampleOutputStream.WriteLine("form name=" & cQT & frmd.Name & cQT)
+                sampleOutputStream.WriteLine("#<functionkeys>")
+                For Each pf As FunctionKey In frmd.FunctionKeys
+                    ' Key names are "FK" plus the key number, so key 3 is written as "FK3".
+                    sampleOutputStream.WriteLine("functionkey name=" & cQT & "FK" & pf.FKeyNum & cQT & " label1=" & cQT & pf.Label1 & cQT & " label2=" & cQT & pf.Label2 & cQT)
+                Next
+                sampleOutputStream.WriteLine("#</functionkeys>")
+
+                ' Label numbering restarts for each form, so the first label of every form is
+                ' "L001".
+                labelCounter = 0
+                For Each fitm As FormItem In frmd.ScreenItems
+                    ' Any item type other than "F" is written as a label.
+                    If fitm.ItemType = "F" Then
+                        sampleOutputStream.WriteLine("field" & " x=" & cQT & CType(fitm.FormField.X, Integer) & cQT & _
+                                                     " y=" & cQT & CType(fitm.FormField.Y, Integer) & cQT & _
+                                                     " type=" & cQT & fitm.FormField.Type & cQT & _
+                                                     " length=" & cQT & CType(fitm.FormField.Length, Integer) & cQT & _
+                                                     " name=" & cQT & fitm.FormField.Name & cQT)
+                        'Replace quotes, bracket chars with escape sequence
+                    Else
+                        labelCounter = labelCounter + 1
+                        Dim lbltext As String = fitm.FormText.Text
+                        ' Ampersands must be escaped first, or the "&" in the later escapes would
+                        ' be escaped again ("<" would become "&amp;lt;").
+                        lbltext = lbltext.Replace("&", "&amp;")
+                        lbltext = lbltext.Replace(cQT, "&quot;")
+                        lbltext = lbltext.Replace("'", "&apos;")
+                        lbltext = lbltext.Replace("<", "&lt;")
+                        lbltext = lbltext.Replace(">", "&gt;")
+                        ' Length counts the unescaped text, so "a<b" gives length 3 although
+                        ' "a&lt;b" is written. "D3" pads to three digits (7 gives "L007"), and
+                        ' counts above 999 just use more digits.
+                        sampleOutputStream.WriteLine("label" & " x=" & cQT & CType(fitm.FormText.X, Integer) & cQT & _
+                                                     " y=" & cQT & CType(fitm.FormText.Y, Integer) & cQT & _
+                                                     " text=" & cQT & lbltext & cQT & _
+                                                     " length=" & cQT & Len(fitm.FormText.Text).ToString & cQT & _
+                                                     " name=" & cQT & "L" & labelCounter.ToString("D3") & cQT)
+                    End If
+                Next
+                sampleOutputStream.WriteLine("#</form>")
             Next
-            sampleOutputStream.WriteLine("#</functionkeys>")
-
-            ' Label numbering restarts for each form, so the first label of every form is
-            ' "L001".
-            labelCounter = 0
-            For Each fitm As FormItem In frmd.ScreenItems
-                ' Any item type other than "F" is written as a label.
-                If fitm.ItemType = "F" Then
-                    sampleOutputStream.WriteLine("field" & " x=" & cQT & CType(fitm.FormField.X, Integer) & cQT & _
-                                                 " y=" & cQT & CType(fitm.FormField.Y, Integer) & cQT & _
-                                                 " type=" & cQT & fitm.FormField.Type & cQT & _
-                                                 " length=" & cQT & CType(fitm.FormField.Length, Integer) & cQT & _
-                                                 " name=" & cQT & fitm.FormField.Name & cQT)
-                    'Replace quotes, bracket chars with escape sequence
-                Else
-                    labelCounter = labelCounter + 1
-                    Dim lbltext As String = fitm.FormText.Text
-                    ' Ampersands must be escaped first, or the "&" in the later escapes would
-                    ' be escaped again ("<" would become "&amp;lt;").
-                    lbltext = lbltext.Replace("&", "&amp;")
-                    lbltext = lbltext.Replace(cQT, "&quot;")
-                    lbltext = lbltext.Replace("'", "&apos;")
-                    lbltext = lbltext.Replace("<", "&lt;")
-                    lbltext = lbltext.Replace(">", "&gt;")
-                    ' Length counts the unescaped text, so "a<b" gives length 3 although
-                    ' "a&lt;b" is written. "D3" pads to three digits (7 gives "L007"), and
-                    ' counts above 999 just use more digits.
-                    sampleOutputStream.WriteLine("label" & " x=" & cQT & CType(fitm.FormText.X, Integer) & cQT & _
-                                                 " y=" & cQT & CType(fitm.FormText.Y, Integer) & cQT & _
-                                                 " text=" & cQT & lbltext & cQT & _
-                                                 " length=" & cQT & Len(fitm.FormText.Text).ToString & cQT & _
-                                                 " name=" & cQT & "L" & labelCounter.ToString("D3") & cQT)
-                End If
-            Next
-            sampleOutputStream.WriteLine("#</form>")
-        Next
-        sampleOutputStream.WriteLine("#</forms>")
-        ' Closing the writer flushes the buffered lines to the file.
-        sampleOutputStream.Close()
+            sampleOutputStream.WriteLine("#</forms>")
+        Finally
+            ' Closing the writer flushes the buffered lines to the file.
+            sampleOutputStream.Close()
+        End Try
     End Sub
 
     ''' <summary>

@@ -144,9 +144,9 @@ Public Class ExportToASPNetCO
         End Using
         Dim beltevanNavigator As System.Xml.XPath.XPathNavigator = beltevanXPath.CreateNavigator
         Dim beltevanXPathExpression As System.Xml.XPath.XPathExpression = beltevanNavigator.Compile("beltevan/forms/form")
-        ' Forms are visited in ascending text order of the "name" key. XmlCaseOrder.None
+        ' Forms are visited in ascending text order of the "name" attribute. XmlCaseOrder.None
         ' leaves upper/lower ordering to the default.
-        beltevanXPathExpression.AddSort("name", System.Xml.XPath.XmlSortOrder.Ascending, System.Xml.XPath.XmlCaseOrder.None, "", System.Xml.XPath.XmlDataType.Text)
+        beltevanXPathExpression.AddSort("@name", System.Xml.XPath.XmlSortOrder.Ascending, System.Xml.XPath.XmlCaseOrder.None, "", System.Xml.XPath.XmlDataType.Text)
         Dim beltevanXPathNodeIterator As System.Xml.XPath.XPathNodeIterator = beltevanNavigator.Select(beltevanXPathExpression)
         Dim SearchNav As System.Xml.XPath.XPathNavigator
 
@@ -170,18 +170,24 @@ Public Class ExportToASPNetCO
             ' before the page stylesheet is loaded below.
             ASPXTrans.Load(mAppExecutablePath & "\" & CodeBehindStyleSheet)
             vbStream = New IO.StreamWriter(ASPXCodeBehindFileName)
-            ' Each transform starts at the current form node.
-            ASPXTrans.Transform(SearchNav, ASPXParams, vbStream)
-            ' The file is flushed and closed before the second transform opens its own writer.
-            vbStream.Flush()
-            vbStream.Close()
+            Try
+                ' Each transform starts at the current form node.
+                ASPXTrans.Transform(SearchNav, ASPXParams, vbStream)
+                ' The file is flushed and closed before the second transform opens its own writer.
+                vbStream.Flush()
+            Finally
+                vbStream.Close()
+            End Try
             vbStream = Nothing
             ASPXTrans.Load(mAppExecutablePath & "\" & ASPFileStyleSheet)
             ASPXStream = New IO.StreamWriter(ASPXFileName)
-            ASPXTrans.Transform(SearchNav, ASPXParams, ASPXStream)
-            ASPX = ASPXStream.ToString.Replace("&lt;", "<").Replace("&gt;", ">")
-            ASPXStream.Flush()
-            ASPXStream.Close()
+            Try
+                ASPXTrans.Transform(SearchNav, ASPXParams, ASPXStream)
+                ASPX = ASPXStream.ToString.Replace("&lt;", "<").Replace("&gt;", ">")
+                ASPXStream.Flush()
+            Finally
+                ASPXStream.Close()
+            End Try
             ASPXStream = Nothing
         End While
     End Sub

@@ -115,7 +115,7 @@ Public Class FieldAttribute
     ''' </summary>
     Protected Overrides Sub AddInstanceBusinessRules()
         AddCustomRules()
-        MyBase.AddBusinessRules()
+        MyBase.AddInstanceBusinessRules()
     End Sub
 
     Private Sub AddSharedCommonRules()

@@ -369,9 +369,9 @@ Public Class GlobalData
 
     ''' <summary>
     ''' Builds a new object holding this object's settings, function keys, global fields,
-    ''' conversions and display attributes. NumSaveFields, NumForms, MaxFields, MaxData and Compiled
-    ''' start at zero or empty, and the designer version comes from the running assembly. With
-    ''' CompileMode set, the copy saves to the Compile document.
+    ''' conversions and display attributes. NumSaveFields counts the copied global fields, NumForms,
+    ''' MaxFields, MaxData and Compiled start at zero or empty, and the designer version comes from
+    ''' the running assembly. With CompileMode set, the copy saves to the Compile document.
     ''' </summary>
     Public Function CopyGlobalData(Optional ByVal CompileMode As Boolean = False) As GlobalData
         Dim newglobaldata As GlobalData = GlobalData.NewGlobalData(CompileMode)
@@ -407,7 +407,7 @@ Public Class GlobalData
                 For iSIi = 0 To mglobalfieldlist.Count - 1
                     .Globalfieldlist.Assign(mglobalfieldlist(iSIi).FieldName, mglobalfieldlist(iSIi).Type, mglobalfieldlist(iSIi).Length, mglobalfieldlist(iSIi).Init)
                 Next
-                mnumSaveFields = CShort(mglobalfieldlist.Count)
+                .NumSaveFields = CShort(mglobalfieldlist.Count)
             End If
             If mglobalarblist.Count > 0 Then
                 For iSIi1 = 0 To mglobalarblist.Count - 1
