@@ -92,7 +92,7 @@ Public Class DefaultErrorAttribute
 
   Protected Overrides Sub AddInstanceBusinessRules()
     AddCustomRules()
-    MyBase.AddBusinessRules()
+    MyBase.AddInstanceBusinessRules()
   End Sub
   Private Sub AddSharedCommonRules()
   End Sub

@@ -107,7 +107,7 @@ Public Class DefaultFieldAttribute
 
   Protected Overrides Sub AddInstanceBusinessRules()
     AddCustomRules()
-    MyBase.AddBusinessRules()
+    MyBase.AddInstanceBusinessRules()
   End Sub
   Private Sub AddSharedCommonRules()
   End Sub

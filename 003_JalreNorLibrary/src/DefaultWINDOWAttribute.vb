@@ -144,7 +144,7 @@ Public Class DefaultWindowAttribute
         AddCustomRules()
 
         ' add rules specific to just this object instance
-        MyBase.AddBusinessRules()
+        MyBase.AddInstanceBusinessRules()
 
     End Sub
 

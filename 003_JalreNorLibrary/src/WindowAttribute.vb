@@ -91,7 +91,7 @@ Public Class WindowAttribute
 
     Protected Overrides Sub AddInstanceBusinessRules()
         AddCustomRules()
-        MyBase.AddBusinessRules()
+        MyBase.AddInstanceBusinessRules()
     End Sub
 
     Private Sub AddSharedCommonRules()
