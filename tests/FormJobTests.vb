@@ -283,4 +283,29 @@ Public Class FormJobTests
         Assert.True(child.ScreenItems.GetItem("odate").FormField.LogicallyDeleted)
     End Sub
 
+    <Fact>
+    Public Sub NamingANewFormAsADeletedOneReinstatesIt()
+        OpenFormsFile(Form("O'NEIL", 1, "", "$HEAD", "<functionkeys /><arb />").Replace("change_alias=", "logically_deleted=""1"" change_alias="))
+        Dim edit As New PeltaDor.FormDataEdit(FormDataMaintenance.NewFormData())
+        Main.AddWinPart(edit)
+        Using user As New User With {.Answer = DialogResult.OK}
+            CType(Part(edit, "NameTextBox"), TextBox).Text = "O'NEIL"
+            Assert.StartsWith("Form exists but has been deleted.", user.Messages.Single)
+        End Using
+        Assert.Equal({"O'NEIL"}, FormDataList.GetFormDataList.Select(Function(info) info.Name))
+    End Sub
+
+    <Fact>
+    Public Sub TheEditorSavesAFieldWhoseStoredNameHasAnApostrophe()
+        OpenFormsFile(Form("QUOTE", 1, "", "$HEAD", "<functionkeys /><field x=""10"" y=""0"" type=""CHAR"" length=""8"" name=""O'K"" id=""1"" optional=""1"" /><arb />"))
+        Main.ShowEditFormData("1")
+        Dim edit As PeltaDor.FormDataEdit = Editors.Single
+        edit.FormDataMaintenance.Fields(0).Name = "OK"
+        Using user As New User
+            Press(edit, "ApplyButton")
+            Assert.Empty(user.Messages)
+        End Using
+        Assert.Equal("OK", FormDataMaintenance.GetFormData(1).Fields(0).Name)
+    End Sub
+
 End Class

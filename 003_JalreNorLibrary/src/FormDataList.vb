@@ -63,7 +63,7 @@ Public Class FormDataList
         ' require use of factory methods
     End Sub
 
-    Private Shared Function XPathLiteral(ByVal value As String) As String
+    Friend Shared Function XPathLiteral(ByVal value As String) As String
         If value Is Nothing Then value = String.Empty
         If Not value.Contains("'") Then Return "'" & value & "'"
         If Not value.Contains("""") Then Return """" & value & """"

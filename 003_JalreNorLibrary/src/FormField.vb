@@ -746,15 +746,15 @@ Public Class FormField
 
     Friend Sub Update(ByVal node As XmlNode, ByVal document As XmlDocument)
         If Not IsDirty Then Return
-        Dim selectionString As String = "descendant::field[@id='" & moldID.ToString & "' and @name='" & moldName & "']"
+        Dim selectionString As String = "descendant::field[@id='" & moldID.ToString & "' and @name=" & FormDataList.XPathLiteral(moldName) & "]"
         'so field rename of an unsaved field will be saved properly
         If moldName.Length > 0 Then
             ' Matches on the identity last read or written, not on the current Id and Name.
-            selectionString = "descendant::field[@id='" & moldID.ToString & "' and @name='" & moldName & "']"
+            selectionString = "descendant::field[@id='" & moldID.ToString & "' and @name=" & FormDataList.XPathLiteral(moldName) & "]"
         Else
             ' With no stored name, the element is found by the current alias together with the old
             ' id.
-            selectionString = "descendant::field[@id='" & moldID.ToString & "' and @alias='" & malias & "']"
+            selectionString = "descendant::field[@id='" & moldID.ToString & "' and @alias=" & FormDataList.XPathLiteral(malias) & "]"
         End If
         Dim fieldnode As XmlNode = node.SelectSingleNode(selectionString)
 

@@ -76,7 +76,7 @@ Public Class UndeleteFormData
             Dim nodes As XmlNodeList
             Dim node As XmlElement
 
-            nodes = doc.SelectNodes("beltevan/design/forms/form[@name='" & mName & "']")
+            nodes = doc.SelectNodes("beltevan/design/forms/form[@name=" & FormDataList.XPathLiteral(mName) & "]")
             If nodes.Count > 0 Then
 
                 ' Only the first match supplies the id. If several forms share the name, all are
