@@ -58,4 +58,23 @@ Public Class BusinessObjectTests
         Assert.IsType(Of NullReferenceException)(ex.BusinessException)
     End Sub
 
+    <Fact>
+    Public Sub SavedItemsChangeAndGoOnlyInTheirOwnElements()
+        OpenFormsFile("<forms><form name=""SCREEN"" id=""1"" change_pointer=""SCREEN_1""><functionkeys /><arb /></form></forms><design><forms>" &
+            "<form name=""SCREEN"" id=""1"" repeat=""N"" next_option=""C"" next_form=""$HEAD"" height=""2"" width=""80"" max_field_id=""2"" change_alias=""SCREEN_1""><functionkeys />" &
+            "<text x=""0"" y=""0"" text=""Customer"" /><text x=""0"" y=""1"" text=""Amount"" /><text x=""20"" y=""0"" text=""Order"" /><text x=""30"" y=""1"" text=""Due"" />" &
+            "<field x=""10"" y=""0"" type=""CHAR"" length=""8"" name=""CUSTNO"" id=""1"" optional=""1"" /><field x=""10"" y=""1"" type=""CHAR"" length=""8"" name=""AMOUNT"" id=""2"" optional=""1"" />" &
+            "<arb /></form></forms></design>")
+        Dim form As FormData = FormData.GetFormData(1, False, False)
+        form.ScreenItems.GetItem(20S, 0S).FormText.Text = "Orders"
+        form.ScreenItems.Remove(30S, 1S)
+        ' A field renumbered in memory and then removed.
+        form.ScreenItems.GetItem("AMOUNT").FormField.Id = 1S
+        form.ScreenItems.Remove(10S, 1S)
+        form.Comments = "changed"
+        form.Save()
+        Dim items As FormItemList = FormData.GetFormData(1, False, True).ScreenItems
+        Assert.Equal({"Text: Customer", "Text: Amount", "Text: Orders", "Field: CUSTNO"}, items.Select(Function(item) item.ToString))
+    End Sub
+
 End Class

@@ -363,9 +363,8 @@ Public Class FormText
   ''' </summary>
   Private Sub ExecuteUpdate(ByVal node As XmlNode, ByVal document As XmlDocument)
     Dim textNode As XmlNode
-    ' X = 5 and Y = 12 build descendant::text[@x=5 or @y=12]. The first text element in document
-    ' order whose x or y matches is the one rewritten.
-    Dim Str As String = "descendant::text[@x=" & mx.ToString & " or @y=" & my.ToString & "]"
+    ' X = 5 and Y = 12 build descendant::text[@x=5 and @y=12], the text element at that cell.
+    Dim Str As String = "descendant::text[@x=" & mx.ToString & " and @y=" & my.ToString & "]"
 
     textNode = node.SelectSingleNode(Str)
 
@@ -418,7 +417,7 @@ Public Class FormText
     Dim xChildNode As XmlNode
     With node
       ' This is the same query as ExecuteUpdate, built from the current X and Y.
-      Dim str As String = "descendant::text[@x=" & mx.ToString & " or @y=" & my.ToString & "]"
+      Dim str As String = "descendant::text[@x=" & mx.ToString & " and @y=" & my.ToString & "]"
       xChildNode = .SelectSingleNode(str)
       ' With no match the document is left unchanged.
       If Not xChildNode Is Nothing Then
