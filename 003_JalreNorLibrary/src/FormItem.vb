@@ -44,10 +44,10 @@ Imports Csla
         End Get
     End Property
     ''' <summary>
-    ''' The id is the column digits followed by the row digits.
+    ''' The id is the column and the row, separated by a comma.
     ''' </summary>
     Protected Overrides Function GetIdValue() As Object
-        Return CStr(mx) & CStr(my)
+        Return CStr(mx) & "," & CStr(my)
     End Function
     Public Overrides ReadOnly Property IsDirty() As Boolean
         Get

@@ -141,8 +141,8 @@ Public Class FormText
   ''' <remarks></remarks>
   Protected Overrides Function GetIdValue() As Object
 
-    ' The identity is the two coordinates joined as text. X = 5 and Y = 12 give "512".
-    Return mx & my
+    ' The identity is the two coordinates joined as text. X = 5 and Y = 12 give "5,12".
+    Return mx & "," & my
   End Function
 
 #Region " Validation Rules "
