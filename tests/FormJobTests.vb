@@ -308,4 +308,16 @@ Public Class FormJobTests
         Assert.Equal("OK", FormDataMaintenance.GetFormData(1).Fields(0).Name)
     End Sub
 
+    <Fact>
+    Public Sub ANewFormIsNotTakenForTheFirstInTheFormsListAfterApply()
+        Assert.Equal(-1, FormDataList.GetFormDataList.Contains("ZEBRA"))
+        Assert.Equal(-1, FormChangeList.GetChangeList("MAIN").Contains("MAIN_2"))
+        Dim edit As New PeltaDor.FormDataEdit(FormDataMaintenance.NewFormData())
+        Main.AddWinPart(edit)
+        CType(Part(edit, "NameTextBox"), TextBox).Text = "ZEBRA"
+        Press(edit, "ApplyButton")
+        ' ZEBRA comes last by name; MAIN, the first form in the list, comes first.
+        Assert.False(CType(Part(edit, "btnNext"), Button).Enabled)
+    End Sub
+
 End Class

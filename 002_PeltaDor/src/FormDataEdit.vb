@@ -416,7 +416,7 @@ Public Class FormDataEdit
         End If
 
         Dim rowIndex As Integer = mFormDataList.Contains(mFormDataMaint.Name, "Unchanged")
-        If mFormDataList.Count > 0 Then
+        If rowIndex >= 0 Then
           Dim listItem As FormDataInfo = mFormDataList.Item(rowIndex)
           Dim currentRow As Integer = mSortedList.IndexOf(listItem)
           SetPrevNext(True, -1)
@@ -1510,7 +1510,7 @@ Public Class FormDataEdit
     btnRemoveParentChild.Enabled = Not mFormDataMaint.ReproducedFrom.Length = 0
     ApplyAuthorizationRules()
     Dim rowIndex As Integer = mFormDataList.Contains(mFormDataMaint.Name, "Unchanged")
-    If mFormDataList.Count > 0 Then
+    If rowIndex >= 0 Then
       Dim listItem As FormDataInfo = mFormDataList.Item(rowIndex)
       Dim currentRow As Integer = mSortedList.IndexOf(listItem)
       SetPrevNext(True, -1)

@@ -21,7 +21,7 @@ Public Class FormChangeList
     End Class
 
     ''' <summary>
-    ''' Returns 0 both when no alias matches and when the first entry matches.
+    ''' Returns the index of the entry with this alias, or -1 when no alias matches.
     ''' </summary>
     Public Function Contains(ByVal ChangeAlias As String) As Integer
         Dim li As FormDataInfo
@@ -31,7 +31,7 @@ Public Class FormChangeList
                 Return i
             End If
         Next
-        Return 0
+        Return -1
     End Function
 
 

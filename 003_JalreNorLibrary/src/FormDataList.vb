@@ -11,8 +11,7 @@ Public Class FormDataList
 
     ''' <summary>
     ''' Returns the index of the first item with this name. With the default "Unchanged", the alias
-    ''' is ignored; otherwise it must match too. No match also returns 0, the same as a match at the
-    ''' first position.
+    ''' is ignored; otherwise it must match too. No match returns -1.
     ''' </summary>
     Public Overloads Function Contains(ByVal Name As String, Optional ByVal ChangeAlias As String = "Unchanged") As Integer
         For index As Integer = 0 To Count - 1
@@ -26,7 +25,7 @@ Public Class FormDataList
                 End If
             End If
         Next
-        Return 0
+        Return -1
     End Function
 
     Public Shared Function EmptyList() As FormDataList
