@@ -77,4 +77,15 @@ Public Class BusinessObjectTests
         Assert.Equal({"Text: Customer", "Text: Amount", "Text: Orders", "Field: CUSTNO"}, items.Select(Function(item) item.ToString))
     End Sub
 
+    <Fact>
+    Public Sub AFieldSaveLeavesTheFormsRulesInForce()
+        Dim form As FormDataMaintenance = FormDataMaintenance.NewFormData()
+        form.Name = "ORDERS"
+        form = form.Save()
+        form.Comments = "field saved"
+        form = form.SaveField()
+        form.Repeat = "X"
+        Assert.False(form.IsValid)
+    End Sub
+
 End Class

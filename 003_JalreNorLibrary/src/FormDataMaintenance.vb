@@ -334,8 +334,8 @@ Imports Csla.Validation
 #Region "Methods"
     Public Overrides ReadOnly Property IsValid() As Boolean
         Get
-            ' Only SaveField sets this flag, and nothing here clears it. Once set, IsValid
-            ' reports True whatever rules the form or its three child lists break.
+            ' Only SaveField sets this flag, for its own save. While set, IsValid reports True
+            ' whatever rules the form or its three child lists break.
             If mFieldSave Then
                 Return True
             End If
@@ -567,9 +567,13 @@ Imports Csla.Validation
         End If
         ' Must be set before MyBase.Save, which refuses to save an invalid object. With the
         ' flag set, IsValid returns True, so fields can be stored while other rules are still
-        ' broken.
+        ' broken. It is cleared again afterwards, so later saves check the rules.
         mFieldSave = True
-        Return MyBase.Save
+        Try
+            Return MyBase.Save
+        Finally
+            mFieldSave = False
+        End Try
     End Function
 #End Region
 
