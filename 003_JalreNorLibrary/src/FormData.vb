@@ -284,14 +284,14 @@ Public Class FormData
 
     Public Sub SetChangeAlias()
         ' The result is the form name, an underscore, the UTC date as yyyyMMdd and the UTC time as
-        ' hhmmss. The "hh" format is a 12-hour clock with no AM/PM marker. Two calls within the
-        ' same second give the same value, so no change is raised for the second call.
+        ' HHmmss on the 24-hour clock. Two calls within the same second give the same value, so no
+        ' change is raised for the second call.
         Dim ChangeAlias As New StringBuilder(32)
         With ChangeAlias
             .Append(mname)
             .Append("_")
             .Append(Format(Now.ToUniversalTime().Date, "yyyyMMdd"))
-            .Append(Format(Now.ToUniversalTime(), "hhmmss"))
+            .Append(Format(Now.ToUniversalTime(), "HHmmss"))
             Me.ChangeAlias = .ToString
         End With
     End Sub
@@ -303,7 +303,7 @@ Public Class FormData
             .Append(mname)
             .Append("_")
             .Append(Format(Now.ToUniversalTime().Date, "yyyyMMdd"))
-            .Append(Format(Now.ToUniversalTime(), "hhmmss"))
+            .Append(Format(Now.ToUniversalTime(), "HHmmss"))
             Me.ChangePointer = .ToString
         End With
     End Sub

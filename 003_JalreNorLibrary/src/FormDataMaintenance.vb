@@ -272,7 +272,7 @@ Imports Csla.Validation
     End Property
 
     ''' <summary>
-    ''' Builds name, "_", the UTC date as yyyyMMdd and the UTC time as hhmmss. For a form "MAIN"
+    ''' Builds name, "_", the UTC date as yyyyMMdd and the UTC time as HHmmss. For a form "MAIN"
     ''' that is 5 + 14 = 19 characters. Two calls for the same name within one second give the
     ''' same alias. Unlike SetChangePointer, this does not mark the object as changed.
     ''' </summary>
@@ -281,7 +281,7 @@ Imports Csla.Validation
             .Append(mname)
             .Append("_")
             .Append(Format(Now.ToUniversalTime.Date, "yyyyMMdd"))
-            .Append(Format(Now.ToUniversalTime, "hhmmss"))
+            .Append(Format(Now.ToUniversalTime, "HHmmss"))
             mchangeAlias = .ToString
         End With
     End Sub
@@ -291,7 +291,7 @@ Imports Csla.Validation
             .Append(mname)
             .Append("_")
             .Append(Format(Now.ToUniversalTime.Date, "yyyyMMdd"))
-            .Append(Format(Now.ToUniversalTime, "hhmmss"))
+            .Append(Format(Now.ToUniversalTime, "HHmmss"))
             mchangePointer = .ToString
             Me.PropertyHasChanged("ChangePointer")
         End With
