@@ -75,6 +75,8 @@ Public Class FormDataDuplicate
         If mName.Length > 0 Then
             ' starts-with only narrows the candidates; the exact name is checked in the loop.
             sXPath = "//forms/form[starts-with(@name, " & XPathLiteral(mName) & ")]"
+        Else
+            Return
         End If
 
         nodes = doc.SelectNodes(sXPath)
