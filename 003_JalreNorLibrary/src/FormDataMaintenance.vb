@@ -272,7 +272,7 @@ Imports Csla.Validation
     End Property
 
     ''' <summary>
-    ''' Builds name, "_", the UTC date as yyyyMMdd and the UTC time as hhmmss. For a form "MAIN"
+    ''' Builds name, "_", the UTC date as yyyyMMdd and the UTC time as HHmmss. For a form "MAIN"
     ''' that is 5 + 14 = 19 characters. Two calls for the same name within one second give the
     ''' same alias. Unlike SetChangePointer, this does not mark the object as changed.
     ''' </summary>
@@ -281,7 +281,7 @@ Imports Csla.Validation
             .Append(mname)
             .Append("_")
             .Append(Format(Now.ToUniversalTime.Date, "yyyyMMdd"))
-            .Append(Format(Now.ToUniversalTime, "hhmmss"))
+            .Append(Format(Now.ToUniversalTime, "HHmmss"))
             mchangeAlias = .ToString
         End With
     End Sub
@@ -291,7 +291,7 @@ Imports Csla.Validation
             .Append(mname)
             .Append("_")
             .Append(Format(Now.ToUniversalTime.Date, "yyyyMMdd"))
-            .Append(Format(Now.ToUniversalTime, "hhmmss"))
+            .Append(Format(Now.ToUniversalTime, "HHmmss"))
             mchangePointer = .ToString
             Me.PropertyHasChanged("ChangePointer")
         End With
@@ -334,8 +334,8 @@ Imports Csla.Validation
 #Region "Methods"
     Public Overrides ReadOnly Property IsValid() As Boolean
         Get
-            ' Only SaveField sets this flag, and nothing here clears it. Once set, IsValid
-            ' reports True whatever rules the form or its three child lists break.
+            ' Only SaveField sets this flag, for its own save. While set, IsValid reports True
+            ' whatever rules the form or its three child lists break.
             If mFieldSave Then
                 Return True
             End If
@@ -567,9 +567,13 @@ Imports Csla.Validation
         End If
         ' Must be set before MyBase.Save, which refuses to save an invalid object. With the
         ' flag set, IsValid returns True, so fields can be stored while other rules are still
-        ' broken.
+        ' broken. It is cleared again afterwards, so later saves check the rules.
         mFieldSave = True
-        Return MyBase.Save
+        Try
+            Return MyBase.Save
+        Finally
+            mFieldSave = False
+        End Try
     End Function
 #End Region
 

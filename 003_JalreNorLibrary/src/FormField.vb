@@ -746,15 +746,15 @@ Public Class FormField
 
     Friend Sub Update(ByVal node As XmlNode, ByVal document As XmlDocument)
         If Not IsDirty Then Return
-        Dim selectionString As String = "descendant::field[@id='" & moldID.ToString & "' and @name='" & moldName & "']"
+        Dim selectionString As String = "descendant::field[@id='" & moldID.ToString & "' and @name=" & FormDataList.XPathLiteral(moldName) & "]"
         'so field rename of an unsaved field will be saved properly
         If moldName.Length > 0 Then
             ' Matches on the identity last read or written, not on the current Id and Name.
-            selectionString = "descendant::field[@id='" & moldID.ToString & "' and @name='" & moldName & "']"
+            selectionString = "descendant::field[@id='" & moldID.ToString & "' and @name=" & FormDataList.XPathLiteral(moldName) & "]"
         Else
             ' With no stored name, the element is found by the current alias together with the old
             ' id.
-            selectionString = "descendant::field[@id='" & moldID.ToString & "' and @alias='" & malias & "']"
+            selectionString = "descendant::field[@id='" & moldID.ToString & "' and @alias=" & FormDataList.XPathLiteral(malias) & "]"
         End If
         Dim fieldnode As XmlNode = node.SelectSingleNode(selectionString)
 
@@ -836,10 +836,10 @@ Public Class FormField
         With node
             Dim fieldnode As XmlNode
             Dim selectionString As String
-            ' Matches on the current id only, ignoring the name and the stored identity. Only the
+            ' Matches on the id last read or written, as Update does, not on the current Id. Only the
             ' first match is removed. RemoveChild accepts only a direct child of node, so the
             ' field element must sit directly under it. If no element matches, nothing is removed.
-            selectionString = "descendant::field[@id=" + mid.ToString + "]"
+            selectionString = "descendant::field[@id=" + moldID.ToString + "]"
             fieldnode = node.SelectSingleNode(selectionString)
             If Not fieldnode Is Nothing Then
                 node.RemoveChild(fieldnode)
