@@ -160,7 +160,7 @@ Public Class FormText
   Protected Overrides Sub AddInstanceBusinessRules()
 
     AddCustomRules()
-    MyBase.AddBusinessRules()
+    MyBase.AddInstanceBusinessRules()
 
   End Sub
 
