@@ -21,6 +21,7 @@ Public Class FileJobTests
         Public ReadOnly Names As New Queue(Of String)
         Public Answer As DialogResult = DialogResult.OK
         Private WithEvents mTimer As New Timer With {.Interval = 50}
+        Private mClicking As Boolean
 
         Public Sub New(ByVal ParamArray names() As String)
             For Each name As String In names
@@ -35,11 +36,17 @@ Public Class FileJobTests
                     Messages.Add(CStr(dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog)))
                     Captions.Add(dialog.Text)
                     dialog.DialogResult = Answer
-                ElseIf dialog.GetType().Name = "DialogForm" AndAlso dialog.Visible Then
+                ElseIf dialog.GetType().Name = "DialogForm" AndAlso dialog.Visible AndAlso Not mClicking Then
                     For Each box As ComboBox In dialog.Controls.OfType(Of ComboBox)()
                         If box.DropDownStyle = ComboBoxStyle.DropDown Then box.Text = Names.Dequeue()
                     Next
-                    dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
+                    ' Posted, so that the message box the click may open (overwrite?) is answered at the next tick.
+                    Dim button As Button = dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save")
+                    mClicking = True
+                    dialog.BeginInvoke(New Action(Sub()
+                                                      button.PerformClick()
+                                                      mClicking = False
+                                                  End Sub))
                 End If
             Next
         End Sub
@@ -120,7 +127,7 @@ Public Class FileJobTests
         Dim main As PeltaDor.MainForm = StartMain()
         Dim out As TextWriter = System.Console.Out
         System.Console.SetOut(console)
-        Using user As New User(fileName, copy)
+        Using user As New User(fileName, copy, copy)
             Try
                 Click(main, "tsmiFileOpen")
             Finally
@@ -129,6 +136,10 @@ Public Class FileJobTests
             Assert.Contains("licence", user.Messages.Single())
             Assert.Contains("EVStatus: ", console.ToString())
             Assert.Equal(fileName, main.GetFormFileName)
+            Click(main, "tsmiSaveAs")
+            Assert.Equal(copy, main.GetFormFileName)
+            Assert.Equal(File.ReadAllText(fileName), File.ReadAllText(copy))
+            ' Save As onto the open file itself keeps it open as it was.
             Click(main, "tsmiSaveAs")
             Assert.Equal(copy, main.GetFormFileName)
             Assert.Equal(File.ReadAllText(fileName), File.ReadAllText(copy))

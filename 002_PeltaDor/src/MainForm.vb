@@ -493,11 +493,14 @@ Public Class MainForm
                 .FileName = String.Empty
                 .Filter = "XML files (*.xml)|*.xml|All files|*.*"
                 If (.ShowDialog() = DialogResult.OK) Then
-                    If File.Exists(.FileName) Then
-                        File.Delete(.FileName)
+                    ' Choosing the open file itself copies nothing; it is opened again as it is.
+                    If Not Path.GetFullPath(.FileName).Equals(Path.GetFullPath(SaveAsThisFile), StringComparison.OrdinalIgnoreCase) Then
+                        If File.Exists(.FileName) Then
+                            File.Delete(.FileName)
+                        End If
+                        ' The copy, not the original, becomes the open file.
+                        File.Copy(SaveAsThisFile, .FileName)
                     End If
-                    ' The copy, not the original, becomes the open file.
-                    File.Copy(SaveAsThisFile, .FileName)
                     OpenFile(.FileName)
                 End If
             End With
