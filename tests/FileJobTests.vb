@@ -268,20 +268,41 @@ Public Class FileJobTests
     End Sub
 
     ' The jobs above take a name cut to the field's length, the name in lowercase and the first
-    ' mix of cases. Deeper: the next mix of cases, and another character for a one-character field.
+    ' mix of cases. Deeper: the next mix of cases, another character for a one-character field,
+    ' and one character of a longer name swapped when every mix of cases is taken.
     <Fact>
     Public Sub AliasesForClashingNames()
         Dim main As PeltaDor.MainForm = StartMain()
         Dim xml As New XmlDocument
-        xml.LoadXml("<form><field alias=""CODE"" /><field alias=""code"" /><field alias=""Code"" /><field alias=""A"" /><field alias=""a"" /></form>")
+        xml.LoadXml("<form><field alias=""CODE"" /><field alias=""code"" /><field alias=""Code"" /><field alias=""A"" /><field alias=""a"" />" &
+                    "<field alias=""AB"" /><field alias=""ab"" /><field alias=""Ab"" /><field alias=""aB"" /></form>")
         Dim made As New List(Of String)
-        For Each field As String In {"<field name=""CODE"" length=""4"" />", "<field name=""A"" length=""1"" />"}
+        For Each field As String In {"<field name=""CODE"" length=""4"" />", "<field name=""A"" length=""1"" />", "<field name=""AB"" length=""2"" />"}
             Dim element As XmlElement = xml.ReadNode(XmlReader.Create(New StringReader(field)))
             Assert.True(CBool(Invoke(main, "SetAlias", xml, xml.DocumentElement, element, True)))
             made.Add(element.GetAttribute("alias"))
         Next
-        Assert.Equal({"COde", "B"}, made)
+        Assert.Equal({"COde", "B", "BB"}, made)
         main.Close()
+    End Sub
+
+    ' An upgrade that finds no free alias for a field says which one and still opens the file.
+    <Fact>
+    Public Sub AnUpgradeWithoutAFreeAliasSaysSoAndOpensTheFile()
+        Dim taken As String = String.Concat("AaBbCcDdEeFfGgHhIiJjKkLlMmNnOoPpQqRrSsTtUuVvWwXxYyZz0123456789!$%&*-+=|\<>?/@;#]".Select(
+            Function(c) "<field length=""1"" alias=""" & System.Security.SecurityElement.Escape(c) & """ />"))
+        Dim fileName As String = FormsFile("202401011200", "0.9.0.0")
+        File.WriteAllText(fileName, File.ReadAllText(fileName).Replace("<functionkeys /><arb /></form><form id=""2""",
+            "<field name=""A"" length=""1"" id=""3"" />" & taken & "<functionkeys /><arb /></form><form id=""2"""))
+        Dim main As PeltaDor.MainForm = StartMain()
+        Using user As New User()
+            user.Answer = DialogResult.Yes
+            Invoke(main, "OpenFile", fileName, False)
+            Assert.Equal("Could not generate alias for field: CUSTOMER/A", user.Messages.Last())
+            Assert.Equal(fileName, main.GetFormFileName)
+            Assert.Equal(Cursors.Default, main.Cursor)
+            main.Close()
+        End Using
     End Sub
 
 End Class

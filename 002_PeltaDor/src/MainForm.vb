@@ -1005,7 +1005,7 @@ Public Class MainForm
                     Else
                         ' Positions are tried from 1 upwards, and the first one that yields a free
                         ' candidate ends the search.
-                        For i As Integer = 1 To FieldLength
+                        For i As Integer = 1 To FieldName.Length
                             AliasAvailable = insertAdditionalCharacters(document, FormNode, FieldElement, FieldName, i)
                             If AliasAvailable Then Return AliasAvailable
                         Next
@@ -1063,13 +1063,13 @@ Public Class MainForm
         Dim TestString As String = String.Empty
 
         For i As Integer = 0 To TestChars.Length - 1
-            AdjustedField = Replace(FieldName, FieldName.Substring(CharPos, 1), TestChars.Substring(i, 1), CharPos, 1)
+            AdjustedField = FieldName.Substring(0, CharPos - 1) & TestChars.Substring(i, 1) & FieldName.Substring(CharPos)
             TestString = String.Format("field[@alias='{0}']", AdjustedField)
             Dim FoundItems As Xml.XmlNodeList = FormNode.SelectNodes(TestString)
 
             If FoundItems.Count <= 0 Then
                 AliasAvailable = True
-                XMLFunctions.SetAttribute(FieldElement, document, "alias", TestChars.Substring(i, 1))
+                XMLFunctions.SetAttribute(FieldElement, document, "alias", AdjustedField)
                 Exit For
             End If
         Next
@@ -1353,11 +1353,10 @@ Public Class MainForm
                                             Dim EdwinImport As Boolean = False
                                             Dim Success As Boolean = SetAlias(_xml, node, Child, EdwinImport)
                                             If Not Success Then
-                                                DesignerVersionCheck = "Could not generate alias for field: " & formDataInfo.Name & "/"
+                                                DesignerVersionCheck = "Could not generate alias for field: " & formDataInfo.Name & "/" & _
                                                 XMLFunctions.GetString(Child, "name")
-                                                ' On an alias failure the method returns before the
-                                                ' file is made current or added to the recent list.
-                                                Exit Sub
+                                                ' Shown by the Catch below; the file is still made current.
+                                                Throw New Exception(DesignerVersionCheck)
                                             End If
                                         End If
                                         ' Lines restart at "01" for each field and follow the
@@ -1391,7 +1390,7 @@ Public Class MainForm
                         Me.Cursor = SaveCursor
 
                     Catch ex As Exception
-                        Windows.Forms.Cursor.Current = SaveCursor
+                        Me.Cursor = SaveCursor
                         MessageBox.Show(Me, ex.Message, "Import to Designer Version " & My.Application.Info.Version.ToString, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
                     End Try
