@@ -1739,9 +1739,9 @@ Public Class MainForm
             Catch ex As System.Net.Sockets.SocketException
                 Select Case ex.ErrorCode
 
-                    ' Only socket error 10013 asks the user for another port. Every other socket
-                    ' error is rethrown to the constructor, which shows it.
-                    Case 10013
+                    ' Socket errors 10013 (no access) and 10048 (in use) ask the user for another
+                    ' port. Every other socket error is rethrown to the constructor, which shows it.
+                    Case 10013, 10048
                         Dim portNumber As String = String.Empty
 
                         portNumber = InputBox("Please input a port number that can be used to" & vbCrLf & _

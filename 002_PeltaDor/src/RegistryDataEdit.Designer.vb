@@ -401,7 +401,7 @@
         '
         Me.PortNumericUpDown.DataBindings.Add(New System.Windows.Forms.Binding("Value", Me.RegistryDataBindingSource, "PortNumber", True))
         Me.PortNumericUpDown.Location = New System.Drawing.Point(187, 354)
-        Me.PortNumericUpDown.Maximum = New Decimal(New Integer() {100000, 0, 0, 0})
+        Me.PortNumericUpDown.Maximum = New Decimal(New Integer() {65535, 0, 0, 0})
         Me.PortNumericUpDown.Name = "PortNumericUpDown"
         Me.PortNumericUpDown.Size = New System.Drawing.Size(64, 20)
         Me.PortNumericUpDown.TabIndex = 89

@@ -91,10 +91,9 @@ Public Class RegistryDataEdit
             Return False
         End If
 
-        ' Compared with the port captured at load, so the server is stopped only when the saved
+        ' Compared with the port captured at load, so the server is restarted only when the saved
         ' port will actually differ.
         If Not mRegistryData.PortNumber.Equals(mPortNumber) Then
-            My.Forms.MainForm.stopServer()
             PortChange = True
         End If
 
@@ -111,6 +110,8 @@ Public Class RegistryDataEdit
             Try
                 mRegistryData = savedRegistryData.Save()
                 If PortChange Then
+                    ' Stopped only once the new port is saved, so a failed save leaves it running.
+                    My.Forms.MainForm.stopServer()
                     My.Forms.MainForm.startServer()
                     ' After a port change the settings are reloaded from the store instead of
                     ' using the object Save returned.
