@@ -357,8 +357,7 @@ Partial Class MainForm
         '
         'hpPeltaDor
         '
-        Me.hpPeltaDor.HelpNamespace = "C:\Documents and Settings\DevUser\My Documents\Visual Studio 2005\Projects\BELTEVAN De" & _
-            "signer\BELTEVAN Designer Help.chm"
+        Me.hpPeltaDor.HelpNamespace = System.Windows.Forms.Application.StartupPath & "\Help\BELTEVAN Designer Help.chm"
         '
         'MainForm
         '

@@ -1905,12 +1905,12 @@ Public Class MainForm
     End Sub
 
     Private Sub tsmiHelpContents_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmiHelpContents.Click
-        Help.ShowHelp(Me, "BELTEVAN Designer Help.chm", HelpNavigator.TableOfContents)
+        Help.ShowHelp(Me, hpPeltaDor.HelpNamespace, HelpNavigator.TableOfContents)
 
     End Sub
 
     Private Sub tsmiHelpIndex_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmiHelpIndex.Click
-        Help.ShowHelp(Me, "BELTEVAN Designer Help.chm", HelpNavigator.AssociateIndex)
+        Help.ShowHelp(Me, hpPeltaDor.HelpNamespace, HelpNavigator.AssociateIndex)
     End Sub
 
     Private Sub tsmiHelpHPVPlusManual_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmiHelpHPVPlusManual.Click
