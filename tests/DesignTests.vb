@@ -41,7 +41,7 @@ Public Class DesignTests
     Private mSettings As String
     Private mMadeDataDir As Boolean
     Private mShippedSettings As String
-    ''' <summary>The texts of the message boxes closed by mCloser.</summary>
+    ''' <summary>The texts of the message boxes answered by mCloser.</summary>
     Private mDialogs As New List(Of String)
     Private WithEvents mCloser As New Timer With {.Interval = 100}
 
@@ -250,15 +250,30 @@ Public Class DesignTests
         WaitFor(Function() mDialogs.Count >= dialogs OrElse window.IsDisposed)
     End Sub
 
-    ''' <summary>Closes each message box as it shows, keeping its text.</summary>
+    ''' <summary>Answers each message box with OK as it shows, keeping its text.</summary>
     Private Sub mCloser_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mCloser.Tick
         For Each box As Form In Application.OpenForms.Cast(Of Form).ToList
             Dim text As FieldInfo = box.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             If text IsNot Nothing Then
                 mDialogs.Add(CStr(text.GetValue(box)))
-                box.Close()
+                box.DialogResult = DialogResult.OK
             End If
         Next
+    End Sub
+
+    ' An edit that leaves the form invalid: Design, answered OK, says so, keeps the edit and opens
+    ' no session on the stored form.
+    <Fact>
+    Public Sub DesignAfterAnInvalidEditKeepsItAndOpensNoSession()
+        With mEditor.FormDataMaintenance
+            .Comments = "kept"
+            .FunctionKeys.Assign(1)
+            .FunctionKeys(0).Label1 = "TOOLONGFORALABEL"
+        End With
+        Find(Of Button)(mEditor, "btnDesign").PerformClick()
+        Assert.StartsWith("Form is not valid", mDialogs.Last)
+        Assert.True(Find(Of Button)(mEditor, "btnDesign").Enabled)
+        Assert.Equal("kept", mEditor.FormDataMaintenance.Comments)
     End Sub
 
 End Class

@@ -283,4 +283,26 @@ Public Class FormJobTests
         Assert.True(child.ScreenItems.GetItem("odate").FormField.LogicallyDeleted)
     End Sub
 
+    ' A Save & Close whose save fails (the file cannot be written) keeps the editor and the change
+    ' to save again.
+    <Fact>
+    Public Sub SaveAndCloseThatFailsKeepsTheEditorAndTheChange()
+        Main.ShowEditFormData("1")
+        Dim edit As PeltaDor.FormDataEdit = Editors.Single
+        edit.FormDataMaintenance.Comments = "kept"
+        File.Move(mFile, mFile & ".away")
+        Directory.CreateDirectory(mFile)
+        Using user As New User
+            Press(edit, "SaveButton")
+            Assert.Contains("UnauthorizedAccessException", user.Messages.Single)
+        End Using
+        Assert.Same(edit, Editors.Single)
+        Assert.Equal("kept", edit.FormDataMaintenance.Comments)
+        Directory.Delete(mFile)
+        File.Move(mFile & ".away", mFile)
+        Press(edit, "SaveButton")
+        Assert.Empty(Editors)
+        Assert.Equal("kept", FormDataMaintenance.GetFormData(1).Comments)
+    End Sub
+
 End Class

@@ -121,7 +121,7 @@ Public Class FormDataEdit
       sender.SendData(mOutToReflection)
     End If
     If mDataReceived.Length > 0 Then
-      mDataReceived.Remove(0, mDataReceived.Length - 1)
+      mDataReceived.Remove(0, mDataReceived.Length)
     End If
   End Sub
   Private Sub DesignClientDisConnected(ByVal sender As ThreadedClient)
@@ -465,11 +465,12 @@ Public Class FormDataEdit
                       MessageBoxButtons.OK, MessageBoxIcon.Stop, MessageBoxDefaultButton.Button1)
       Exit Sub
     End If
-    ' No rebind is needed because the screen closes straight after the save.
+    ' No rebind is needed because the screen closes straight after the save; a save that failed
+    ' leaves the form dirty and the screen open.
     Using New StatusBusy("Saving...")
       RebindUI(True, False)
     End Using
-    Close()
+    If Not mFormDataMaint.IsDirty Then Close()
   End Sub
 
   Private Sub ApplyButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ApplyButton.Click
@@ -555,8 +556,10 @@ Public Class FormDataEdit
       If result <> DialogResult.OK Then
         Exit Sub
       End If
-      ' SetPreviewbtn is False, so the preview button is left as it is.
+      ' SetPreviewbtn is False, so the preview button is left as it is. A form that is still dirty
+      ' was not saved (invalid, or the save failed), so the design does not open.
       RebindUI(True, True, False, 0, False)
+      If mFormDataMaint.IsDirty Then Exit Sub
     End If
     ShowDesignFormData(mFormDataMaint.Id.ToString)
   End Sub
@@ -1239,6 +1242,7 @@ Public Class FormDataEdit
       End With
     Catch ex As Exception
       MessageBox.Show(Me, ex.Message, "BELTEVAN Designer", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+      RemovePreviewHandlers()
       Return False
     End Try
     Return True
