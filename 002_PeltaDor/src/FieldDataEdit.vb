@@ -345,7 +345,7 @@ Public Class FieldDataEdit
         End If
 
         If mDataReceived.Length > 0 Then
-            mDataReceived.Remove(0, mDataReceived.Length - 1)
+            mDataReceived.Remove(0, mDataReceived.Length)
         End If
 
     End Sub
@@ -405,7 +405,7 @@ Public Class FieldDataEdit
             Else
                 reply1 = New StringBuilder
                 reply1.Append("Command not understood")
-                MessageBox.Show(Me, reply1.ToString)
+                Invoke(New MethodInvoker(Sub() MessageBox.Show(Me, reply1.ToString)))
             End If
         End If
     End Sub
@@ -732,7 +732,7 @@ Public Class FieldDataEdit
             .Visible = True
             .Activate()
             If mDataReceived.Length > 0 Then
-                mDataReceived.Remove(0, mDataReceived.Length - 1)
+                mDataReceived.Remove(0, mDataReceived.Length)
             End If
             WinAPI.SetWindowToTop(WindowCaption)
         End With
@@ -743,7 +743,7 @@ Public Class FieldDataEdit
         ApplyButton.Enabled = Enabled
         CancelButton.Enabled = Enabled
         btnDisplayProcessingSpecs.Enabled = Enabled
-        SetPrevNext(Enabled)
+        SetPrevNext(Enabled AndAlso Not mInEdit)
     End Sub
 
     Private Delegate Sub CloseReflectionDelegate()
