@@ -70,6 +70,7 @@ Public Class RelateChildToParent
             Me.Close()
         Else
             MessageBox.Show(Me, "Form layout of child must be the same as parent.", "Relate Child to Parent", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+            Me.DialogResult = DialogResult.None
             mFormID = String.Empty
         End If
     End Sub
