@@ -493,11 +493,14 @@ Public Class MainForm
                 .FileName = String.Empty
                 .Filter = "XML files (*.xml)|*.xml|All files|*.*"
                 If (.ShowDialog() = DialogResult.OK) Then
-                    If File.Exists(.FileName) Then
-                        File.Delete(.FileName)
+                    ' Choosing the open file itself copies nothing; it is opened again as it is.
+                    If Not Path.GetFullPath(.FileName).Equals(Path.GetFullPath(SaveAsThisFile), StringComparison.OrdinalIgnoreCase) Then
+                        If File.Exists(.FileName) Then
+                            File.Delete(.FileName)
+                        End If
+                        ' The copy, not the original, becomes the open file.
+                        File.Copy(SaveAsThisFile, .FileName)
                     End If
-                    ' The copy, not the original, becomes the open file.
-                    File.Copy(SaveAsThisFile, .FileName)
                     OpenFile(.FileName)
                 End If
             End With
@@ -1002,7 +1005,7 @@ Public Class MainForm
                     Else
                         ' Positions are tried from 1 upwards, and the first one that yields a free
                         ' candidate ends the search.
-                        For i As Integer = 1 To FieldLength
+                        For i As Integer = 1 To FieldName.Length
                             AliasAvailable = insertAdditionalCharacters(document, FormNode, FieldElement, FieldName, i)
                             If AliasAvailable Then Return AliasAvailable
                         Next
@@ -1060,13 +1063,13 @@ Public Class MainForm
         Dim TestString As String = String.Empty
 
         For i As Integer = 0 To TestChars.Length - 1
-            AdjustedField = Replace(FieldName, FieldName.Substring(CharPos, 1), TestChars.Substring(i, 1), CharPos, 1)
+            AdjustedField = FieldName.Substring(0, CharPos - 1) & TestChars.Substring(i, 1) & FieldName.Substring(CharPos)
             TestString = String.Format("field[@alias='{0}']", AdjustedField)
             Dim FoundItems As Xml.XmlNodeList = FormNode.SelectNodes(TestString)
 
             If FoundItems.Count <= 0 Then
                 AliasAvailable = True
-                XMLFunctions.SetAttribute(FieldElement, document, "alias", TestChars.Substring(i, 1))
+                XMLFunctions.SetAttribute(FieldElement, document, "alias", AdjustedField)
                 Exit For
             End If
         Next
@@ -1350,11 +1353,10 @@ Public Class MainForm
                                             Dim EdwinImport As Boolean = False
                                             Dim Success As Boolean = SetAlias(_xml, node, Child, EdwinImport)
                                             If Not Success Then
-                                                DesignerVersionCheck = "Could not generate alias for field: " & formDataInfo.Name & "/"
+                                                DesignerVersionCheck = "Could not generate alias for field: " & formDataInfo.Name & "/" & _
                                                 XMLFunctions.GetString(Child, "name")
-                                                ' On an alias failure the method returns before the
-                                                ' file is made current or added to the recent list.
-                                                Exit Sub
+                                                ' Shown by the Catch below; the file is still made current.
+                                                Throw New Exception(DesignerVersionCheck)
                                             End If
                                         End If
                                         ' Lines restart at "01" for each field and follow the
@@ -1388,7 +1390,7 @@ Public Class MainForm
                         Me.Cursor = SaveCursor
 
                     Catch ex As Exception
-                        Windows.Forms.Cursor.Current = SaveCursor
+                        Me.Cursor = SaveCursor
                         MessageBox.Show(Me, ex.Message, "Import to Designer Version " & My.Application.Info.Version.ToString, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
                     End Try
@@ -1737,9 +1739,9 @@ Public Class MainForm
             Catch ex As System.Net.Sockets.SocketException
                 Select Case ex.ErrorCode
 
-                    ' Only socket error 10013 asks the user for another port. Every other socket
-                    ' error is rethrown to the constructor, which shows it.
-                    Case 10013
+                    ' Socket errors 10013 (no access) and 10048 (in use) ask the user for another
+                    ' port. Every other socket error is rethrown to the constructor, which shows it.
+                    Case 10013, 10048
                         Dim portNumber As String = String.Empty
 
                         portNumber = InputBox("Please input a port number that can be used to" & vbCrLf & _
@@ -1903,12 +1905,12 @@ Public Class MainForm
     End Sub
 
     Private Sub tsmiHelpContents_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmiHelpContents.Click
-        Help.ShowHelp(Me, "BELTEVAN Designer Help.chm", HelpNavigator.TableOfContents)
+        Help.ShowHelp(Me, hpPeltaDor.HelpNamespace, HelpNavigator.TableOfContents)
 
     End Sub
 
     Private Sub tsmiHelpIndex_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmiHelpIndex.Click
-        Help.ShowHelp(Me, "BELTEVAN Designer Help.chm", HelpNavigator.AssociateIndex)
+        Help.ShowHelp(Me, hpPeltaDor.HelpNamespace, HelpNavigator.AssociateIndex)
     End Sub
 
     Private Sub tsmiHelpHPVPlusManual_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmiHelpHPVPlusManual.Click
