@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.Reflection
 Imports System.Text
+Imports System.Threading.Tasks
 Imports System.Windows.Forms
 Imports JalreNor.Library
 Imports Xunit
@@ -259,6 +260,29 @@ Public Class DesignTests
                 box.Close()
             End If
         Next
+    End Sub
+
+    ''' <summary>
+    ''' Blank texts under a field: two under one field, the first ending with the alias, are both
+    ''' written in the field; one longer than the field is cut at its end and written again after
+    ''' it. A stray escape is passed over; a stray field end after an enhancement is refused.
+    ''' </summary>
+    <Fact>
+    Public Sub DesignWritesTextsUnderFieldsAndTheParserRefusesAStrayFieldEnd()
+        Dim stray As Task(Of String) = Task.Run(Function() Parse("ab" & Esc & "x" & vbCrLf))
+        Assert.True(CType(stray, IAsyncResult).AsyncWaitHandle.WaitOne(10000))
+        Assert.Equal("F 30,1 GONE 6 0100001|T 0,0 'ab' 00000|T 2,0 'x' 00000", stray.Result)
+        stray = Task.Run(Function() Parse(Esc & "&dB" & Esc & "]" & vbCrLf))
+        Assert.True(CType(stray, IAsyncResult).AsyncWaitHandle.WaitOne(10000))
+        Assert.IsType(Of ScreenDesignException)(stray.Exception.InnerException)
+        OpenFormsFile("<forms><form name='OVER' id='1' max_field_id='2' " & Attributes & "><functionkeys />" &
+            "<field x='10' y='1' type='CHAR' length='8' name='CODE' id='1' /><text x='12' y='1' text='  ' halfbright='1' />" &
+            "<text x='15' y='1' text='  ' inverse='1' /><field x='10' y='3' type='CHAR' length='6' name='AB' id='2' />" &
+            "<text x='14' y='3' text='     ' underline='1' /><arb /></form></forms>")
+        Dim design As Task(Of String) = Task.Run(Function() New ScreenDesign(1).GenerateDesign().Replace(".", " "))
+        Assert.True(CType(design, IAsyncResult).AsyncWaitHandle.WaitOne(10000))
+        Assert.Contains(Esc & "[CO" & Esc & "&dHDE" & Esc & "&d@ " & Esc & "&dB  " & Esc & "&d@ " & Esc & "]", design.Result)
+        Assert.Contains(Esc & "[AB  " & Esc & "&dD  " & Esc & "]" & Esc & "&a14c3R" & Esc & "&dD     " & Esc & "&d@", design.Result)
     End Sub
 
 End Class

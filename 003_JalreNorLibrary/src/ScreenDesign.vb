@@ -310,8 +310,7 @@ Public Class ScreenDesign
 
             aliasPos = X
             If mOverlap AndAlso aliasOverlapRemaining = 0 Then
-                'advance to next text
-                index += 1
+                'ConsumeAliasOverlap has already advanced index to the next text
                 nextItem = FormToGenerate.ScreenItems.Item(index)
                 mOverlap = Me.CheckOverlappingText(nextItem, index, firstLineNumber, firstCursorPosition)
                 If mOverlap Then aliasOverlapRemaining = nextItem.FormText.Text.Length
@@ -375,7 +374,7 @@ Public Class ScreenDesign
                     aliasPos = 0
                     fieldLengthProcessed = False
                 Loop
-            Loop While mOverlap
+            Loop While mOverlap AndAlso fieldLengthRemaining > 0
 
             If mOverlap Then mOverlap = False
 
@@ -1725,9 +1724,13 @@ Public Class ScreenDesign
                 Else
                     currPosition += 4
                 End If
-            ElseIf dataArray(currPosition + 1) = mFieldStart OrElse dataArray(currPosition + 1) = mXmitFieldStart Then
-                ' Not consumed, so the caller reads the field from this escape.
+            ElseIf dataArray(currPosition + 1) = mFieldStart OrElse dataArray(currPosition + 1) = mXmitFieldStart _
+                OrElse dataArray(currPosition + 1) = mFieldEnd Then
+                ' Not consumed, so the caller reads the field, or refuses the field end, from this escape.
                 endOfText = True
+            Else
+                ' Any other sequence takes no column and is passed over.
+                currPosition += 1
             End If
         End If
 
