@@ -92,7 +92,7 @@ Public Class ScreenDesign
     Private mPunctuation As String = "[!$%&*\-+=|\\<>?/@;#]"
     Private mMatch As Match
     Private mrxAlpha As New Regex("[\w]")
-    Private mrxFiller As New Regex("\s\.")
+    Private mrxFiller As New Regex("[^ .]")
     ''' <summary>
     ''' Starts as '.', and GenerateDesign switches it to a space when the registry setting turns
     ''' dots off. It is never switched back on this instance.
