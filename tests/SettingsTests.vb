@@ -249,4 +249,36 @@ Public Class SettingsTests
         Assert.Equal(String.Empty, keys(1).Label1)
     End Sub
 
+    ''' <summary>
+    ''' A new RegistryData has its attributes, so it can be checked and saved with all its options,
+    ''' a negative number too; deleting it, even twice, goes back to the settings file's options.
+    ''' </summary>
+    <Fact>
+    Public Sub NewRegistryDataSavesEveryOptionAndDeleteGoesBackToTheSettings()
+        Dim home As String = TestHome
+        Dim original As RegistryData = RegistryData.GetRegistryData
+        Try
+            Dim data As RegistryData = RegistryData.NewRegistryData
+            Assert.True(data.IsValid)
+            Assert.True(data.IsDirty)
+            data.MRUFileList = 6
+            data.BELTEVANTraceLevel = -1
+            Dim stored As RegistryData = RegistryData.GetRegistryData
+            SetOptions(stored, data, True)
+            stored.Save()
+            data.Save()
+            Assert.Equal(OptionValues(data), OptionValues(RegistryData.GetRegistryData))
+            RegistryFunctions.SetShortAttribute("RegistryData", "BELTEVAN_Trace_Level", -2S)
+            Assert.Equal(-2, RegistryData.GetRegistryData.BELTEVANTraceLevel)
+            RegistryData.DeleteRegistryData()
+            RegistryData.DeleteRegistryData()
+            Dim defaults As RegistryData = RegistryData.GetRegistryData
+            Assert.Equal("4,0", defaults.MRUFileList & "," & defaults.BELTEVANTraceLevel)
+        Finally
+            Dim options As RegistryData = RegistryData.GetRegistryData
+            SetOptions(options, original, False)
+            options.Save()
+        End Try
+    End Sub
+
 End Class

@@ -264,6 +264,10 @@ Imports JalreNor.Library.Security
 
         mBELTEVANLibraryVersion = lFunctions.GetLibraryVersion
 
+        mfieldattributes = DefaultFieldAttribute.NewDefaultFieldAttribute()
+        merrorattributes = DefaultErrorAttribute.NewDefaultErrorAttribute()
+        mwindowattributes = DefaultWindowAttribute.NewDefaultWindowAttribute()
+
         ValidationRules.CheckRules()
     End Sub
     '=========  Fetch Data Portal Method =======================
@@ -388,9 +392,9 @@ Imports JalreNor.Library.Security
     End Sub
     Private Sub AddChildren()
 
-        mfieldattributes.Update(mTransferToRegistry)
-        merrorattributes.Update(mTransferToRegistry)
-        mwindowattributes.Update(mTransferToRegistry)
+        mfieldattributes.Update(True)
+        merrorattributes.Update(True)
+        mwindowattributes.Update(True)
 
     End Sub
     Private Sub ModifyChildren()
@@ -402,16 +406,17 @@ Imports JalreNor.Library.Security
     End Sub
     Protected Overrides Sub DataPortal_DeleteSelf()
 
-        DataPortal_Delete()
+        DataPortal_Delete(New Criteria)
 
     End Sub
     '=========  Delete Data Portal Method =======================
-    Private Sub DataPortal_Delete()
+    Private Sub DataPortal_Delete(ByVal criteria As Criteria)
 
         Try
-            merrorattributes.Delete()
-            mfieldattributes.Delete()
-            mwindowattributes.Delete()
+            If mfieldattributes Is Nothing Then FetchChildren()
+            merrorattributes.DeleteSelf()
+            mfieldattributes.DeleteSelf()
+            mwindowattributes.DeleteSelf()
 
             RegistryFunctions.SetStringAttribute("RegistryData", "MRU_File_List", String.Empty)
             RegistryFunctions.SetBooleanAttribute("RegistryData", "XML_File_Backup", False)

@@ -97,7 +97,10 @@ Public Module RegistryFunctions
         If Value.Length > 0 Then
             SaveSetting(Application, Section, Key, Value)
         Else
-            DeleteSetting(Application, Section, Key)
+            Try
+                DeleteSetting(Application, Section, Key)
+            Catch ex As Exception
+            End Try
         End If
 
     End Sub
@@ -126,7 +129,7 @@ Public Module RegistryFunctions
             Application = My.Application.Info.ProductName
         End If
 
-        If Value > 0 Then
+        If Value <> 0 Then
             SaveSetting(Application, Section, Key, Value.ToString)
         Else
             Try
@@ -143,7 +146,7 @@ Public Module RegistryFunctions
             Application = My.Application.Info.ProductName
         End If
 
-        If Value > 0 Then
+        If Value <> 0 Then
             SaveSetting(Application, Section, Key, Value.ToString)
         Else
             Try
