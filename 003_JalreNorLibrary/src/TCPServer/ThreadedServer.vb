@@ -14,7 +14,7 @@ Namespace TCPServer
         Public isRunning As Boolean
         Public LocalPort As Int32 = 1000
         Public listener As TcpListener
-        Public Clients As New Hashtable
+        Public Clients As Hashtable = Hashtable.Synchronized(New Hashtable)
         Public ServerThread As Thread
 
 #Region " Fire Events "
@@ -46,8 +46,9 @@ Namespace TCPServer
             'Close Clients connection if connected or disconnect them
 
             Dim ClientObject As ThreadedClient
-            ' A copy is enumerated, because each closed client's own thread removes it from Clients.
-            For Each Details As DictionaryEntry In New Hashtable(Clients)
+            ' A copy, taken under the table's lock, is enumerated, because each closed client's own
+            ' thread removes it from Clients.
+            For Each Details As DictionaryEntry In CType(Clients.Clone, Hashtable)
 
                 ClientObject = Details.Value
 
@@ -227,9 +228,10 @@ Namespace TCPServer
                         End If
 
                         msg = ""
-                    Catch Ex As SocketException
+                    Catch Ex As Exception When TypeOf Ex Is SocketException OrElse TypeOf Ex Is System.IO.IOException
                         'Server Shutdown- Blocking call cancelled
                         'Client Closed the connection
+                        Connected = False
                     Catch Ex As Exception
                     End Try
                 Loop
@@ -278,17 +280,20 @@ Namespace TCPServer
 
             ' The file length is read once at the start. Each pass sends at most SendBufferSize +
             ' 1 bytes.
-            Do While bytesNow < tempFInfo.Length
-                Dim bytesRead As Integer
-                bytesRead = tempFile.Read(tempData, 0, tempData.Length)
-                tempNetStream.Write(tempData, 0, bytesRead)
-                bytesNow = bytesNow + bytesRead
+            Try
+                Do While bytesNow < tempFInfo.Length
+                    Dim bytesRead As Integer
+                    bytesRead = tempFile.Read(tempData, 0, tempData.Length)
+                    tempNetStream.Write(tempData, 0, bytesRead)
+                    bytesNow = bytesNow + bytesRead
+                    tempNetStream.Flush()
+                Loop
                 tempNetStream.Flush()
-            Loop
-            tempNetStream.Flush()
-            tempFile.Close()
-            fileReader.Close()
-            tempFile.Dispose()
+            Finally
+                tempFile.Close()
+                fileReader.Close()
+                tempFile.Dispose()
+            End Try
 
         End Sub
 
