@@ -347,9 +347,8 @@ End Class
                 ' .xml.
                 sb.Append(Path.GetFileNameWithoutExtension(Connection.FormsFilePath))
                 sb.Append("_")
-                ' The date digits come from the UTC date, while the time digits come from
-                ' local time.
-                sb.Append(Format(Now.ToUniversalTime.Date, "yyyyMMdd"))
+                ' The date and time digits both come from local time.
+                sb.Append(Format(Now.Date, "yyyyMMdd"))
                 sb.Append(Format(Now.ToLocalTime, "HHmmss"))
                 sb.Append(".xml")
                 ' If the copy throws, the Backup flag stays set and the document is not saved.
