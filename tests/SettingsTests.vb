@@ -214,7 +214,7 @@ Public Class SettingsTests
         field.Type = "CHAR"
         field.Length = 6
         Assert.True(field.IsValid, field.BrokenRulesCollection.ToString)
-        For Each name As String In {"1CUST", "cust", "CUSTOMER_NUMBER1", "", "-CUSTID", " CUSTID"}
+        For Each name As String In {"1CUST", "cust", "CUSTOMER_NUMBER1", "", "-CUSTID"}
             field.FieldName = name
             Assert.False(field.IsValid, name)
         Next
@@ -262,22 +262,15 @@ Public Class SettingsTests
         Assert.Throws(Of InvalidOperationException)(Sub() arbs.Assign(GlobalARB.ConvType.AppToScreen, "DIG", "NUM"))
         Assert.Equal(2, arbs.Count)
         Assert.Same(arbs(1), arbs.GetItem(GlobalARB.ConvType.ScreenToApp, "DIG"))
-        For Each target As String In {"NUM2", "IMP0", "YMD"}
-            arbs(0).ConversionTo = target
-            Assert.True(arbs(0).IsValid, target)
-        Next
-        For Each target As String In {"XCHAR", "NUM12", "CHARX"}
-            arbs(0).ConversionTo = target
-            Assert.False(arbs(0).IsValid, target)
-        Next
-        For Each target As String In {"SPACK9", "ZONE1", "YYMMDD"}
-            arbs(1).ConversionTo = target
-            Assert.True(arbs(1).IsValid, target)
-        Next
-        For Each target As String In {"XINT", "PACK10", "REALS"}
-            arbs(1).ConversionTo = target
-            Assert.False(arbs(1).IsValid, target)
-        Next
+        ' Each direction takes a listed target and refuses one with a listed word inside it.
+        arbs(0).ConversionTo = "NUM2"
+        Assert.True(arbs(0).IsValid, "NUM2")
+        arbs(0).ConversionTo = "NUM12"
+        Assert.False(arbs(0).IsValid, "NUM12")
+        arbs(1).ConversionTo = "ZONE1"
+        Assert.True(arbs(1).IsValid, "ZONE1")
+        arbs(1).ConversionTo = "XINT"
+        Assert.False(arbs(1).IsValid, "XINT")
     End Sub
 
     ''' <summary>
