@@ -175,12 +175,9 @@ Public Class FormARB
 
     End Function
 
-    ''' <summary>
-    ''' The fourth argument is stored as Id, not Length.
-    ''' </summary>
-    Friend Shared Function NewFormARB(ByVal SequenceNo As Integer, ByVal ARBType As String, ByVal FieldName As String, ByVal length As Short) As FormARB
+    Friend Shared Function NewFormARB(ByVal SequenceNo As Integer, ByVal ARBType As String, ByVal FieldName As String, ByVal ID As Short) As FormARB
 
-        Return New FormARB(SequenceNo, ARBType, FieldName, length)
+        Return New FormARB(SequenceNo, ARBType, FieldName, ID)
 
     End Function
     Friend Shared Function NewFormARB(ByVal Name As String) As FormARB
