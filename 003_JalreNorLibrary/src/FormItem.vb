@@ -85,8 +85,7 @@ Imports Csla
     ReadOnly Property GetBrokenRules() As String
         Get
 
-            Dim sb As New StringBuilder()
-            Dim result As StringBuilder = sb
+            Dim result As New StringBuilder()
             If Not MyBase.IsValid Then
                 result.Append(mFormField.Name & ", " & Me.BrokenRulesCollection(0).Description)
             End If
@@ -124,9 +123,7 @@ Imports Csla
     ''' Text items take no alias, and design mode is always off for them.
     ''' </summary>
     Friend Shared Function NewTextItem(ByVal X As Short, ByVal Y As Short) As FormItem
-        Dim ItemType As String = String.Empty
-        Dim DesignMode As Boolean = False
-        Return New FormItem(X, Y, "T", ItemType, DesignMode)
+        Return New FormItem(X, Y, "T", String.Empty, False)
     End Function
     Friend Shared Function NewFieldItem(ByVal X As Short, ByVal Y As Short, ByVal [Alias] As String, ByVal DesignMode As Boolean) As FormItem
         Return New FormItem(X, Y, "F", [Alias], DesignMode)
@@ -193,7 +190,7 @@ Imports Csla
     End Sub
     Friend Sub Insert(ByVal node As System.Xml.XmlNode, ByVal document As System.Xml.XmlDocument, ByVal CreateDesignSection As Boolean)
         ' When a design section is requested, the item is written even if unchanged.
-        If Not IsDirty And CreateDesignSection = 0 Then Exit Sub
+        If Not IsDirty And Not CreateDesignSection Then Exit Sub
         ' Marked old before writing, so the next save goes through Update instead of inserting
         ' again.
         MarkOld()
