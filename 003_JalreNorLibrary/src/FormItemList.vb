@@ -25,21 +25,20 @@ Imports Csla
     End Function
 
     ''' <summary>
-    ''' The Boolean defaults of 0 mean False. In compile mode the duplicate check is skipped, so
-    ''' several fields can share one cell.
+    ''' In compile mode the duplicate check is skipped, so several fields can share one cell.
     ''' </summary>
-    Public Function AssignField(ByVal X As Short, ByVal Y As Short, Optional ByVal FieldName As String = "", Optional ByVal CompileMode As Boolean = 0, _
-                             Optional ByVal LogicallyDeleted As Boolean = 0, Optional ByVal DesignMode As Boolean = 0) As Integer
+    Public Function AssignField(ByVal X As Short, ByVal Y As Short, Optional ByVal [Alias] As String = "", Optional ByVal CompileMode As Boolean = False, _
+                             Optional ByVal LogicallyDeleted As Boolean = False, Optional ByVal DesignMode As Boolean = False) As Integer
         'Only add the field if it doesn't exist.  If the field exists and it was logically deleted then update it as not deleted.
-        If CompileMode = 0 Then
-            If Not Contains(X, Y, "F", LogicallyDeleted, FieldName) Then
-                Dim newItem As FormItem = FormItem.NewFieldItem(X, Y, FieldName, DesignMode)
+        If Not CompileMode Then
+            If Not Contains(X, Y, "F", LogicallyDeleted, [Alias]) Then
+                Dim newItem As FormItem = FormItem.NewFieldItem(X, Y, [Alias], DesignMode)
                 Me.Add(newItem)
             Else
                 Throw New InvalidOperationException("Form Item already assigned: " & "Row " & Y.ToString & " Column " & X.ToString)
             End If
         Else
-            Dim newItem As FormItem = FormItem.NewFieldItem(X, Y, FieldName, DesignMode)
+            Dim newItem As FormItem = FormItem.NewFieldItem(X, Y, [Alias], DesignMode)
             Me.Add(newItem)
         End If
 
