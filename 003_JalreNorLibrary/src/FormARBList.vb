@@ -115,8 +115,7 @@ Public Class FormARBList
         ' items are valid.
         For Each item As FormARB In Me
             If Not item.IsValid Then
-                Dim b As Csla.Validation.BrokenRulesCollection = item.BrokenRulesCollection
-                result = b.Item(0).Description
+                result = item.BrokenRulesCollection.Item(0).Description
                 Exit For
             End If
         Next
@@ -129,8 +128,8 @@ Public Class FormARBList
         Return New FormARBList
     End Function
 
-    Friend Shared Function GetFormARBList(ByVal node As XmlNode, ByVal Formfields As FormItemList) As FormARBList
-        Return New FormARBList(node, Formfields)
+    Friend Shared Function GetFormARBList(ByVal node As XmlNode, ByVal FormItems As FormItemList) As FormARBList
+        Return New FormARBList(node, FormItems)
     End Function
 
     Friend Shared Function GetFormARBList(ByVal node As XmlNode, ByVal Formfields As FormFieldList) As FormARBList
@@ -144,10 +143,10 @@ Public Class FormARBList
     End Sub
 
 
-    Private Sub New(ByVal node As XmlNode, ByVal Formfields As FormItemList)
+    Private Sub New(ByVal node As XmlNode, ByVal FormItems As FormItemList)
         ' force use of factory methods
         MarkAsChild()
-        Fetch(node, Formfields)
+        Fetch(node, FormItems)
     End Sub
 
     Private Sub New(ByVal node As XmlNode, ByVal formfields As FormFieldList)
@@ -159,7 +158,7 @@ Public Class FormARBList
 
 #Region " Data Access "
 
-    Private Sub Fetch(ByVal node As XmlNode, ByVal Formfields As FormItemList)
+    Private Sub Fetch(ByVal node As XmlNode, ByVal FormItems As FormItemList)
         ' avoid raising events during deserialization
         Me.RaiseListChangedEvents = False
 
@@ -171,7 +170,7 @@ Public Class FormARBList
 
         Dim child As XmlNode
         For Each child In ARBParent
-            Me.Add(FormARB.GetFormARB(child, Formfields))
+            Me.Add(FormARB.GetFormARB(child, FormItems))
         Next
 
         ' turn events back on
