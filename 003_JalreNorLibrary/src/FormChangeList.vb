@@ -55,12 +55,12 @@ Public Class FormChangeList
         ' The list is read-only, so that is lifted while loading and restored at the end.
         MyBase.IsReadOnly = False
 
-        Dim _FormarbFile As XmlDocument
-        _FormarbFile = New XmlDocument
-        Dim bLoaded As Boolean = ConnectionManager.GetConnection(_FormarbFile, DBFileTag)
+        Dim Document As XmlDocument
+        Document = New XmlDocument
+        Dim bLoaded As Boolean = ConnectionManager.GetConnection(Document, DBFileTag)
 
         ' loop through each FormChangeItems and load instances in our ChangeList
-        Dim xForms As XmlNodeList = _FormarbFile.SelectNodes("//forms/form")
+        Dim xForms As XmlNodeList = Document.SelectNodes("//forms/form")
         Dim xForm As XmlElement
         Dim xFormNode As XmlNode
         For Each xFormNode In xForms
@@ -81,7 +81,7 @@ Public Class FormChangeList
         ' turn events back on
         Me.RaiseListChangedEvents = True
 
-        _FormarbFile = Nothing
+        Document = Nothing
     End Sub
 
 
