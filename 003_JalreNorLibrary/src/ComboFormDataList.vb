@@ -25,10 +25,10 @@ Partial Public Class ComboFormDataList
         FormData = New FormDataInfo("$RETURN", "", "")
         Me.Add(FormData)
 
-        Dim m_XmlDocument As New XmlDocument
+        Dim Document As New XmlDocument
         ' When the connection is not open, the empty document stays in place, so the list
         ' holds only the four entries above.
-        Dim ConnectionExist As Boolean = ConnectionManager.GetConnection(m_XmlDocument, ConnectionName)
+        Dim ConnectionExist As Boolean = ConnectionManager.GetConnection(Document, ConnectionName)
 
         Dim NodeList As XmlNodeList
         Dim XPathString As String = String.Empty
@@ -44,7 +44,7 @@ Partial Public Class ComboFormDataList
         Else
             XPathString = "//forms/form"
         End If
-        NodeList = m_XmlDocument.SelectNodes(XPathString)
+        NodeList = Document.SelectNodes(XPathString)
 
         For Each node As XmlNode In NodeList
             Dim nodeElement As XmlElement = CType(node, XmlElement)
@@ -63,7 +63,7 @@ Partial Public Class ComboFormDataList
         Me.IsReadOnly = True
         MyBase.RaiseListChangedEvents = True
 
-        m_XmlDocument = Nothing
+        Document = Nothing
 
     End Sub
 #End Region
