@@ -13,17 +13,17 @@ Partial Public Class ComboFormDataList
 
         MyBase.RaiseListChangedEvents = False
         Me.IsReadOnly = False
-        Dim FormData As FormDataInfo
+        Dim item As FormDataInfo
 
         ' These four entries always come first, even when no file is open.
-        FormData = New FormDataInfo("$END", "", "")
-        Me.Add(FormData)
-        FormData = New FormDataInfo("$HEAD", "", "")
-        Me.Add(FormData)
-        FormData = New FormDataInfo("$REFRESH", "", "")
-        Me.Add(FormData)
-        FormData = New FormDataInfo("$RETURN", "", "")
-        Me.Add(FormData)
+        item = New FormDataInfo("$END", "", "")
+        Me.Add(item)
+        item = New FormDataInfo("$HEAD", "", "")
+        Me.Add(item)
+        item = New FormDataInfo("$REFRESH", "", "")
+        Me.Add(item)
+        item = New FormDataInfo("$RETURN", "", "")
+        Me.Add(item)
 
         Dim Document As New XmlDocument
         ' When the connection is not open, the empty document stays in place, so the list
@@ -53,8 +53,8 @@ Partial Public Class ComboFormDataList
             If Not nodeElement.HasAttribute("logically_deleted") OrElse nodeElement.Attributes("logically_deleted").Value = "0" Then
                 If Not nodeElement.HasAttribute("change_pointer") Then
 
-                    FormData = New FormDataInfo(node)
-                    MyBase.Add(FormData)
+                    item = New FormDataInfo(node)
+                    MyBase.Add(item)
                 End If
             End If
         Next
