@@ -608,32 +608,32 @@ Public Class FormData
     Public Function RelateChildToParent(ByVal ParentID As Short) As Boolean
         Dim ParentForm As FormData = GetFormData(ParentID, False, False)
         Dim Counter As Integer = 0
-        Dim FormItem As FormItem
+        Dim ParentItem As FormItem
         ' Every item must have a parent item at the same X,Y. Text must match exactly. Fields must
         ' match alias, name, length and box. Any mismatch returns False and leaves ReproducedFrom
         ' unchanged. An empty item list returns True.
         For Each ChangedItem As FormItem In mfielditemlist
-            FormItem = ParentForm.ScreenItems.GetItem(ChangedItem.X, ChangedItem.Y)
-            If FormItem Is Nothing Then
+            ParentItem = ParentForm.ScreenItems.GetItem(ChangedItem.X, ChangedItem.Y)
+            If ParentItem Is Nothing Then
                 Return False
             End If
             If (ChangedItem.ItemType = "T") Then
                 'Text items - are they the same
-                If (ChangedItem.FormText.Text.Equals(FormItem.FormText.Text)) Then
+                If (ChangedItem.FormText.Text.Equals(ParentItem.FormText.Text)) Then
                     Continue For
                 Else
                     Return False
                 End If
             End If
             'Must have same alias and then Highlight, Inverse, Underline, Blink..
-            If ChangedItem.FormField.Alias.Equals(FormItem.FormField.Alias) Then
-                If Not (ChangedItem.FormField.Name.Equals(FormItem.FormField.Name)) Then
+            If ChangedItem.FormField.Alias.Equals(ParentItem.FormField.Alias) Then
+                If Not (ChangedItem.FormField.Name.Equals(ParentItem.FormField.Name)) Then
                     Return False
                 End If
-                If Not (ChangedItem.FormField.Length.Equals(FormItem.FormField.Length)) Then
+                If Not (ChangedItem.FormField.Length.Equals(ParentItem.FormField.Length)) Then
                     Return False
                 End If
-                If (ChangedItem.FormField.Box.Equals(FormItem.FormField.Box)) Then
+                If (ChangedItem.FormField.Box.Equals(ParentItem.FormField.Box)) Then
                     Continue For
                 End If
             End If
@@ -1216,11 +1216,11 @@ Public Class FormData
     ''' <remarks>Xmldocument can be found by going up from node through Parentnode 
     ''' discoRy 3 levels</remarks>
     Private Sub AddChildren(ByVal node As XmlNode, ByVal document As XmlDocument, ByVal CreateDesignSection As Boolean)
-        Dim FormNode As XmlNode
+        Dim ARBNode As XmlNode
         'FK list
-        Dim node1 As XmlNode = document.CreateElement("functionkeys")
-        mfunctionkeylist.Update(node1, document, Me, False)
-        node.AppendChild(node1)
+        Dim FunctionKeysNode As XmlNode = document.CreateElement("functionkeys")
+        mfunctionkeylist.Update(FunctionKeysNode, document, Me, False)
+        node.AppendChild(FunctionKeysNode)
 
         ' if no screen items then add dummy welcome text
         If mfielditemlist.Count = 0 And Me.IsNew Then
@@ -1234,28 +1234,28 @@ Public Class FormData
         mfielditemlist.Update(node, document, CreateDesignSection)
 
         'ARB
-        FormNode = document.CreateElement("arb")
-        mFormARBList.Update(FormNode, document)
-        node.AppendChild(FormNode)
+        ARBNode = document.CreateElement("arb")
+        mFormARBList.Update(ARBNode, document)
+        node.AppendChild(ARBNode)
     End Sub
 
     Private Sub ModifyChildren(ByVal node As XmlNode, ByVal document As XmlDocument)
         ' need to find children to modify ie delete and edit
-        Dim FormNode As XmlNode
+        Dim ARBNode As XmlNode
         'FK list
-        Dim node1 As XmlNode = node.SelectSingleNode("functionkeys")
-        mfunctionkeylist.Update(node1, document, Me, False)
+        Dim FunctionKeysNode As XmlNode = node.SelectSingleNode("functionkeys")
+        mfunctionkeylist.Update(FunctionKeysNode, document, Me, False)
         'field item list
         mfielditemlist.Update(node, document, False)
         'ARB
-        FormNode = node.SelectSingleNode("arb")
+        ARBNode = node.SelectSingleNode("arb")
         ' The ARB element is removed and rebuilt on every update, while function keys and items
         ' are updated in place. The form node must already have arb and functionkeys children, and
         ' Insert creates both.
-        node.RemoveChild(FormNode)
-        FormNode = document.CreateElement("arb")
-        mFormARBList.Update(FormNode, document)
-        node.AppendChild(FormNode)
+        node.RemoveChild(ARBNode)
+        ARBNode = document.CreateElement("arb")
+        mFormARBList.Update(ARBNode, document)
+        node.AppendChild(ARBNode)
     End Sub
 
 #End Region
@@ -1272,11 +1272,11 @@ Public Class FormData
         Try
             Dim Result As Boolean = ConnectionManager.GetConnection(Document, "FormsFile")
 
-            Dim FormNodes As XmlNode
+            Dim FormNode As XmlNode
             Dim NodesExpression As String = String.Empty
             ' With a change alias, only the design node carrying that change_alias is removed.
             ' Otherwise the form node with that id is removed from the forms section. Only the
-            ' first match is removed. When nothing matches, FormNodes is Nothing and the next step
+            ' first match is removed. When nothing matches, FormNode is Nothing and the next step
             ' throws NullReferenceException.
             If Not String.IsNullOrEmpty(criteria.ChangeAlias) Then
                 ' The alias is placed inside single quotes in the XPath, so an alias containing a
@@ -1285,10 +1285,10 @@ Public Class FormData
             Else
                 NodesExpression = "beltevan/forms/form[@id=" & criteria.Id.ToString & "]"
             End If
-            FormNodes = Document.SelectSingleNode(NodesExpression)
+            FormNode = Document.SelectSingleNode(NodesExpression)
 
             'Get the parent and remove the child
-            FormNodes.ParentNode.RemoveChild(FormNodes)
+            FormNode.ParentNode.RemoveChild(FormNode)
 
             'Finally save the document.
             Document.Save(ConnectionManager.GetFilePath("FormsFile"))

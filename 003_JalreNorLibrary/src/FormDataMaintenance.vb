@@ -907,21 +907,21 @@ Imports Csla.Validation
 
     Private Sub ModifyChildren(ByVal node As System.Xml.XmlNode, ByVal document As System.Xml.XmlDocument)
         'Function keys
-        Dim NewNode As System.Xml.XmlNode = node.SelectSingleNode("functionkeys")
+        Dim FunctionKeysNode As System.Xml.XmlNode = node.SelectSingleNode("functionkeys")
         ' Function keys are updated in place, which relies on the form already having a
         ' functionkeys child.
-        mfunctionkeylist.Update(NewNode, document, Me, False)
+        mfunctionkeylist.Update(FunctionKeysNode, document, Me, False)
 
         mfieldlist.Update(node, document, Me)
-        NewNode = node.SelectSingleNode("arb")
-        If Not NewNode Is Nothing Then
+        Dim ARBNode As System.Xml.XmlNode = node.SelectSingleNode("arb")
+        If Not ARBNode Is Nothing Then
             ' The arb element is removed and recreated, so it always ends up as the last child
             ' of the form node.
-            node.RemoveChild(NewNode)
+            node.RemoveChild(ARBNode)
         End If
-        NewNode = document.CreateElement("arb")
-        mFormARBList.Update(NewNode, document)
-        node.AppendChild(NewNode)
+        ARBNode = document.CreateElement("arb")
+        mFormARBList.Update(ARBNode, document)
+        node.AppendChild(ARBNode)
     End Sub
 
 #End Region
