@@ -1116,7 +1116,7 @@ Public Class FormData
                             ' The alias must be generated before it is written into the attribute
                             ' on the next line.
                             SetChangeAlias()
-                            XMLFunctions.SetAttribute(CType(node, XmlElement), Document, "change_pointer", mchangeAlias)
+                            XMLFunctions.SetAttribute(node, Document, "change_pointer", mchangeAlias)
                         End If
                         Exit For
                     End If
@@ -1168,9 +1168,6 @@ Public Class FormData
     ''' each object doing an update is responsible for it's own data
     ''' it is NOT the Form node containing the object</remarks>
     Private Overloads Sub ExecuteUpdate(ByVal node As XmlNode, ByVal document As XmlDocument)
-        Dim FormNode As XmlNode
-
-        FormNode = node
         XMLFunctions.SetAttribute(node, document, "id", mid.ToString)
         XMLFunctions.SetAttribute(node, document, "name", mname)
         XMLFunctions.SetAttribute(node, document, "repeat", mrepeat)
@@ -1188,8 +1185,6 @@ Public Class FormData
         XMLFunctions.SetAttribute(node, document, "change_alias", mchangeAlias)
         XMLFunctions.SetAttribute(node, document, "fields_in_form", mfieldsInForm.ToString)
         XMLFunctions.SetAttribute(node, document, "form_buffer_length", mformBufferLength.ToString)
-
-        FormNode = Nothing
     End Sub
 
     Private Overloads Sub UpdateChildren(ByVal node As XmlNode, ByVal document As XmlDocument, Optional ByVal CreateDesignSection As Boolean = False)

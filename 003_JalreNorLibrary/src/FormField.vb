@@ -626,8 +626,6 @@ Public Class FormField
     Private mFieldNameLen As Byte = 15
 
     Private Sub FetchObject(ByVal node As XmlNode)
-        Dim fieldnode As XmlNode = node
-
         mx = XMLFunctions.GetShort(node, "x")
         my = XMLFunctions.GetShort(node, "y")
         mtype = XMLFunctions.GetString(node, "type")
@@ -665,7 +663,6 @@ Public Class FormField
         ' change.
         moldID = mid
         moldName = mname
-        fieldnode = Nothing
 
         ' An empty or absent alias falls back to the name. This matches the writers, which omit or
         ' blank the alias when it equals the name. For example, name "CUST" with no alias
@@ -746,7 +743,7 @@ Public Class FormField
 
     Friend Sub Update(ByVal node As XmlNode, ByVal document As XmlDocument)
         If Not IsDirty Then Return
-        Dim selectionString As String = "descendant::field[@id='" & moldID.ToString & "' and @name=" & FormDataList.XPathLiteral(moldName) & "]"
+        Dim selectionString As String
         'so field rename of an unsaved field will be saved properly
         If moldName.Length > 0 Then
             ' Matches on the identity last read or written, not on the current Id and Name.
