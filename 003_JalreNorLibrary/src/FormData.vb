@@ -679,7 +679,7 @@ Public Class FormData
         ValidationRules.AddRule(AddressOf CommonRules.StringMaxLength, _
                                 New CommonRules.MaxLengthRuleArgs("Repeat", 1))
         ValidationRules.AddRule(AddressOf CommonRules.RegExMatch, _
-                                New CommonRules.RegExRuleArgs("Repeat", "N|A|R"))
+                                New CommonRules.RegExRuleArgs("Repeat", CustomRules.RegExConsts.RepeatOption))
 
         'Next_option
         ValidationRules.AddRule(AddressOf CommonRules.StringRequired, "NextOption")
@@ -688,7 +688,7 @@ Public Class FormData
         ValidationRules.AddRule(AddressOf CommonRules.StringMaxLength, _
                                 New CommonRules.MaxLengthRuleArgs("NextOption", 1))
         ValidationRules.AddRule(AddressOf CommonRules.RegExMatch, _
-                                New CommonRules.RegExRuleArgs("NextOption", "C|A|F"))
+                                New CommonRules.RegExRuleArgs("NextOption", CustomRules.RegExConsts.NextOption))
 
         'Next Form
         ValidationRules.AddRule(AddressOf CommonRules.StringRequired, "NextForm")

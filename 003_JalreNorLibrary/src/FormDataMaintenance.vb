@@ -445,10 +445,10 @@ Imports Csla.Validation
                     ' Substring throw ArgumentOutOfRangeException.
                     sType = item.Type.Substring(0, 3) & "n"
             End Select
-            ' The first global entry with ConversionWay 0 whose ConversionFrom matches wins.
+            ' The first global entry with ConversionWay ScreenToApp whose ConversionFrom matches wins.
             ' With no match the conversion stays "CHAR".
             For Each arbItem As GlobalARB In gd.Globalarblist
-                If arbItem.ConversionWay = 0 Then
+                If arbItem.ConversionWay = GlobalARB.ConvType.ScreenToApp Then
                     If sType = arbItem.ConversionFrom Then
                         conversion = arbItem.ConversionTo
                         Exit For
@@ -493,11 +493,11 @@ Imports Csla.Validation
         ValidationRules.AddRule(AddressOf CommonRules.StringMaxLength, New CommonRules.MaxLengthRuleArgs("Repeat", 1))
         ' RegExMatch is not anchored. Together with the one-character maximum above, only N, A
         ' or R pass.
-        ValidationRules.AddRule(AddressOf CommonRules.RegExMatch, New CommonRules.RegExRuleArgs("Repeat", "N|A|R"))
+        ValidationRules.AddRule(AddressOf CommonRules.RegExMatch, New CommonRules.RegExRuleArgs("Repeat", CustomRules.RegExConsts.RepeatOption))
         ValidationRules.AddRule(AddressOf CommonRules.StringRequired, "NextOption")
         ValidationRules.AddRule(AddressOf CommonRules.StringMaxLength, New CommonRules.MaxLengthRuleArgs("NextOption", 1))
         ' As for Repeat, only C, A or F pass.
-        ValidationRules.AddRule(AddressOf CommonRules.RegExMatch, New CommonRules.RegExRuleArgs("NextOption", "C|A|F"))
+        ValidationRules.AddRule(AddressOf CommonRules.RegExMatch, New CommonRules.RegExRuleArgs("NextOption", CustomRules.RegExConsts.NextOption))
         ValidationRules.AddRule(AddressOf CommonRules.StringRequired, "NextForm")
         ValidationRules.AddRule(AddressOf CustomRules.CheckValidName, "NextForm")
         MyBase.AddBusinessRules()

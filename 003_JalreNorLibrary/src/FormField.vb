@@ -484,7 +484,7 @@ Public Class FormField
                 End If
                 For Each ProcessSpecReference As ProcessingSpecification In mprocspeclist
                     If Not ProcessSpecReference.IsValid Then
-                        .Append(ProcessSpecReference.BrokenRulesCollection(0).Description & ChrW(13) & ChrW(10))
+                        .Append(ProcessSpecReference.BrokenRulesCollection(0).Description & ControlChars.CrLf)
                     End If
                 Next
                 Return .ToString()
@@ -566,7 +566,7 @@ Public Class FormField
         ' Only a single-character alias outside the listed punctuation and digits becomes the
         ' name, upper-cased. For example, "a" gives the name "A", while "#" or "cust" leaves the
         ' name empty. A Nothing alias throws on Length.
-        If [Alias].Length() = 1 AndAlso System.Text.RegularExpressions.Regex.IsMatch([Alias], "[_!$%&*\-+=|\\<>?/@;#0-9]") = False Then
+        If [Alias].Length() = 1 AndAlso System.Text.RegularExpressions.Regex.IsMatch([Alias], CustomRules.RegExConsts.PunctuationChars) = False Then
             mname = [Alias].ToUpper
         End If
         malias = [Alias]
@@ -590,7 +590,7 @@ Public Class FormField
         ' Unlike the other constructor, any alias longer than one character becomes the name. For
         ' example, "cust" gives "CUST", and "a" gives "A", but "#" leaves the name empty. An empty
         ' alias gives an empty name.
-        If [Alias].Length() > 1 OrElse System.Text.RegularExpressions.Regex.IsMatch([Alias], "[_!$%&*\-+=|\\<>?/@;#0-9]") = False Then
+        If [Alias].Length() > 1 OrElse System.Text.RegularExpressions.Regex.IsMatch([Alias], CustomRules.RegExConsts.PunctuationChars) = False Then
             mname = [Alias].ToUpper
         End If
         malias = [Alias]
