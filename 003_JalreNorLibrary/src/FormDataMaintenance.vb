@@ -602,7 +602,7 @@ Imports Csla.Validation
     End Sub
 
     Private Sub CopyDataFromForm(ByVal ID As Integer)
-        Dim RefS As FormData = FormData.GetFormData(CShort(ID), False, False)
+        FormData.GetFormData(CShort(ID), False, False)
     End Sub
 
     Private Overloads Sub DataPortal_Fetch(ByVal criteria As Criteria)
@@ -702,8 +702,8 @@ Imports Csla.Validation
             ' Any insert marks the whole design as not compiled.
             gd.Compiled = "0"
             Dim XPath As String = "beltevan/forms/form[@id=" & mid.ToString & "]"
-            Dim nodeE As Xml.XmlNode = doc.SelectSingleNode(XPath)
-            If nodeE Is Nothing Then
+            Dim FormNode As Xml.XmlNode = doc.SelectSingleNode(XPath)
+            If FormNode Is Nothing Then
                 Dim parent As Xml.XmlNode = doc.SelectSingleNode("beltevan/forms")
                 ' Relies on the document already having an beltevan root. Only the forms and design
                 ' elements are created when absent.
@@ -713,13 +713,13 @@ Imports Csla.Validation
                     parent.AppendChild(elem)
                     parent = doc.SelectSingleNode("beltevan/forms")
                 End If
-                nodeE = doc.CreateElement("form")
+                FormNode = doc.CreateElement("form")
 
-                ExecuteInsert(nodeE, doc)
+                ExecuteInsert(FormNode, doc)
                 Dim nodechild As Xml.XmlNode = doc.CreateElement("functionkeys")
-                nodeE.AppendChild(nodechild)
+                FormNode.AppendChild(nodechild)
                 nodechild = doc.CreateElement("arb")
-                nodeE.AppendChild(nodechild)
+                FormNode.AppendChild(nodechild)
                 ' The alias is created only when this branch runs. If a run-time entry with
                 ' this id already exists, the design entry is written with whatever alias the
                 ' object holds, possibly empty.
@@ -729,20 +729,20 @@ Imports Csla.Validation
                 ' The run-time entry gets the design alias as its change_pointer and an empty
                 ' change_alias. The design entry written below carries the same alias as its
                 ' change_alias, which links the two.
-                XMLFunctions.SetAttribute(nodeE, doc, "change_pointer", mchangeAlias)
-                XMLFunctions.SetAttribute(nodeE, doc, "change_alias", String.Empty)
-                parent.AppendChild(nodeE)
+                XMLFunctions.SetAttribute(FormNode, doc, "change_pointer", mchangeAlias)
+                XMLFunctions.SetAttribute(FormNode, doc, "change_alias", String.Empty)
+                parent.AppendChild(FormNode)
                 XPath = "beltevan/global"
-                Dim parentG As Xml.XmlNode = doc.SelectSingleNode(XPath)
+                Dim GlobalNode As Xml.XmlNode = doc.SelectSingleNode(XPath)
                 ' Written only when the run-time entry is created. num_forms then equals the
                 ' new id.
-                XMLFunctions.SetAttribute(parentG, doc, "num_forms", mid.ToString)
-                XMLFunctions.SetAttribute(parentG, doc, "compiled", "0")
+                XMLFunctions.SetAttribute(GlobalNode, doc, "num_forms", mid.ToString)
+                XMLFunctions.SetAttribute(GlobalNode, doc, "compiled", "0")
                 ' The first form ever inserted becomes the first form, both in GlobalData and
                 ' in the file.
                 If gd.FirstForm.Length = 0 Then
                     gd.FirstForm = mname
-                    XMLFunctions.SetAttribute(parentG, doc, "first_form", mname)
+                    XMLFunctions.SetAttribute(GlobalNode, doc, "first_form", mname)
                 End If
             End If
             Dim node As Xml.XmlNode = doc.CreateElement("form")
@@ -800,7 +800,7 @@ Imports Csla.Validation
         Try
 
             Dim result As Boolean = ConnectionManager.GetConnection(doc, "FormsFile")
-            Dim nodeg As Xml.XmlNode
+            Dim GlobalNode As Xml.XmlNode
 
             ' Each update keeps history. The stored form is cloned under a new dated alias.
             ' When the stored version already has an alias, its change_pointer is set to the
@@ -830,9 +830,9 @@ Imports Csla.Validation
             End If
             UpdateChildren(node, doc)
             XPath = "beltevan/global"
-            nodeg = doc.SelectSingleNode(XPath)
+            GlobalNode = doc.SelectSingleNode(XPath)
             ' Every update also marks the design as not compiled.
-            XMLFunctions.SetAttribute(nodeg, doc, "compiled", "0")
+            XMLFunctions.SetAttribute(GlobalNode, doc, "compiled", "0")
             ConnectionManager.SaveDocument("FormsFile")
             MarkOld()
         Catch ex As Exception
