@@ -364,9 +364,9 @@ Public Class FormText
   Private Sub ExecuteUpdate(ByVal node As XmlNode, ByVal document As XmlDocument)
     Dim textNode As XmlNode
     ' X = 5 and Y = 12 build descendant::text[@x=5 and @y=12], the text element at that cell.
-    Dim Str As String = "descendant::text[@x=" & mx.ToString & " and @y=" & my.ToString & "]"
+    Dim selectionString As String = "descendant::text[@x=" & mx.ToString & " and @y=" & my.ToString & "]"
 
-    textNode = node.SelectSingleNode(Str)
+    textNode = node.SelectSingleNode(selectionString)
 
     ' When no element matches, nothing is written, yet Update still calls MarkOld afterwards.
     If Not textNode Is Nothing Then SetAttributes(textNode, document)
@@ -417,8 +417,8 @@ Public Class FormText
     Dim xChildNode As XmlNode
     With node
       ' This is the same query as ExecuteUpdate, built from the current X and Y.
-      Dim str As String = "descendant::text[@x=" & mx.ToString & " and @y=" & my.ToString & "]"
-      xChildNode = .SelectSingleNode(str)
+      Dim selectionString As String = "descendant::text[@x=" & mx.ToString & " and @y=" & my.ToString & "]"
+      xChildNode = .SelectSingleNode(selectionString)
       ' With no match the document is left unchanged.
       If Not xChildNode Is Nothing Then
         .RemoveChild(xChildNode)
