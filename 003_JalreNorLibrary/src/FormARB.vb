@@ -346,21 +346,21 @@ Public Class FormARB
 
         If Not IsDirty Then Exit Sub
 
-        Dim temp As Xml.XmlNode
+        Dim newnode As Xml.XmlNode
 
         If mname = "FILLER" Then
-            temp = document.CreateElement("filler")
-            XMLFunctions.AddAttribute(temp, document, "length", mlength.ToString)
-            XMLFunctions.AddAttribute(temp, document, "old_name", moldname)
+            newnode = document.CreateElement("filler")
+            XMLFunctions.AddAttribute(newnode, document, "length", mlength.ToString)
+            XMLFunctions.AddAttribute(newnode, document, "old_name", moldname)
         Else
-            temp = document.CreateElement("field")
-            ExecuteInsert(temp, document)
+            newnode = document.CreateElement("field")
+            ExecuteInsert(newnode, document)
         End If
         MarkOld()
 
-        UpdateChildren(temp, document)
+        UpdateChildren(newnode, document)
 
-        node.AppendChild(temp)
+        node.AppendChild(newnode)
 
     End Sub
 
@@ -390,21 +390,21 @@ Public Class FormARB
     End Sub
 
     Private Sub ExecuteUpdate(ByVal node As Xml.XmlNode, ByVal document As Xml.XmlDocument)
-        Dim temp As Xml.XmlNode
+        Dim newnode As Xml.XmlNode
 
         If mname = "FILLER" Then
-            temp = document.CreateElement("filler")
-            XMLFunctions.AddAttribute(temp, document, "length", mlength.ToString)
-            XMLFunctions.AddAttribute(temp, document, "old_name", moldname)
+            newnode = document.CreateElement("filler")
+            XMLFunctions.AddAttribute(newnode, document, "length", mlength.ToString)
+            XMLFunctions.AddAttribute(newnode, document, "old_name", moldname)
         Else
-            temp = document.CreateElement("field")
-            ExecuteInsert(temp, document)
+            newnode = document.CreateElement("field")
+            ExecuteInsert(newnode, document)
         End If
         MarkOld()
 
-        UpdateChildren(temp, document)
+        UpdateChildren(newnode, document)
 
-        node.AppendChild(temp)
+        node.AppendChild(newnode)
 
     End Sub
 
