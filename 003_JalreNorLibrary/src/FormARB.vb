@@ -293,40 +293,34 @@ Public Class FormARB
     Private Sub FetchObject(ByVal node As Xml.XmlNode, ByVal formfields As FormFieldList)
         ' Load the object with data from the XML.
 
-        With node
-            If node.Name = "field" Then
-                mid = XMLFunctions.GetShort(node, "id")
-                mname = formfields.GetItem(mid).Name
-                mconvert = XMLFunctions.GetString(node, "convert")
-            Else
-                mid = 0
-                mname = "FILLER"
-                mconvert = "CHAR"
-                moldname = XMLFunctions.GetString(node, "old_name")
-            End If
-            mlength = XMLFunctions.GetInteger(node, "length")
-
-        End With
+        If node.Name = "field" Then
+            mid = XMLFunctions.GetShort(node, "id")
+            mname = formfields.GetItem(mid).Name
+            mconvert = XMLFunctions.GetString(node, "convert")
+        Else
+            mid = 0
+            mname = "FILLER"
+            mconvert = "CHAR"
+            moldname = XMLFunctions.GetString(node, "old_name")
+        End If
+        mlength = XMLFunctions.GetInteger(node, "length")
 
     End Sub
 
     Private Sub FetchObject(ByVal node As Xml.XmlNode, ByVal formitems As FormItemList)
         ' Load the object with data from the XML.
 
-        With node
-            If node.Name = "field" Then
-                mid = XMLFunctions.GetShort(node, "id")
-                mname = formitems.GetItem(mid).FormField.Name
-                mconvert = XMLFunctions.GetString(node, "convert")
-            Else
-                mid = 0
-                mname = "FILLER"
-                mconvert = "CHAR"
-                moldname = XMLFunctions.GetString(node, "old_name")
-            End If
-            mlength = XMLFunctions.GetInteger(node, "length")
-
-        End With
+        If node.Name = "field" Then
+            mid = XMLFunctions.GetShort(node, "id")
+            mname = formitems.GetItem(mid).FormField.Name
+            mconvert = XMLFunctions.GetString(node, "convert")
+        Else
+            mid = 0
+            mname = "FILLER"
+            mconvert = "CHAR"
+            moldname = XMLFunctions.GetString(node, "old_name")
+        End If
+        mlength = XMLFunctions.GetInteger(node, "length")
 
     End Sub
 

@@ -847,24 +847,22 @@ Imports Csla.Validation
     ''' insert and update stay as they are in the file.
     ''' </summary>
     Private Overloads Sub ExecuteUpdate(ByVal node As System.Xml.XmlNode, ByVal document As System.Xml.XmlDocument)
-        With node
-            XMLFunctions.SetAttribute(node, document, "id", mid.ToString)
-            XMLFunctions.SetAttribute(node, document, "name", mname)
-            XMLFunctions.SetAttribute(node, document, "repeat", mrepeat)
-            XMLFunctions.SetAttribute(node, document, "next_option", mnextOption)
-            XMLFunctions.SetAttribute(node, document, "next_form", mnextForm)
-            XMLFunctions.SetAttribute(node, document, "field_type_default", mfieldTypeDef)
-            XMLFunctions.SetAttribute(node, document, "data_type_default", mdataTypeDef)
-            XMLFunctions.SetAttribute(node, document, "reproduced_from", mreproducedFrom)
-            XMLFunctions.SetAttribute(node, document, "height", mheight.ToString)
-            XMLFunctions.SetAttribute(node, document, "width", mwidth.ToString)
-            XMLFunctions.SetAttribute(node, document, "max_field_id", mmaxFieldId.ToString)
-            XMLFunctions.SetAttribute(node, document, "comments", mcomments)
-            XMLFunctions.SetAttribute(node, document, "fields_in_form", mfieldsInForm.ToString)
-            XMLFunctions.SetAttribute(node, document, "form_buffer_length", mformBufferLength.ToString)
-            XMLFunctions.SetBooleanAttribute(node, document, "logically_deleted", mlogicallyDeleted)
+        XMLFunctions.SetAttribute(node, document, "id", mid.ToString)
+        XMLFunctions.SetAttribute(node, document, "name", mname)
+        XMLFunctions.SetAttribute(node, document, "repeat", mrepeat)
+        XMLFunctions.SetAttribute(node, document, "next_option", mnextOption)
+        XMLFunctions.SetAttribute(node, document, "next_form", mnextForm)
+        XMLFunctions.SetAttribute(node, document, "field_type_default", mfieldTypeDef)
+        XMLFunctions.SetAttribute(node, document, "data_type_default", mdataTypeDef)
+        XMLFunctions.SetAttribute(node, document, "reproduced_from", mreproducedFrom)
+        XMLFunctions.SetAttribute(node, document, "height", mheight.ToString)
+        XMLFunctions.SetAttribute(node, document, "width", mwidth.ToString)
+        XMLFunctions.SetAttribute(node, document, "max_field_id", mmaxFieldId.ToString)
+        XMLFunctions.SetAttribute(node, document, "comments", mcomments)
+        XMLFunctions.SetAttribute(node, document, "fields_in_form", mfieldsInForm.ToString)
+        XMLFunctions.SetAttribute(node, document, "form_buffer_length", mformBufferLength.ToString)
+        XMLFunctions.SetBooleanAttribute(node, document, "logically_deleted", mlogicallyDeleted)
 
-        End With
     End Sub
 
     Private Sub UpdateChildren(ByVal node As System.Xml.XmlNode, ByVal document As System.Xml.XmlDocument)

@@ -830,19 +830,16 @@ Public Class FormField
     End Sub
 
     Private Sub ExecuteDelete(ByVal node As XmlNode, ByVal document As XmlDocument)
-        With node
-            Dim fieldnode As XmlNode
-            Dim selectionString As String
-            ' Matches on the id last read or written, as Update does, not on the current Id. Only the
-            ' first match is removed. RemoveChild accepts only a direct child of node, so the
-            ' field element must sit directly under it. If no element matches, nothing is removed.
-            selectionString = "descendant::field[@id=" + moldID.ToString + "]"
-            fieldnode = node.SelectSingleNode(selectionString)
-            If Not fieldnode Is Nothing Then
-                node.RemoveChild(fieldnode)
-            End If
-
-        End With
+        Dim fieldnode As XmlNode
+        Dim selectionString As String
+        ' Matches on the id last read or written, as Update does, not on the current Id. Only the
+        ' first match is removed. RemoveChild accepts only a direct child of node, so the
+        ' field element must sit directly under it. If no element matches, nothing is removed.
+        selectionString = "descendant::field[@id=" + moldID.ToString + "]"
+        fieldnode = node.SelectSingleNode(selectionString)
+        If Not fieldnode Is Nothing Then
+            node.RemoveChild(fieldnode)
+        End If
 
 
     End Sub
