@@ -375,9 +375,9 @@ Public Class GlobalData
     ''' </summary>
     Public Function CopyGlobalData(Optional ByVal CompileMode As Boolean = False) As GlobalData
         Dim newglobaldata As GlobalData = GlobalData.NewGlobalData(CompileMode)
-        Dim iSI As Integer
-        Dim iSIi As Integer
-        Dim iSIi1 As Integer
+        Dim keyIndex As Integer
+        Dim fieldIndex As Integer
+        Dim arbIndex As Integer
         With newglobaldata
             .FirstForm = mfirstForm
             .WindowLine = mwindowLine
@@ -394,24 +394,24 @@ Public Class GlobalData
             .EZVXMLVersion = mEZVXMLVersion
             .SetPeltaDorVersion()
             If mfunctionkeylist.Count > 0 Then
-                For iSI = 0 To mfunctionkeylist.Count - 1
+                For keyIndex = 0 To mfunctionkeylist.Count - 1
                     ' Keys are numbered by position from 1, so the third entry becomes key 3. The
-                    ' labels are then set through index iSI, which relies on each Assign adding
+                    ' labels are then set through index keyIndex, which relies on each Assign adding
                     ' one entry at the end. CByte throws OverflowException beyond 255 entries.
-                    .Functionkeylist.Assign(CByte(iSI + 1))
-                    .Functionkeylist(iSI).Label1 = mfunctionkeylist(iSI).Label1
-                    .Functionkeylist(iSI).Label2 = mfunctionkeylist(iSI).Label2
+                    .Functionkeylist.Assign(CByte(keyIndex + 1))
+                    .Functionkeylist(keyIndex).Label1 = mfunctionkeylist(keyIndex).Label1
+                    .Functionkeylist(keyIndex).Label2 = mfunctionkeylist(keyIndex).Label2
                 Next
             End If
             If mglobalfieldlist.Count > 0 Then
-                For iSIi = 0 To mglobalfieldlist.Count - 1
-                    .Globalfieldlist.Assign(mglobalfieldlist(iSIi).FieldName, mglobalfieldlist(iSIi).Type, mglobalfieldlist(iSIi).Length, mglobalfieldlist(iSIi).Init)
+                For fieldIndex = 0 To mglobalfieldlist.Count - 1
+                    .Globalfieldlist.Assign(mglobalfieldlist(fieldIndex).FieldName, mglobalfieldlist(fieldIndex).Type, mglobalfieldlist(fieldIndex).Length, mglobalfieldlist(fieldIndex).Init)
                 Next
                 .NumSaveFields = CShort(mglobalfieldlist.Count)
             End If
             If mglobalarblist.Count > 0 Then
-                For iSIi1 = 0 To mglobalarblist.Count - 1
-                    .Globalarblist.Assign(CType(mglobalarblist(iSIi1).ConversionWay, GlobalARB.ConvType), mglobalarblist(iSIi1).ConversionFrom, mglobalarblist(iSIi1).ConversionTo)
+                For arbIndex = 0 To mglobalarblist.Count - 1
+                    .Globalarblist.Assign(CType(mglobalarblist(arbIndex).ConversionWay, GlobalARB.ConvType), mglobalarblist(arbIndex).ConversionFrom, mglobalarblist(arbIndex).ConversionTo)
                 Next
             End If
             .Errorattributes.Blink = merrorattributes.Blink
