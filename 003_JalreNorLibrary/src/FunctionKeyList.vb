@@ -106,9 +106,9 @@ Public Class FunctionKeyList
   End Function
 
   Public Sub CenterLabels()
-    Dim FuncKeys As FunctionKey
-    For Each FuncKeys In Me
-      FuncKeys.CenterFKey()
+    Dim FKey As FunctionKey
+    For Each FKey In Me
+      FKey.CenterFKey()
     Next
   End Sub
   ''' <summary>
@@ -184,15 +184,15 @@ Public Class FunctionKeyList
     ' blank 1, key 2, blanks 3 and 4, key 5, then blanks 6 to 8.
     Dim ListOfFKeys As XmlNodeList = node.SelectNodes(strFkeyPath)
     intCheck = 1
-    Dim bytNexSfkey As Byte
+    Dim bytNextFKey As Byte
     Dim ActNode As XmlNode
     Dim NewNode As XmlNode
 
     For Each ActNode In ListOfFKeys
       ' Find the next f-key after intcheck in the file.
-      bytNexSfkey = XMLFunctions.GetByte(ActNode, "num")
+      bytNextFKey = XMLFunctions.GetByte(ActNode, "num")
       ' Loop between intcheck and bytnextfkey, adding new fkeys.
-      For intCheck = intCheck To bytNexSfkey - 1
+      For intCheck = intCheck To bytNextFKey - 1
         ' Add a new fkey to the collection.
         NewNode = document.CreateElement("functionkey")
         ' Blank elements exist only to feed GetFunctionKey. They are never attached to the
