@@ -95,20 +95,19 @@ Public Class FunctionKey
   End Sub
   Private Function CenterFKeyLabel(ByVal value As String) As String
 
-    Dim rslt As New System.Text.StringBuilder
-    Dim half As Double = 0.0
-    Dim [rem] As Double = 0.0
+    Dim leading As Double = 0.0
+    Dim trailing As Double = 0.0
 
     ' get the length of the fkey
     value = value.Trim
     ' Surrounding spaces are trimmed first. Trailing padding is half the free space rounded away
     ' from zero, and leading padding is the rest. For "ABC": (8 - 3) / 2 = 2.5 rounds to 3
     ' trailing, and 8 - (3 + 3) = 2 leading, giving "  ABC   ".
-    [rem] = Math.Round((mFkeyLabelLen - value.Length) / 2, 0, MidpointRounding.AwayFromZero)
-    half = mFkeyLabelLen - ([rem] + value.Length)
+    trailing = Math.Round((mFkeyLabelLen - value.Length) / 2, 0, MidpointRounding.AwayFromZero)
+    leading = mFkeyLabelLen - (trailing + value.Length)
     ' A label longer than 8 characters after trimming gives a negative count, which pads nothing,
     ' so such a label is returned trimmed.
-    Return Space(Math.Max(CInt(half), 0)) & value & Space(Math.Max(CInt([rem]), 0))
+    Return Space(Math.Max(CInt(leading), 0)) & value & Space(Math.Max(CInt(trailing), 0))
   End Function
 
 #End Region
@@ -197,18 +196,13 @@ Public Class FunctionKey
   ''' <summary>
   ''' Populates object properties.
   ''' </summary>
-  Private Sub FetchObject(ByVal pNode As XmlNode)
-
-    ' Create the local node for retrieving the data
-    Dim node As XmlNode = pNode
+  Private Sub FetchObject(ByVal node As XmlNode)
 
     ' load data
     mfKeyNum = XMLFunctions.GetByte(node, "num")
     ' The fields are filled directly, so loading raises no PropertyHasChanged.
     mlabel1 = XMLFunctions.GetString(node, "label1")
     mlabel2 = XMLFunctions.GetString(node, "label2")
-
-    node = Nothing
   End Sub
 
   ''' <summary>
