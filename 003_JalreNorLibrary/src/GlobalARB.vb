@@ -256,7 +256,6 @@ Public Class GlobalARB
   End Sub
 
   Private Sub FetchObject(ByVal node As XmlNode)
-    Dim oNode As XmlNode = node
     ' The direction comes from the parent element name. Any parent other than screen_to_app loads
     ' as AppToScreen.
     If node.ParentNode.Name = "screen_to_app" Then
@@ -266,7 +265,6 @@ Public Class GlobalARB
     End If
     Me.mConvFrom = XMLFunctions.GetString(node, "from")
     Me.mConvTo = XMLFunctions.GetString(node, "to")
-    oNode = Nothing
   End Sub
 
   Private Sub FetchChildren(ByVal node As XmlNode)
