@@ -301,11 +301,11 @@ Imports JalreNor.Library.Security
         mMRUFileList = RegistryFunctions.GetInteger("RegistryData", "MRU_File_List")
         If mMRUFileList = 0 Then
             mTransferToRegistry = True
-            Dim mMRU As String = ConfigurationManager.AppSettings("mru_file_list")
-            If Not IsNumeric(mMRU) Then
+            Dim lMRU As String = ConfigurationManager.AppSettings("mru_file_list")
+            If Not IsNumeric(lMRU) Then
                 mMRUFileList = 4
             Else
-                mMRUFileList = CInt(mMRU)
+                mMRUFileList = CInt(lMRU)
             End If
         End If
 
