@@ -239,15 +239,15 @@ Public Class ErrorAttribute
     Private Sub Fetch(ByVal node As XmlNode)
 
         ' The descendant axis searches the whole subtree, not only direct children.
-        Dim parent As XmlNode
+        Dim element As XmlNode
         ' When several error_attribute elements exist below the node, the first in document
         ' order is used.
         Dim path As String = "descendant::error_attribute"
         ' Nothing when no error_attribute element exists. FetchObject then leaves all four
         ' values False.
-        parent = node.SelectSingleNode(path)
+        element = node.SelectSingleNode(path)
         'get the VO.
-        FetchObject(parent)
+        FetchObject(element)
 
         'mark as old
         MarkOld()
@@ -256,7 +256,7 @@ Public Class ErrorAttribute
         ValidationRules.CheckRules()
 
         'get the Child Collection
-        FetchChildren(parent)
+        FetchChildren(element)
 
     End Sub
     ''' <summary>
