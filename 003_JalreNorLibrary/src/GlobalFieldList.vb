@@ -91,9 +91,9 @@ Public Class GlobalFieldList
     End Sub
 
     Public Function GetItem(ByVal Name As String) As GlobalField
-        For Each Question As GlobalField In Me
-            If Question.FieldName.Equals(Name) Then
-                Return Question
+        For Each field As GlobalField In Me
+            If field.FieldName.Equals(Name) Then
+                Return field
             End If
         Next
         Return Nothing
@@ -156,19 +156,19 @@ Public Class GlobalFieldList
 
         Me.RaiseListChangedEvents = False
 
-        For Each Question As GlobalField In DeletedList
+        For Each field As GlobalField In DeletedList
 
-            Question.DeleteSelf(node, document)
+            field.DeleteSelf(node, document)
 
         Next
 
         Me.DeletedList.Clear()
 
-        For Each Question As GlobalField In Me
-            If Question.IsNew Then
-                Question.Insert(node, document, Parent)
+        For Each field As GlobalField In Me
+            If field.IsNew Then
+                field.Insert(node, document, Parent)
             Else
-                Question.Update(node, document, Parent)
+                field.Update(node, document, Parent)
             End If
         Next
 

@@ -43,9 +43,9 @@ Public Class ProcessingSpecificationList
     End Sub
 
     Public Function GetItem(ByVal LineNumber As Byte) As ProcessingSpecification
-        For Each Question As ProcessingSpecification In Me
-            If Question.LineNumber.Equals(LineNumber) Then
-                Return Question
+        For Each spec As ProcessingSpecification In Me
+            If spec.LineNumber.Equals(LineNumber) Then
+                Return spec
             End If
         Next
         Return Nothing
@@ -143,19 +143,19 @@ Public Class ProcessingSpecificationList
 
         Me.RaiseListChangedEvents = False
 
-        For Each Question As ProcessingSpecification In DeletedList
+        For Each spec As ProcessingSpecification In DeletedList
 
-            Question.DeleteSelf(node, document)
+            spec.DeleteSelf(node, document)
 
         Next
 
         Me.DeletedList.Clear()
 
-        For Each Question As ProcessingSpecification In Me
-            If Question.IsNew OrElse CreateDesignSection Then
-                Question.Insert(node, document, parent, CreateDesignSection)
+        For Each spec As ProcessingSpecification In Me
+            If spec.IsNew OrElse CreateDesignSection Then
+                spec.Insert(node, document, parent, CreateDesignSection)
             Else
-                Question.Update(node, document, parent)
+                spec.Update(node, document, parent)
             End If
 
         Next
