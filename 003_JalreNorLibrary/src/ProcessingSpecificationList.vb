@@ -58,10 +58,8 @@ Public Class ProcessingSpecificationList
     Public Overloads Sub Remove(ByVal LineNumber As Byte)
         For Each att As ProcessingSpecification In Me
             If att.LineNumber.Equals(LineNumber) Then
-                If att.LineNumber.Equals(LineNumber) Then
-                    Me.Remove(att)
-                    Exit For
-                End If
+                Me.Remove(att)
+                Exit For
             End If
         Next
     End Sub
