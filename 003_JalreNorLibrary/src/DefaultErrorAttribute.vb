@@ -113,9 +113,8 @@ Public Class DefaultErrorAttribute
   ''' New objects always take their values from the config file.
   ''' </summary>
   Friend Shared Function NewDefaultErrorAttribute() As DefaultErrorAttribute
-    Dim ReadFromConfig As Boolean = True
     ' create a new object, using the appropriate criteria
-    Return New DefaultErrorAttribute(New Criteria(ReadFromConfig))
+    Return New DefaultErrorAttribute(New Criteria(True))
   End Function
 
   Friend Shared Function GetDefaultErrorAttribute(ByVal ReadFromConfig As Boolean) As DefaultErrorAttribute

@@ -128,9 +128,8 @@ Public Class DefaultFieldAttribute
   ''' New objects always take their values from the config file.
   ''' </summary>
   Friend Shared Function NewDefaultFieldAttribute() As DefaultFieldAttribute
-    Dim ReadFromConfig As Boolean = True
     ' create a new object, using the appropriate criteria
-    Return New DefaultFieldAttribute(New Criteria(ReadFromConfig))
+    Return New DefaultFieldAttribute(New Criteria(True))
   End Function
 
   ''' <summary>
