@@ -185,13 +185,11 @@ Public Class FieldAttribute
         If node Is Nothing Then
             Exit Sub
         End If
-        With node
-            mhalfbright = XMLFunctions.GetBoolean(node, "halfbright")
-            minverse = XMLFunctions.GetBoolean(node, "inverse")
-            munderline = XMLFunctions.GetBoolean(node, "underline")
-            mblink = XMLFunctions.GetBoolean(node, "blink")
-            msecurity = XMLFunctions.GetBoolean(node, "security")
-        End With
+        mhalfbright = XMLFunctions.GetBoolean(node, "halfbright")
+        minverse = XMLFunctions.GetBoolean(node, "inverse")
+        munderline = XMLFunctions.GetBoolean(node, "underline")
+        mblink = XMLFunctions.GetBoolean(node, "blink")
+        msecurity = XMLFunctions.GetBoolean(node, "security")
     End Sub
 
     Private Sub FetchChildren(ByVal node As System.Xml.XmlNode)

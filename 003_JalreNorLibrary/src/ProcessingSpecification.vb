@@ -99,12 +99,8 @@ Public Class ProcessingSpecification
     End Sub
 
     Private Sub FetchObject(ByVal node As XmlNode)
-        With node
-
-            mlineNumber = XMLFunctions.GetByte(node, "line")
-            mascii = XMLFunctions.GetString(node, "ascii")
-
-        End With
+        mlineNumber = XMLFunctions.GetByte(node, "line")
+        mascii = XMLFunctions.GetString(node, "ascii")
     End Sub
 
     Private Sub FetchChildren(ByVal node As XmlNode)
@@ -172,11 +168,9 @@ Public Class ProcessingSpecification
         ' When no element matches, nothing is written here, and no new element is appended.
         If Not mynode Is Nothing Then
 
-            With mynode
-                'found ProcessingSpecification, replace attributes
-                XMLFunctions.SetAttribute(mynode, document, "line", Format(Me.mlineNumber, "##00"))
-                XMLFunctions.SetAttribute(mynode, document, "ascii", Me.mascii)
-            End With
+            'found ProcessingSpecification, replace attributes
+            XMLFunctions.SetAttribute(mynode, document, "line", Format(Me.mlineNumber, "##00"))
+            XMLFunctions.SetAttribute(mynode, document, "ascii", Me.mascii)
 
         End If
 
