@@ -24,12 +24,12 @@ Friend Module CustomRules
     Public Const PunctuationChars As String = "[_!$%&*\-+=|\\<>?/@;#0-9]"
   End Class
   ''' <summary>
-  ''' The target's Conversion value picks the list: 1 checks against ARBAppTo, and any other value
-  ''' checks against ARBScrTo.
+  ''' The target's Conversion value picks the list: AppToScreen checks against ARBAppTo, and any
+  ''' other value checks against ARBScrTo.
   ''' </summary>
   Public Function GlobalARBToType(ByVal target As Object, ByVal e As Csla.Validation.RuleArgs) As Boolean
     Dim targettype As Integer = CallByName(target, "Conversion", CallType.Get)
-    If targettype.Equals(1) Then
+    If targettype.Equals(CInt(GlobalARB.ConvType.AppToScreen)) Then
       Return ArbAppTypeTo(target, e)
     Else
       Return ArbScrTypeTo(target, e)
