@@ -143,7 +143,7 @@ Public Class FileCompileCO
     '-----------------------------------------------------------------------
     Protected Overrides Sub DataPortal_Execute()
         Dim ErrorDetected As Boolean = False
-        Dim FileClosed As Boolean = False
+        Dim FileOpened As Boolean = False
         Dim msg As String
         Dim FormNum As Integer
         Dim FieldNum As Integer
@@ -200,7 +200,7 @@ Public Class FileCompileCO
         Try
             EZVC.VOPENFORMF(CF.VPlusComarea, msg)
 
-            ' Finally still runs after Exit Sub. FileClosed is still False, so the close is
+            ' Finally still runs after Exit Sub. FileOpened is still False, so the close is
             ' skipped, and ErrorDetected stops the rebuild.
             If Not CF.GoodCall() Then
                 mErrorMessage = CF.ErrorMessage
@@ -209,9 +209,9 @@ Public Class FileCompileCO
                 CF.ResetStatus()
                 Exit Sub
             End If
-            ' FileClosed is set only after the open succeeds. Finally uses it to decide
+            ' FileOpened is set only after the open succeeds. Finally uses it to decide
             ' whether VCLOSEFORMF must be called.
-            FileClosed = True
+            FileOpened = True
             OnProgressNotice(New ProgressEventArgs(1, "Fast compiling formsfile..."))
 
             ' FormNum 0 asks for the fast compile announced above. A failure there does not
@@ -236,7 +236,7 @@ Public Class FileCompileCO
             mErrorMessage = ex.ToString
         Finally
             ' A failed close replaces any earlier message and also blocks the rebuild.
-            If FileClosed Then
+            If FileOpened Then
                 EZVC.VCLOSEFORMF(CF.VPlusComarea)
 
                 If Not CF.GoodCall() Then
@@ -268,7 +268,7 @@ Public Class FileCompileCO
     Private Function CompileFormsIndividually(ByVal CF As CFunctions, ByVal FormsToCompile As Csla.SortedBindingList(Of FormDataInfo),
                                               ByVal FormNum As Integer, ByVal FieldNum As Integer,
                                               ByVal ErrLine As Integer, ByVal ErrPosition As Integer) As Boolean
-        Dim f As Boolean = False
+        Dim AnyFormFailed As Boolean = False
         Dim p As Short = 0
         Dim FirstFormNum As Integer = FormNum
 
@@ -286,7 +286,7 @@ Public Class FileCompileCO
                 EZVC.EZVALIDATEFORM(CF.VPlusComarea, FormNum, FieldNum, ErrLine, ErrPosition)
                 If Not CF.GoodCall() Then
                     CF.ResetStatus()
-                    f = True
+                    AnyFormFailed = True
 
                     Dim fd As FormData = FormData.GetFormData(datainfo.Id, False, False)
 
@@ -308,7 +308,7 @@ Public Class FileCompileCO
             End If
         Next
 
-        Return f
+        Return AnyFormFailed
 
     End Function
 
@@ -318,12 +318,12 @@ Public Class FileCompileCO
     ''' if needed and replaces it.
     ''' </summary>
     Private Sub RebuildFormsfile(ByVal FormsToCompile As Csla.SortedBindingList(Of FormDataInfo))
-        Dim CreatedBackup As Boolean
+        Dim BackupNeeded As Boolean
         Dim sb As System.Text.StringBuilder
         Dim gdata As GlobalData
 
         Dim CloneData As Boolean, CloneOk As Boolean
-        Dim SessionNode As Xml.XmlNode, SessionClone As Xml.XmlNode
+        Dim SessionNode As Xml.XmlNode, SessionForms As Xml.XmlNode
         Dim GDataSession As GlobalData
         Dim p As Short = 50
         OnProgressNotice(New ProgressEventArgs(50, "Rebuilding formsfile ..."))
@@ -366,7 +366,7 @@ Public Class FileCompileCO
         Dim xDocSession As New Xml.XmlDocument
         CloneOk = ConnectionManager.GetConnection(xDocSession, "Compile")
         SessionNode = xDocSession.SelectSingleNode("beltevan")
-        SessionClone = xDocSession.CreateElement("forms")
+        SessionForms = xDocSession.CreateElement("forms")
         For Each f As FormDataInfo In FormsListCopy
             ' The rebuild uses the 50 to 100 part of the progress range. For example, Id 2 of
             ' 4 forms gives 75.
@@ -430,10 +430,10 @@ Public Class FileCompileCO
                 XMLFunctions.SetAttribute(FormClone, xDocSession, "id", numformsindesign)
                 ' Clean up the attributes
                 XMLFunctions.SetAttribute(FormClone, xDocSession, "change_alias", String.Empty)
-                SessionClone.AppendChild(FormClone)
+                SessionForms.AppendChild(FormClone)
             End If
         Next
-        SessionNode.AppendChild(SessionClone)
+        SessionNode.AppendChild(SessionForms)
         ' Save the formsdata object
         GDataSession.NumForms = CType(numformsindesign, Short)
         sb = New System.Text.StringBuilder
@@ -444,7 +444,7 @@ Public Class FileCompileCO
         GDataSession = GDataSession.Save
 
         ' Does there exist a backup of the original forms file?
-        CreatedBackup = ConnectionManager.BackupRequired("FormsFile")
+        BackupNeeded = ConnectionManager.BackupRequired("FormsFile")
 
         ' Close the data files
         ConnectionManager.RemoveConnection("FormsFile")
@@ -452,7 +452,7 @@ Public Class FileCompileCO
         ' replaced.
         ConnectionManager.RemoveConnection("Compile")
 
-        If CreatedBackup Then
+        If BackupNeeded Then
             ' The backup is named name_yyyyMMddHHmmss.xml. It goes in the Backup folder beside
             ' the executable, which must already exist because File.Copy does not create
             ' folders.
