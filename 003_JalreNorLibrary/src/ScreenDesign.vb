@@ -443,7 +443,7 @@ Public Class ScreenDesign
             End While
             If nextItem.Y = Y And nextItem.X = X Then
                 'text needs to be consumed.
-                sbAliasOverlap.Append(Me.startTextEnhancement(nextItem.FormText))
+                sbAliasOverlap.Append(Me.StartTextEnhancement(nextItem.FormText))
                 While aliasPos <= FieldToGenerate.Alias.Length - 1
                     sbAliasOverlap.Append(FieldToGenerate.Alias.Substring(aliasPos, 1))
                     aliasPos += 1
@@ -503,7 +503,7 @@ Public Class ScreenDesign
             ' under it show with the text's enhancement.
             If nextItem.Y = Y AndAlso nextItem.X = X Then
                 'apply text enhancement
-                sbFieldOverlap.Append(Me.startTextEnhancement(nextItem.FormText))
+                sbFieldOverlap.Append(Me.StartTextEnhancement(nextItem.FormText))
                 consumeOverlap = True
             End If
             'add field character
@@ -597,7 +597,7 @@ Public Class ScreenDesign
             X = posX
 
             'deal with enhanced text
-            .Append(startTextEnhancement(TextToGenerate))
+            .Append(StartTextEnhancement(TextToGenerate))
 
             ' Reached only when the text starts at the cursor while a box close is pending. The
             ' "]" replaces the text's first character. X -= 1 cancels the extra column added by
@@ -668,7 +668,7 @@ Public Class ScreenDesign
     ''' <param name="TextToGenerate"></param>
     ''' <returns>The text string.</returns>
     ''' <remarks>Cannot be used to process form title or “[“ character.</remarks>
-    Private Function startTextEnhancement(ByVal TextToGenerate As FormText) As String
+    Private Function StartTextEnhancement(ByVal TextToGenerate As FormText) As String
         ' Bracket texts are box characters written by the field logic. They never carry their own
         ' enhancement.
         If TextToGenerate.Text = "[" OrElse TextToGenerate.Text = "]" _
@@ -969,8 +969,8 @@ Public Class ScreenDesign
     Private Function ProcessField(ByRef currPosition As Integer, ByRef Row As Integer, ByRef Column As Integer, ByRef dataArray() As Byte, ByVal NewForm As FormData, _
                                   ByVal OldForm As FormData, ByRef MaxData As Integer, ByRef MaxFields As Integer) As Boolean
 
-        Dim foundOldData As Boolean
-        Dim fieldOnNewForm As Boolean
+        Dim validName As Boolean
+        Dim fieldOnOldForm As Boolean
 
         Dim fieldColumn As Integer = Column
         Dim fieldRow As Integer = Row
@@ -1199,21 +1199,21 @@ Public Class ScreenDesign
         'first character is a letter
 
         If fieldLength = 1 Then
-            foundOldData = System.Text.RegularExpressions.Regex.IsMatch(nameBuild.ToString, mOneCharPattern)
+            validName = System.Text.RegularExpressions.Regex.IsMatch(nameBuild.ToString, mOneCharPattern)
         Else
 
             ' The pattern anchors only at the end. The leading \b keeps a digit or '_' from being
             ' skipped over, and the punctuation test rejects names whose match began after a
             ' punctuation character. For example, "9AB" fails the pattern, and "-AB" matches it
             ' but fails the punctuation test.
-            foundOldData = System.Text.RegularExpressions.Regex.IsMatch(nameBuild.ToString, mMultiCharPattern)
-            If foundOldData Then
+            validName = System.Text.RegularExpressions.Regex.IsMatch(nameBuild.ToString, mMultiCharPattern)
+            If validName Then
                 'prevent ABCD_ from being accepted.
-                foundOldData = Not System.Text.RegularExpressions.Regex.IsMatch(nameBuild.ToString, mPunctuation)
+                validName = Not System.Text.RegularExpressions.Regex.IsMatch(nameBuild.ToString, mPunctuation)
             End If
         End If
 
-        If foundOldData = False Then
+        If validName = False Then
             Throw New ScreenDesignException(Row, fieldColumn, "Field names can only contain letters of the USASCII alphabet and some punctuation characters" & vbCrLf & _
         "(A-Z), digits (0-9) or _. One character fields can also use !, $, %, &, *, -, +, =, |, \, <, >, ?, /, @, ; or #")
 
@@ -1295,7 +1295,7 @@ Public Class ScreenDesign
         ' The field is placed at the parsed column. For a boxed field, that is the column after
         ' its opening bracket.
         newFormItemIndex = NewForm.ScreenItems.AssignField(CType(fieldColumn, Short), CType(fieldRow, Short), nameBuild.ToString, False, False, True)
-        fieldOnNewForm = False
+        fieldOnOldForm = False
 
         With NewForm.ScreenItems.Item(newFormItemIndex).FormField
             ' Length, Box and TransmitOnly always come from the screen. The loop below does not
@@ -1315,7 +1315,7 @@ Public Class ScreenDesign
             For Each item As FormItem In OldForm.ScreenItems
                 'valide if this is the original field
                 If item.ItemType = "F" AndAlso item.FormField.Alias = .Alias Then
-                    fieldOnNewForm = True
+                    fieldOnOldForm = True
                     .Name = item.FormField.Name
                     .Id = item.FormField.Id
                     .Type = item.FormField.Type
@@ -1342,7 +1342,7 @@ Public Class ScreenDesign
                 End If
             Next
 
-            If fieldOnNewForm = False Then
+            If fieldOnOldForm = False Then
                 'else means a new field added to this screen
                 'add default values.
                 NewForm.MaxFieldId += 1
@@ -1486,7 +1486,7 @@ Public Class ScreenDesign
         Dim textColumn As Integer = Column
         Dim textRow As Integer = Row
         Dim attrGraphics As Boolean = False
-        Dim attrHolder As Boolean = False
+        Dim enhancedTextMode As Boolean = False
         Dim attrhalfBright As Boolean = False
         Dim attrInverse As Boolean = False
         Dim attrBlink As Boolean = False
@@ -1500,7 +1500,7 @@ Public Class ScreenDesign
             'In case we are in the middle of enhanced text, restore the attributes to be able
             'to process ESC(B^[-&d@] sequences. Overlap textrestoration is not handled and
             'ignored.
-            attrHolder = True
+            enhancedTextMode = True
             attrhalfBright = mHalfbright
             attrInverse = mInverse
             attrBlink = mBlink
@@ -1510,7 +1510,7 @@ Public Class ScreenDesign
         ' Leading escape sequences set the attributes before the first character. An escape that
         ' opens a field ends the text at once.
         While dataArray(currPosition) = mEscape And endOfText = False
-            attrHolder = CheckEscapeSequence(currPosition, attrhalfBright, attrInverse, attrUnderline, attrBlink, attrGraphics, _
+            enhancedTextMode = CheckEscapeSequence(currPosition, attrhalfBright, attrInverse, attrUnderline, attrBlink, attrGraphics, _
                                             dataArray, endOfText)
         End While
 
@@ -1523,7 +1523,7 @@ Public Class ScreenDesign
 
         While True
             If dataArray(currPosition) = mEscape Then 'handle text amidst enhancement sequence.
-                If attrHolder AndAlso dataArray(currPosition + 1) = mAmpersand _
+                If enhancedTextMode AndAlso dataArray(currPosition + 1) = mAmpersand _
                     AndAlso dataArray(currPosition + 2) = mLowerCaseD _
                     AndAlso dataArray(currPosition + 3) = mAt Then
                     'end of text formatting, return to single overlap processing
@@ -1571,7 +1571,7 @@ Public Class ScreenDesign
                 End If
                 'Cover the text ends with 3 spaces in a row case.
                 'text without enhancement will stop when 3 or more spaces are found.
-                If attrHolder = False AndAlso _
+                If enhancedTextMode = False AndAlso _
                     dataArray(currPosition) = mSpace AndAlso _
                     dataArray(currPosition + 1) = mSpace AndAlso _
                     dataArray(currPosition + 2) = mSpace _
@@ -1603,7 +1603,7 @@ Public Class ScreenDesign
         Dim cleanupText As String = sb.ToString
         ' Trailing blanks are dropped from plain text. They are kept for enhanced text and for
         ' text that ends at a CR, so an enhanced blank area keeps its width.
-        If dataArray(currPosition) <> mCarriageReturn AndAlso attrHolder = False Then
+        If dataArray(currPosition) <> mCarriageReturn AndAlso enhancedTextMode = False Then
             cleanupText = cleanupText.TrimEnd(" "c)
         End If
 
