@@ -158,7 +158,7 @@ Public Class ScreenDesign
     ''' <returns>The BELTEVAN text file.</returns>
     ''' <remarks>
     ''' </remarks>
-    Public Function GenerateDesign(Optional ByVal PreviewMode As Boolean = False) As [String]
+    Public Function GenerateDesign(Optional ByVal PreviewMode As Boolean = False) As String
         ' Preview mode wraps each field in its own display attributes, so the screen shows them.
         ' Without it, fields carry no enhancement sequences.
         mPreviewMode = PreviewMode
@@ -168,7 +168,6 @@ Public Class ScreenDesign
             mFieldFiller = mSpace
         End If
         Dim sb As New Text.StringBuilder(2400) 'pre-allocate enough memory for a full screen
-        Dim retVal As String
         Dim X As Integer = 0
         Dim Y As Integer = 0
         Dim maxItems As Integer
@@ -210,8 +209,7 @@ Public Class ScreenDesign
             .Append(mUnlockKeyboard)
             .Append(mEnableUserKeys)
         End With
-        retVal = sb.ToString
-        Return retVal
+        Return sb.ToString
     End Function
 
     ''' <summary>
@@ -625,7 +623,6 @@ Public Class ScreenDesign
     ''' </summary>
     Private Function StartFieldEnhancement(ByVal FieldToGenerate As FormField) As String
         Dim sb As New Text.StringBuilder
-        Dim enhanceText As String
         Dim numToAdd As Integer
         With sb
             If FieldToGenerate.Blink OrElse FieldToGenerate.Halfbright _
@@ -639,8 +636,7 @@ Public Class ScreenDesign
                 .Append(Chr(64 + numToAdd))
             End If
         End With
-        enhanceText = sb.ToString
-        Return enhanceText
+        Return sb.ToString
     End Function
 
 
@@ -650,16 +646,13 @@ Public Class ScreenDesign
     ''' </summary>
     Private Function EndFieldEnhancement(ByVal FieldToGenerate As FormField) As String
         Dim sb As New Text.StringBuilder
-        Dim enhanceText As String
-        enhanceText = String.Empty
         With sb
             If FieldToGenerate.Halfbright OrElse FieldToGenerate.Inverse _
                 OrElse FieldToGenerate.Blink OrElse FieldToGenerate.Underline Then
                 .Append(mEscapeChar & "&d@")
             End If
         End With
-        enhanceText = sb.ToString
-        Return enhanceText
+        Return sb.ToString
     End Function
 
     ''' <summary>
@@ -674,7 +667,6 @@ Public Class ScreenDesign
         If TextToGenerate.Text = "[" OrElse TextToGenerate.Text = "]" _
             Then Return String.Empty
         Dim sb As New Text.StringBuilder
-        Dim enhanceText As String
         Dim numToAdd As Integer
         With sb
             ' Graphic text is wrapped in ESC ) B (the line drawing set) and shift-out here, the
@@ -692,8 +684,7 @@ Public Class ScreenDesign
                 .Append(Chr(64 + numToAdd))
             End If
         End With
-        enhanceText = sb.ToString
-        Return enhanceText
+        Return sb.ToString
     End Function
 
     ''' <summary>
@@ -771,7 +762,6 @@ Public Class ScreenDesign
         Dim encoder As System.Text.Encoding
         Dim dataArray As Byte()
         Dim currentPosition As Integer = 0
-        Dim dataLen As Integer = Data.Length
         ' Code page 28591 (ISO-8859-1) gives one byte per character, so byte positions line up
         ' with character positions in the screen text.
         encoder = Text.Encoding.GetEncoding(28591)
