@@ -38,7 +38,7 @@ Public Class ScreenDesign
     Private mLowerCaseC As Short = 99
     Private mLowerCaseD As Short = 100
     ''' <summary>
-    ''' Display attribute bits. Their sum is added to 64 ('@') to form the attribute letter after
+    ''' Display attribute bits. Their sum is added to mAt (64, '@') to form the attribute letter after
     ''' ESC &amp;d. For example, inverse + underline = 6 gives Chr(70), and all four give 15, which
     ''' is Chr(79).
     ''' </summary>
@@ -633,7 +633,7 @@ Public Class ScreenDesign
                 If FieldToGenerate.Inverse Then numToAdd += mInverseStart
                 If FieldToGenerate.Underline Then numToAdd += mUnderlineStart
                 If FieldToGenerate.Halfbright Then numToAdd += mHalfbrightStart
-                .Append(Chr(64 + numToAdd))
+                .Append(Chr(mAt + numToAdd))
             End If
         End With
         Return sb.ToString
@@ -681,7 +681,7 @@ Public Class ScreenDesign
                 If TextToGenerate.Inverse Then numToAdd += mInverseStart
                 If TextToGenerate.Underline Then numToAdd += mUnderlineStart
                 If TextToGenerate.Halfbright Then numToAdd += mHalfbrightStart
-                .Append(Chr(64 + numToAdd))
+                .Append(Chr(mAt + numToAdd))
             End If
         End With
         Return sb.ToString
@@ -1669,7 +1669,7 @@ Public Class ScreenDesign
                 ' This decodes the attribute letter from the highest bit down, mirroring
                 ' StartFieldEnhancement. For example, 'F' (70) gives 6, which is underline plus
                 ' inverse.
-                Dim attrNumber As Integer = dataArray(currPosition) - 64
+                Dim attrNumber As Integer = dataArray(currPosition) - mAt
                 ' A new ESC &d replaces the earlier attributes rather than adding to them.
                 TurnEnhancementOff()
                 Halfbright = False
