@@ -151,7 +151,6 @@ Public Class FileCompileCO
         Dim ErrPosition As Integer
         Dim CF As New CFunctions
         Dim gdata As GlobalData = GlobalData.GetGlobalData()
-        Dim NumForms As Integer = gdata.NumForms
         Dim sb As New System.Text.StringBuilder
         Dim p As Short
 
@@ -322,7 +321,6 @@ Public Class FileCompileCO
         Dim sb As System.Text.StringBuilder
         Dim gdata As GlobalData
 
-        Dim CloneData As Boolean, CloneOk As Boolean
         Dim SessionNode As Xml.XmlNode, SessionForms As Xml.XmlNode
         Dim GDataSession As GlobalData
         Dim p As Short = 50
@@ -353,18 +351,16 @@ Public Class FileCompileCO
         GDataSession.NumForms = CType(FormsToCompile.Count, Short)
         GDataSession = GDataSession.Save
 
-        Dim fieldcounts As Integer = 0
         Dim numformsindesign As Integer = 0
-        Dim counter As Integer = 0
 
         ' Copy all of the forms from the original file to the Compile Connection
         FormsListCopy = New Csla.SortedBindingList(Of FormDataInfo)(FormsToCompile)
         FormsListCopy.ApplySort("Name", System.ComponentModel.ListSortDirection.Ascending)
 
         Dim xDocSystem As New Xml.XmlDocument
-        CloneData = ConnectionManager.GetConnection(xDocSystem, "FormsFile")
+        ConnectionManager.GetConnection(xDocSystem, "FormsFile")
         Dim xDocSession As New Xml.XmlDocument
-        CloneOk = ConnectionManager.GetConnection(xDocSession, "Compile")
+        ConnectionManager.GetConnection(xDocSession, "Compile")
         SessionNode = xDocSession.SelectSingleNode("beltevan")
         SessionForms = xDocSession.CreateElement("forms")
         For Each f As FormDataInfo In FormsListCopy
