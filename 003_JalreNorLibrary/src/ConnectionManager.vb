@@ -217,11 +217,11 @@ End Class
         End If
         ' The name is registered only after Load succeeds. If the path changed and the load
         ' fails, the name is left with no connection at all.
-        Dim m_XmlDocument As XmlDocument = New XmlDocument
+        Dim document As XmlDocument = New XmlDocument
         Try
-            m_XmlDocument.Load(FormsFilePath)
-            mConnectionList.Add(ConnectionName, m_XmlDocument, FormsFilePath)
-            Return m_XmlDocument
+            document.Load(FormsFilePath)
+            mConnectionList.Add(ConnectionName, document, FormsFilePath)
+            Return document
         Catch ex As Exception
             Throw
         End Try
@@ -241,12 +241,12 @@ End Class
             ' The entry is removed before reloading, so a failed load leaves the name
             ' unregistered. The caller must then call OpenConnection again.
             mConnectionList.Remove(Connection)
-            Dim m_XmlDocument As XmlDocument = New XmlDocument
+            Dim document As XmlDocument = New XmlDocument
             Try
-                m_XmlDocument.Load(FilePath)
+                document.Load(FilePath)
                 ' Re-adding builds a new Connection, which rereads the backup setting, so the
                 ' next save backs up again.
-                mConnectionList.Add(ConnectionName, m_XmlDocument, FilePath)
+                mConnectionList.Add(ConnectionName, document, FilePath)
                 Return True
             Catch ex As Exception
                 Throw
