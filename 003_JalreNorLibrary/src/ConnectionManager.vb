@@ -15,9 +15,7 @@ Imports System.Text
         mConnectionName = ConnectionName
         mXmlDocument = XmlDocument
         mFormsFilePath = FormsFilePath
-        Dim mRegistry As RegistryData
-        mRegistry = RegistryData.GetRegistryData()
-        mBackupOnSave = mRegistry.XMLFileBackup
+        mBackupOnSave = RegistryData.GetRegistryData().XMLFileBackup
     End Sub
 
     Private mConnectionName As String
@@ -208,7 +206,7 @@ End Class
         ' edits.
         If mConnectionList.Contains(ConnectionName) Then
             Dim Connection As Connection
-            Connection = CType(mConnectionList(ConnectionName), Connection)
+            Connection = mConnectionList(ConnectionName)
             If Not Connection.FormsFilePath = FormsFilePath Then
                 mConnectionList.Remove(Connection)
             Else
@@ -236,7 +234,7 @@ End Class
         Dim FilePath As String = String.Empty
         If mConnectionList.Contains(ConnectionName) Then
             Dim Connection As Connection
-            Connection = CType(mConnectionList(ConnectionName), Connection)
+            Connection = mConnectionList(ConnectionName)
             FilePath = Connection.FormsFilePath
             ' The entry is removed before reloading, so a failed load leaves the name
             ' unregistered. The caller must then call OpenConnection again.
@@ -266,7 +264,7 @@ End Class
     Public Shared Function GetConnection(ByRef document As XmlDocument, Optional ByVal ConnectionName As String = "FormsFile") As Boolean
         If mConnectionList.Contains(ConnectionName) Then
             Dim Connection As Connection
-            Connection = CType(mConnectionList(ConnectionName), Connection)
+            Connection = mConnectionList(ConnectionName)
             ' The cached document itself is handed out, so the caller's edits change what
             ' SaveDocument writes.
             document = Connection.XmlDocument
@@ -283,7 +281,7 @@ End Class
     Public Shared Function GetFilePath(Optional ByVal ConnectionName As String = "FormsFile") As String
         If mConnectionList.Contains(ConnectionName) Then
             Dim Connection As Connection
-            Connection = CType(mConnectionList(ConnectionName), Connection)
+            Connection = mConnectionList(ConnectionName)
             Return Connection.FormsFilePath
         End If
         ' Nothing means the name is not open.
@@ -298,7 +296,7 @@ End Class
     Public Shared Function BackupRequired(Optional ByVal ConnectionName As String = "FormsFile") As Boolean
         If mConnectionList.Contains(ConnectionName) Then
             Dim Connection As Connection
-            Connection = CType(mConnectionList(ConnectionName), Connection)
+            Connection = mConnectionList(ConnectionName)
             Return Connection.Backup
         End If
         ' A name that is not open never needs a backup.
@@ -312,7 +310,7 @@ End Class
     Public Shared Sub RemoveConnection(Optional ByVal ConnectionName As String = "FormsFile")
         If mConnectionList.Contains(ConnectionName) Then
             Dim Connection As Connection
-            Connection = CType(mConnectionList(ConnectionName), Connection)
+            Connection = mConnectionList(ConnectionName)
             mConnectionList.Remove(Connection)
         End If
     End Sub
@@ -334,7 +332,7 @@ End Class
         If mConnectionList.Contains(ConnectionName) Then
             Dim Connection As Connection
 
-            Connection = CType(mConnectionList(ConnectionName), Connection)
+            Connection = mConnectionList(ConnectionName)
 
             ' The "Compile" connection is never backed up. For other names only the first save
             ' after opening is backed up; later saves overwrite the file without a copy.
