@@ -8,17 +8,17 @@ Imports System.Xml
 Public Module XMLFunctions
 
     Public Function GetString(ByVal node As XmlNode, ByVal AttributeName As String) As String
-        Dim node2 As XmlElement
+        Dim element As XmlElement
         Dim ReturnValue As String
 
         If TypeOf node Is XmlElement Then
-            node2 = CType(node, XmlElement)
-            If node2.HasAttribute(AttributeName) Then
-                ReturnValue = node2.Attributes(AttributeName).Value.ToString
-                node2 = Nothing
+            element = CType(node, XmlElement)
+            If element.HasAttribute(AttributeName) Then
+                ReturnValue = element.Attributes(AttributeName).Value.ToString
+                element = Nothing
                 Return ReturnValue
             Else
-                node2 = Nothing
+                element = Nothing
             End If
         Else
             ' node may be document or node
@@ -28,15 +28,15 @@ Public Module XMLFunctions
     End Function
 
     Public Function GetBoolean(ByVal node As XmlNode, ByVal AttributeName As String) As Boolean
-        Dim node2 As XmlElement
+        Dim element As XmlElement
 
         If TypeOf node Is XmlElement Then
-            node2 = CType(node, XmlElement)
-            If node2.HasAttribute(AttributeName) Then
+            element = CType(node, XmlElement)
+            If element.HasAttribute(AttributeName) Then
                 ' Only the exact text "1" reads as True. "true", "True" or "0" all read as False.
-                Return node2.Attributes(AttributeName).Value = "1"
+                Return element.Attributes(AttributeName).Value = "1"
             Else
-                node2 = Nothing
+                element = Nothing
             End If
         Else
             ' node may be document or node
@@ -46,19 +46,19 @@ Public Module XMLFunctions
     End Function
 
     Public Function GetShort(ByVal node As XmlNode, ByVal AttributeName As String) As Int16
-        Dim node2 As XmlElement
+        Dim element As XmlElement
         Dim ReturnValue As Int16
 
         If TypeOf node Is XmlElement Then
-            node2 = CType(node, XmlElement)
-            If node2.HasAttribute(AttributeName) Then
+            element = CType(node, XmlElement)
+            If element.HasAttribute(AttributeName) Then
                 ' CShort throws on non-numeric text and on values outside -32768 to 32767. For
                 ' example, "40000" raises an OverflowException.
-                ReturnValue = CShort(node2.Attributes(AttributeName).Value)
-                node2 = Nothing
+                ReturnValue = CShort(element.Attributes(AttributeName).Value)
+                element = Nothing
                 Return ReturnValue
             Else
-                node2 = Nothing
+                element = Nothing
             End If
         Else
             ' node may be document or node
@@ -67,17 +67,17 @@ Public Module XMLFunctions
 
     End Function
     Public Function GetInteger(ByVal node As XmlNode, ByVal AttributeName As String) As Int32
-        Dim node2 As XmlElement
+        Dim element As XmlElement
         Dim ReturnValue As Int32
 
         If TypeOf node Is XmlElement Then
-            node2 = CType(node, XmlElement)
-            If node2.HasAttribute(AttributeName) Then
-                ReturnValue = CInt(node2.Attributes(AttributeName).Value)
-                node2 = Nothing
+            element = CType(node, XmlElement)
+            If element.HasAttribute(AttributeName) Then
+                ReturnValue = CInt(element.Attributes(AttributeName).Value)
+                element = Nothing
                 Return ReturnValue
             Else
-                node2 = Nothing
+                element = Nothing
             End If
         Else
             ' node may be document or node
@@ -86,18 +86,18 @@ Public Module XMLFunctions
 
     End Function
     Public Function GetByte(ByVal node As XmlNode, ByVal AttributeName As String) As Byte
-        Dim node2 As XmlElement
+        Dim element As XmlElement
         Dim ReturnValue As Byte
 
         If TypeOf node Is XmlElement Then
-            node2 = CType(node, XmlElement)
-            If node2.HasAttribute(AttributeName) Then
+            element = CType(node, XmlElement)
+            If element.HasAttribute(AttributeName) Then
                 ' Byte covers 0 to 255, so "256" or "-1" throws an OverflowException.
-                ReturnValue = CByte(node2.Attributes(AttributeName).Value)
-                node2 = Nothing
+                ReturnValue = CByte(element.Attributes(AttributeName).Value)
+                element = Nothing
                 Return ReturnValue
             Else
-                node2 = Nothing
+                element = Nothing
             End If
         Else
             ' node may be document or node
@@ -131,23 +131,23 @@ Public Module XMLFunctions
         End If
     End Sub
     Public Sub SetAttribute(ByVal node As XmlNode, ByVal document As XmlDocument, ByVal AttributeName As String, ByVal AttributeValue As String)
-        Dim node2 As XmlElement
+        Dim element As XmlElement
 
         If TypeOf node Is XmlElement Then
-            node2 = CType(node, XmlElement)
-            If node2.HasAttribute(AttributeName) Then
+            element = CType(node, XmlElement)
+            If element.HasAttribute(AttributeName) Then
                 ' An empty value removes the attribute, so GetString returns "" afterward either
                 ' way.
                 If AttributeValue.Length > 0 Then
-                    node2.Attributes(AttributeName).Value = AttributeValue
+                    element.Attributes(AttributeName).Value = AttributeValue
                 Else
-                    node2.RemoveAttribute(AttributeName)
+                    element.RemoveAttribute(AttributeName)
                 End If
 
             Else
                 AddAttribute(node, document, AttributeName, AttributeValue)
             End If
-            node2 = Nothing
+            element = Nothing
         Else
             ' node may be document or node
         End If
@@ -157,21 +157,21 @@ Public Module XMLFunctions
     ''' Keeps the rule that a boolean attribute exists only with value "1". False removes it.
     ''' </summary>
     Public Sub SetBooleanAttribute(ByVal node As XmlNode, ByVal document As XmlDocument, ByVal AttributeName As String, ByVal AttributeValue As Boolean)
-        Dim node2 As XmlElement
+        Dim element As XmlElement
 
         If TypeOf node Is XmlElement Then
-            node2 = CType(node, XmlElement)
-            If node2.HasAttribute(AttributeName) Then
+            element = CType(node, XmlElement)
+            If element.HasAttribute(AttributeName) Then
                 If Not AttributeValue Then
-                    node2.RemoveAttribute(AttributeName)
+                    element.RemoveAttribute(AttributeName)
                 Else
-                    node2.Attributes(AttributeName).Value = "1"
+                    element.Attributes(AttributeName).Value = "1"
                 End If
 
             Else
                 AddBooleanAttribute(node, document, AttributeName, AttributeValue)
             End If
-            node2 = Nothing
+            element = Nothing
         Else
             ' node may be document or node
         End If
