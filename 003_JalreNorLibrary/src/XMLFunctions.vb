@@ -14,7 +14,7 @@ Public Module XMLFunctions
         If TypeOf node Is XmlElement Then
             element = CType(node, XmlElement)
             If element.HasAttribute(AttributeName) Then
-                ReturnValue = element.Attributes(AttributeName).Value.ToString
+                ReturnValue = element.Attributes(AttributeName).Value
                 element = Nothing
                 Return ReturnValue
             Else
