@@ -107,7 +107,7 @@ Namespace Security
 
 #Region " Data Access "
 
-        Private Sub DataPortal_Fetch(ByVal CRIteria As Criteria)
+        Private Sub DataPortal_Fetch(ByVal criteria As Criteria)
 
             ' load the user profiles document named in the app.config file
             Dim lDoc As New XmlDocument
@@ -119,7 +119,7 @@ Namespace Security
             Dim sXpath As String = "//User/Name"
             Dim lNameNode As XmlNode = Nothing
             For Each lCandidate As XmlNode In lDoc.SelectNodes(sXpath)
-                If lCandidate.InnerText = CRIteria.Username Then
+                If lCandidate.InnerText = criteria.Username Then
                     lNameNode = lCandidate
                     Exit For
                 End If
