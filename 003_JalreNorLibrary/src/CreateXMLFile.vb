@@ -87,8 +87,8 @@ Module CreateXMLFile
         XMLFunctions.SetAttribute(elemGlobal, xmlDoc, "beltevan2xml_version", beltevan2xml_version)
         XMLFunctions.SetAttribute(elemGlobal, xmlDoc, "ezvxml_version", ezvxml_version)
 
-        Dim elembcfields As XmlNode
-        elembcfields = xmlDoc.CreateElement("global_fields")
+        Dim elemGlobalFields As XmlNode
+        elemGlobalFields = xmlDoc.CreateElement("global_fields")
 
         Dim elemF_keys As XmlNode
         elemF_keys = xmlDoc.CreateElement("functionkeys")
@@ -123,7 +123,7 @@ Module CreateXMLFile
         ' functionkeys, global_fields, error, field and then window attributes.
         elemGlobal.AppendChild(elemArbs)
         elemGlobal.AppendChild(elemF_keys)
-        elemGlobal.AppendChild(elembcfields)
+        elemGlobal.AppendChild(elemGlobalFields)
         elemGlobal.AppendChild(elemError)
         elemGlobal.AppendChild(elemField)
         elemGlobal.AppendChild(elemWindow)
