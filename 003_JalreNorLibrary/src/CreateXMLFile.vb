@@ -44,7 +44,6 @@ Module CreateXMLFile
         Dim field_inverse As Boolean = GetBooleanValue("field_inverse")
         Dim field_underline As Boolean = GetBooleanValue("field_underline")
         Dim field_security As Boolean = GetBooleanValue("field_security")
-        Dim appName As String = AppProductVersion
 
         Dim xmlDoc As New XmlDocument
         Dim sbComment As New StringBuilder
