@@ -144,10 +144,10 @@ Public Class ExportToASCII
                 For Each fitm As FormItem In frmd.ScreenItems
                     ' Any item type other than "F" is written as a label.
                     If fitm.ItemType = "F" Then
-                        sampleOutputStream.WriteLine("field" & " x=" & cQT & CType(fitm.FormField.X, Integer) & cQT & _
-                                                     " y=" & cQT & CType(fitm.FormField.Y, Integer) & cQT & _
+                        sampleOutputStream.WriteLine("field" & " x=" & cQT & fitm.FormField.X & cQT & _
+                                                     " y=" & cQT & fitm.FormField.Y & cQT & _
                                                      " type=" & cQT & fitm.FormField.Type & cQT & _
-                                                     " length=" & cQT & CType(fitm.FormField.Length, Integer) & cQT & _
+                                                     " length=" & cQT & fitm.FormField.Length & cQT & _
                                                      " name=" & cQT & fitm.FormField.Name & cQT)
                         'Replace quotes, bracket chars with escape sequence
                     Else
@@ -163,8 +163,8 @@ Public Class ExportToASCII
                         ' Length counts the unescaped text, so "a<b" gives length 3 although
                         ' "a&lt;b" is written. "D3" pads to three digits (7 gives "L007"), and
                         ' counts above 999 just use more digits.
-                        sampleOutputStream.WriteLine("label" & " x=" & cQT & CType(fitm.FormText.X, Integer) & cQT & _
-                                                     " y=" & cQT & CType(fitm.FormText.Y, Integer) & cQT & _
+                        sampleOutputStream.WriteLine("label" & " x=" & cQT & fitm.FormText.X & cQT & _
+                                                     " y=" & cQT & fitm.FormText.Y & cQT & _
                                                      " text=" & cQT & lbltext & cQT & _
                                                      " length=" & cQT & Len(fitm.FormText.Text).ToString & cQT & _
                                                      " name=" & cQT & "L" & labelCounter.ToString("D3") & cQT)
