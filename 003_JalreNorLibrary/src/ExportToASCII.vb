@@ -189,10 +189,10 @@ Public Class ExportToASCII
         Dim sb As New System.Text.StringBuilder
         With sb
             For x = 0 To NoOfLines - 1
-                .Append(Chr(13) & Chr(10))
+                .Append(vbCrLf)
             Next
             For y = 0 To NoOfTabs - 1
-                .Append(Chr(9))
+                .Append(vbTab)
             Next
         End With
         Return sb.ToString

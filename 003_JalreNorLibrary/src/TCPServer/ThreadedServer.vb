@@ -213,7 +213,7 @@ Namespace TCPServer
                         ' 5 characters.
                         msg = Mid$(msg, 1, NumberOfBytesRead)
                         ' CR NUL LF is normalised to CRLF before the text reaches handlers.
-                        msg = msg.Replace(Chr(13) & vbNullChar & Chr(10), vbCrLf)
+                        msg = msg.Replace(vbCr & vbNullChar & vbLf, vbCrLf)
 
                         Dim cmd As String = Chr(255) & Chr(251) & Chr(3)
                         Dim esc As String = Chr(27) & "w"
