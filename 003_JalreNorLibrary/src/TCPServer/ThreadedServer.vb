@@ -100,7 +100,7 @@ Namespace TCPServer
                 Loop
             Catch ex As SocketException
                 Select Case ex.ErrorCode
-                    Case 10004 'Server Shutdown- Blocking call cancelled
+                    Case SocketError.Interrupted 'Server Shutdown- Blocking call cancelled
                     Case Else
                         Throw
                 End Select
