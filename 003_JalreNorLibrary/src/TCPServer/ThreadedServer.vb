@@ -260,8 +260,7 @@ Namespace TCPServer
             If Data.Length = 0 Then Exit Sub
             ' Writing a byte array through BinaryWriter sends raw bytes with no length prefix.
             Dim writer As System.IO.BinaryWriter = New System.IO.BinaryWriter(Client.GetStream)
-            Dim buffer(Data.Length - 1) As Byte
-            buffer = CodePage28591.GetBytes(Data)
+            Dim buffer() As Byte = CodePage28591.GetBytes(Data)
             writer.Write(buffer)
             writer.Flush()
 
