@@ -18,10 +18,7 @@ Public Class WinAPI
     ''' to the foreground. If no window matches, nothing is brought forward.
     ''' </summary>
     Public Shared Sub SetWindowToTop(ByVal Caption As String)
-        Dim lResult As IntPtr
-        Dim bResult As Boolean
-        lResult = FindWindow(Nothing, Caption)
-        bResult = SetForegroundWindow(lResult)
+        SetForegroundWindow(FindWindow(Nothing, Caption))
     End Sub
 
 End Class
