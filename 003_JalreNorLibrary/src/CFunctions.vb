@@ -126,8 +126,8 @@ Public Class CFunctions
         End If
         Dim actualLen As Integer = 0
         ' This declares 87 elements (0 to 86) while reporting 86 as the capacity.
-        Dim bytes(86) As Byte
-        For i As Integer = 0 To 85
+        Dim bytes(ErrorMessageLen) As Byte
+        For i As Integer = 0 To ErrorMessageLen - 1
             bytes(i) = 0
         Next
         If mErrorMessage.Length > 0 Then
