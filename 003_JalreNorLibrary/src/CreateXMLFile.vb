@@ -44,7 +44,6 @@ Module CreateXMLFile
         Dim field_inverse As Boolean = GetBooleanValue("field_inverse")
         Dim field_underline As Boolean = GetBooleanValue("field_underline")
         Dim field_security As Boolean = GetBooleanValue("field_security")
-        Dim appName As String = AppProductVersion
 
         Dim xmlDoc As New XmlDocument
         Dim sbComment As New StringBuilder
@@ -87,8 +86,8 @@ Module CreateXMLFile
         XMLFunctions.SetAttribute(elemGlobal, xmlDoc, "beltevan2xml_version", beltevan2xml_version)
         XMLFunctions.SetAttribute(elemGlobal, xmlDoc, "ezvxml_version", ezvxml_version)
 
-        Dim elembcfields As XmlNode
-        elembcfields = xmlDoc.CreateElement("global_fields")
+        Dim elemGlobalFields As XmlNode
+        elemGlobalFields = xmlDoc.CreateElement("global_fields")
 
         Dim elemF_keys As XmlNode
         elemF_keys = xmlDoc.CreateElement("functionkeys")
@@ -123,7 +122,7 @@ Module CreateXMLFile
         ' functionkeys, global_fields, error, field and then window attributes.
         elemGlobal.AppendChild(elemArbs)
         elemGlobal.AppendChild(elemF_keys)
-        elemGlobal.AppendChild(elembcfields)
+        elemGlobal.AppendChild(elemGlobalFields)
         elemGlobal.AppendChild(elemError)
         elemGlobal.AppendChild(elemField)
         elemGlobal.AppendChild(elemWindow)

@@ -100,7 +100,7 @@ Namespace TCPServer
                 Loop
             Catch ex As SocketException
                 Select Case ex.ErrorCode
-                    Case 10004 'Server Shutdown- Blocking call cancelled
+                    Case SocketError.Interrupted 'Server Shutdown- Blocking call cancelled
                     Case Else
                         Throw
                 End Select
@@ -213,7 +213,7 @@ Namespace TCPServer
                         ' 5 characters.
                         msg = Mid$(msg, 1, NumberOfBytesRead)
                         ' CR NUL LF is normalised to CRLF before the text reaches handlers.
-                        msg = msg.Replace(Chr(13) & vbNullChar & Chr(10), vbCrLf)
+                        msg = msg.Replace(vbCr & vbNullChar & vbLf, vbCrLf)
 
                         Dim cmd As String = Chr(255) & Chr(251) & Chr(3)
                         Dim esc As String = Chr(27) & "w"
@@ -260,8 +260,7 @@ Namespace TCPServer
             If Data.Length = 0 Then Exit Sub
             ' Writing a byte array through BinaryWriter sends raw bytes with no length prefix.
             Dim writer As System.IO.BinaryWriter = New System.IO.BinaryWriter(Client.GetStream)
-            Dim buffer(Data.Length - 1) As Byte
-            buffer = CodePage28591.GetBytes(Data)
+            Dim buffer() As Byte = CodePage28591.GetBytes(Data)
             writer.Write(buffer)
             writer.Flush()
 
