@@ -225,7 +225,7 @@ Public Class DesignTests
     Private Function OpenFieldEditor() As PeltaDor.FieldDataEdit
         Dim grid As DataGridView = Find(Of DataGridView)(mEditor, "dgvFields")
         Assert.Equal(4, grid.RowCount)
-        GetType(PeltaDor.FormDataEdit).GetMethod("FieldsDataGridView_CellContentClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mEditor, {grid, New DataGridViewCellEventArgs(0, 1)})
+        GetType(PeltaDor.FormDataEdit).GetMethod("dgvFields_CellContentClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mEditor, {grid, New DataGridViewCellEventArgs(0, 1)})
         Dim field As PeltaDor.FieldDataEdit = Find(Of PeltaDor.FieldDataEdit)(mMain)
         Assert.Equal("AMT", field.FormField.Name)
         Return field

@@ -250,11 +250,11 @@ Public Class FormJobTests
     <Fact>
     Public Sub RenumberRefusesAChildAndNumbersTheParentThenItsChildrenInScreenOrder()
         Using user As New User("lstForms", "MAINCH")
-            Menu("tsmiFormRenumber")
+            Menu("tsmiFormsRenumber_Click")
             Assert.Equal("This form is related to MAIN; you need to renumber the parent form not the child", user.Messages.Single)
         End Using
         Using user As New User("lstForms", "MAIN")
-            Menu("tsmiFormRenumber")
+            Menu("tsmiFormsRenumber_Click")
         End Using
         For Each id As Short In {1S, 2S}
             Dim form As FormDataMaintenance = FormDataMaintenance.GetFormData(id)

@@ -1196,7 +1196,7 @@ Public Class FormDataEdit
     End If
   End Sub
 
-  Private Sub FieldsDataGridView_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvFields.CellContentClick
+  Private Sub dgvFields_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvFields.CellContentClick
     ' Column 0 is the Id link column. The field editor stays blocked while a design session has
     ' field editing switched off.
     If e.ColumnIndex = 0 Then

@@ -69,7 +69,7 @@ Public Class MainForm
     ''' <summary>
     ''' Keeps each window sized to the panel's client area whenever the panel resizes.
     ''' </summary>
-    Private Sub pnlMainWindow_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlPicture.Resize
+    Private Sub pnlPicture_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlPicture.Resize
 
         For Each win As Control In pnlPicture.Controls
             If TypeOf win Is WinPart Then
@@ -715,7 +715,7 @@ Public Class MainForm
         End Try
     End Sub
 
-    Private Sub tsmiFormRenumber(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmiFormsRenumber.Click
+    Private Sub tsmiFormsRenumber_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmiFormsRenumber.Click
         Dim Result As DialogResult
 
         If GlobalOrFormOpen("Renumber Fields in Form", False, True) Then
@@ -1876,7 +1876,7 @@ Public Class MainForm
         Return False
     End Function
 
-    Private Sub tsmiPropertiesOptions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiToolsProperties.Click
+    Private Sub tsmiToolsProperties_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiToolsProperties.Click
 
         For Each win As Control In pnlPicture.Controls
             If TypeOf win Is RegistryDataEdit Then
