@@ -300,7 +300,7 @@ Public Class MainForm
                     .NumForms = FormDataList.Count
                     .Save()
                 End With
-                Dim MaxLineLength As Integer = 0, MinLineLength As Integer = 0, TotalLineCnt As Integer = 0
+                Dim MaxLineLength As Integer = 0, MinLineLength As Integer = 0, FormCnt As Integer = 0
                 ' Forms are processed in ascending name order, so ids run 1, 2, 3 by name and the
                 ' first name becomes the file's first form.
                 Dim formDataInfoCol As Csla.SortedBindingList(Of FormDataInfo) = New Csla.SortedBindingList(Of FormDataInfo)(FormDataList)
@@ -381,11 +381,11 @@ Public Class MainForm
                         ' A node from one XmlDocument cannot be appended to another, so the form
                         ' is first deep-copied into the target document.
                         Dim FormsNodeImport As Xml.XmlNode = _xml.ImportNode(formnode, True)
-                        ' Only forms found in the source are counted, so TotalLineCnt can be lower
+                        ' Only forms found in the source are counted, so FormCnt can be lower
                         ' than the FormDataList.Count saved earlier. NumForms is set again from it
                         ' below.
-                        TotalLineCnt = TotalLineCnt + 1
-                        XMLFunctions.SetAttribute(FormsNodeImport, _xml, "id", TotalLineCnt.ToString)
+                        FormCnt = FormCnt + 1
+                        XMLFunctions.SetAttribute(FormsNodeImport, _xml, "id", FormCnt.ToString)
                         XMLFunctions.AddAttribute(FormsNodeImport, _xml, "fields_in_form", FieldCnt.ToString)
                         XMLFunctions.AddAttribute(FormsNodeImport, _xml, "form_buffer_length", BufferLength.ToString)
                         XMLFunctions.AddAttribute(FormsNodeImport, _xml, "field_type_default", "O")
@@ -405,7 +405,7 @@ Public Class MainForm
 
                 _xml.Save(ConnectionManager.GetFilePath("Compile"))
 
-                HoldGlobalData.NumForms = TotalLineCnt
+                HoldGlobalData.NumForms = FormCnt
                 ' globaldata.compiled holds either a 0 - modified but not compiled since last compile
                 ' or
                 ' the date and time in YYYYMMDDHHMM format that the file was last compiled
@@ -922,9 +922,9 @@ Public Class MainForm
                 TestString = String.Format("field[@alias='{0}']", pString)
                 Console.Write(TestString)
 
-                Dim FoundItems1 As Xml.XmlNodeList = FormNode.SelectNodes(TestString)
+                Dim FoundItems As Xml.XmlNodeList = FormNode.SelectNodes(TestString)
 
-                If FoundItems1.Count <= 0 Then
+                If FoundItems.Count <= 0 Then
                     XMLFunctions.SetAttribute(fieldElement, document, "alias", pString)
                     aliasAvailable = True
                     Exit For
