@@ -876,10 +876,10 @@ Public Class FormDataEdit
     ' Handlers are attached before the session opens so the emulator's connection is seen. They
     ' are removed again if opening fails.
     AddDesignHandlers()
-    Dim p As Screendesign
+    Dim p As ScreenDesign
     Dim counter As Integer
     Try
-      p = New Screendesign(mFormDataMaint.Id)
+      p = New ScreenDesign(mFormDataMaint.Id)
       mOutToReflection = p.GenerateDesign(False)
       p = Nothing
 
@@ -1006,10 +1006,10 @@ Public Class FormDataEdit
             mDesignRefl.MsgBox(ex.Message, 48, "BELTEVAN Designer")
             Dim sb As New System.Text.StringBuilder
             Dim Esc As Int16 = 27
-            Dim M As Int16 = 38
+            Dim Ampersand As Int16 = 38
 
             sb.Append(Chr(Esc) & "H")
-            sb.Append(Chr(Esc) & Chr(M))
+            sb.Append(Chr(Esc) & Chr(Ampersand))
             sb.Append("a")
             sb.Append(ex.Position.ToString)
             sb.Append("c")
@@ -1043,10 +1043,10 @@ Public Class FormDataEdit
   ''' </summary>
   Private Sub ProcessChildForms(ByVal children As FormDataList)
     Dim parentForm As FormData = FormData.GetFormData(mFormDataMaint.Id, False, False)
-    For Each mChild As FormDataInfo In children
-      Using status As New StatusBusy("Processing child " & mChild.Name)
+    For Each child As FormDataInfo In children
+      Using status As New StatusBusy("Processing child " & child.Name)
         Application.DoEvents()
-        Dim newChild As FormData = FormData.GetFormData(mChild.Id, False, True)
+        Dim newChild As FormData = FormData.GetFormData(child.Id, False, True)
         ' The clone is taken before ScreenItems is cleared, so the child's own field settings are
         ' still readable while the layout is rebuilt.
         Dim cloneChild As FormData = CType(newChild.Clone, FormData)
@@ -1223,7 +1223,7 @@ Public Class FormDataEdit
   Private Function ShowPreviewFormData(ByVal ID As String) As Boolean
     AddPreviewHandlers()
     Try
-      Dim p As New Screendesign(mFormDataMaint.Id)
+      Dim p As New ScreenDesign(mFormDataMaint.Id)
       mOutToReflection = p.GenerateDesign(True)
       mPreviewRefl = New Session
       ' Preview uses the same session settings as design. Only the caption, the status bar and
