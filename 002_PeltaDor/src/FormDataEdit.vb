@@ -331,7 +331,7 @@ Public Class FormDataEdit
         mFormDataMaint.ApplyEdit()
         Try
           ' save the object
-          Dim oldFDM As FormDataMaintenance = CType(mFormDataMaint.Clone(), FormDataMaintenance)
+          Dim oldFDM As FormDataMaintenance = mFormDataMaint.Clone()
           mFormDataMaint = oldFDM.Save
         Catch ex As Csla.DataPortalException
           MessageBox.Show(Me, ex.BusinessException.ToString(), "BELTEVAN Designer Error saving", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -970,7 +970,7 @@ Public Class FormDataEdit
             ' part in the redesign. This is why btnDesign saves first.
             Dim oldForm As FormData = FormData.GetFormData(mFormDataMaint.Id, False, True)
 
-            newForm = CType(oldForm.Clone, FormData)
+            newForm = oldForm.Clone
             newForm.LayoutChanging = True
             ' The clone's screen items are emptied and rebuilt from the returned screen. The
             ' untouched oldForm is passed so DeconstructScreen can compare against it.
@@ -1049,7 +1049,7 @@ Public Class FormDataEdit
         Dim newChild As FormData = FormData.GetFormData(child.Id, False, True)
         ' The clone is taken before ScreenItems is cleared, so the child's own field settings are
         ' still readable while the layout is rebuilt.
-        Dim cloneChild As FormData = CType(newChild.Clone, FormData)
+        Dim cloneChild As FormData = newChild.Clone
 
         If newChild IsNot Nothing Then
           newChild.MaxFieldId = parentForm.MaxFieldId
