@@ -137,8 +137,7 @@ Public Class FormDataEdit
       ' Server events can arrive off the UI thread, so closing the session is marshalled through
       ' Invoke.
       If Me.InvokeRequired Then
-        Dim closeWindow As Object = True
-        Me.Invoke(mCloseDesignReflection, New Object() {closeWindow})
+        Me.Invoke(mCloseDesignReflection, New Object() {True})
       Else
         CloseReflection(True)
       End If
@@ -158,9 +157,7 @@ Public Class FormDataEdit
     ' handed to ProcessScreenInput.
     If mDataReceived.Chars(mDataReceived.Length - 1) = Chr(30) Then
       If Me.InvokeRequired Then
-        Dim parameters As Object()
-        parameters = New Object() {sender, mDataReceived}
-        Me.Invoke(mProcessScreenInput, parameters)
+        Me.Invoke(mProcessScreenInput, New Object() {sender, mDataReceived})
       Else
         ProcessScreenInput(sender, mDataReceived)
       End If
@@ -185,9 +182,7 @@ Public Class FormDataEdit
       ' a design message has been processed.
       Dim message As String = "Command not understood; see file " & mBackFromReflection
       If Me.InvokeRequired Then
-        Dim parameters As Object
-        parameters = message
-        Me.Invoke(mDesignMessage, New Object() {parameters})
+        Me.Invoke(mDesignMessage, New Object() {message})
       Else
         DesignMessage(message)
       End If
@@ -220,8 +215,7 @@ Public Class FormDataEdit
     mClientPreviewThreadName = String.Empty
     If Not mPreviewRefl Is Nothing Then
       If Me.InvokeRequired Then
-        Dim closeWindow As Object = False
-        Me.Invoke(mClosePreviewReflection, New Object() {closeWindow})
+        Me.Invoke(mClosePreviewReflection, New Object() {False})
       Else
         CloseReflection(False)
       End If
@@ -236,9 +230,7 @@ Public Class FormDataEdit
     ' is checked, and nothing of the content is kept.
     If Data.Chars(Data.Length - 1) = Chr(30) Then
       If Me.InvokeRequired Then
-        Dim parameters As Object
-        parameters = sender
-        Me.Invoke(mProcessPreviewInput, New Object() {parameters})
+        Me.Invoke(mProcessPreviewInput, New Object() {sender})
       Else
         ProcessPreviewInput(sender)
       End If
@@ -262,9 +254,7 @@ Public Class FormDataEdit
     Else
       Dim message As String = "Command not understood"
       If Me.InvokeRequired Then
-        Dim parameters As Object
-        parameters = message
-        Me.Invoke(mPreviewMessage, New Object() {parameters})
+        Me.Invoke(mPreviewMessage, New Object() {message})
       Else
         PreviewMessage(message)
       End If
@@ -1552,7 +1542,7 @@ Public Class FormDataEdit
   End Sub
 
   Private Sub UndeleteForm()
-    Dim formId As Int16 = UndeleteFormData.ReinstateForm(NameTextBox.Text)
+    UndeleteFormData.ReinstateForm(NameTextBox.Text)
   End Sub
 
 #End Region
