@@ -350,9 +350,8 @@ Public Class MainForm
                                     ' an ImportException naming the form and the field.
                                     Dim Success As Boolean = SetAlias(_xmlFormsFile, formnode, FormChild, EdwinImport)
                                     If Not Success Then
-                                        Dim exc As ImportException = New ImportException(formDataInfo.Name, XMLFunctions.GetInteger(FormChild, "id"), _
+                                        Throw New ImportException(formDataInfo.Name, XMLFunctions.GetInteger(FormChild, "id"), _
                                                                         XMLFunctions.GetString(FormChild, "name"), "Could not generate alias")
-                                        Throw exc
                                     End If
 
                                 End If
@@ -1900,7 +1899,7 @@ Public Class MainForm
 
     Private Sub tsmiHelpAbout_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmiHelpAbout.Click
         Dim AboutBox As AboutPeltaDor = New AboutPeltaDor
-        Dim result As DialogResult = AboutBox.ShowDialog
+        AboutBox.ShowDialog()
 
     End Sub
 
