@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Configuration
-Imports System.Security.Principal
 Imports JalreNor
 Imports JalreNor.Library
 Imports JalreNor.Library.Security
@@ -82,7 +81,6 @@ Public Class MainForm
     Private Sub DoLogin()
         ' logout 
         PTPrincipal.Logout()
-        Dim prin As IPrincipal = Csla.ApplicationContext.User
         ApplyAuthorizationRules()
         ' tell all winparts to refresh based on principal
         For Each win As Control In pnlPicture.Controls
@@ -205,7 +203,6 @@ Public Class MainForm
             Exit Sub
         End If
 
-        Dim Result As DialogResult
         Dim FileCompile As New FileCompile
         FileCompile.FileName = GetFormFileName()
         ' Shown modeless. GlobalOrFormOpen finds it by its text and blocks other file actions
@@ -300,7 +297,7 @@ Public Class MainForm
                     .NumForms = FormDataList.Count
                     .Save()
                 End With
-                Dim MaxLineLength As Integer = 0, MinLineLength As Integer = 0, FormCnt As Integer = 0
+                Dim FormCnt As Integer = 0
                 ' Forms are processed in ascending name order, so ids run 1, 2, 3 by name and the
                 ' first name becomes the file's first form.
                 Dim formDataInfoCol As Csla.SortedBindingList(Of FormDataInfo) = New Csla.SortedBindingList(Of FormDataInfo)(FormDataList)
@@ -511,8 +508,6 @@ Public Class MainForm
     End Sub
 
     Private Sub tsmiFormNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiFormNew.Click
-        Dim Result As DialogResult
-
         ' Refused while any window is open.
         If GlobalOrFormOpen("BELTEVAN Designer", False, True) Then
             Exit Sub
@@ -630,15 +625,13 @@ Public Class MainForm
         Dim _xmlCopyFormsFile As New Xml.XmlDocument
 
 
-        Dim _xmlCopyFormsFileVar As Boolean, _xmlVar As Boolean
-
         Try
             With ofdFormsFile
                 .Filter = "XML files (*.xml)|*.xml|All files|*.*"
                 .Title = "Select Formsfile to copy new form from"
                 If (.ShowDialog() = DialogResult.OK) Then
                     ConnectionManager.OpenConnection(.FileName, ConnectCopyFormsFile)
-                    _xmlCopyFormsFileVar = ConnectionManager.GetConnection(_xmlCopyFormsFile, ConnectCopyFormsFile)
+                    ConnectionManager.GetConnection(_xmlCopyFormsFile, ConnectCopyFormsFile)
 
                     Dim CopyForm As CopyForm = New CopyForm()
 
@@ -663,11 +656,10 @@ Public Class MainForm
 
         Dim ConnectCopyFormsFile As String = "CopyForm"
         Dim _xmlCopyFormsFile As New Xml.XmlDocument
-        Dim _xmlCopyFormsFileVar As Boolean
 
         Try
             ConnectionManager.OpenConnection(mCurrentFile, ConnectCopyFormsFile)
-            _xmlCopyFormsFileVar = ConnectionManager.GetConnection(_xmlCopyFormsFile, ConnectCopyFormsFile)
+            ConnectionManager.GetConnection(_xmlCopyFormsFile, ConnectCopyFormsFile)
 
             Dim CopyForm As CopyForm = New CopyForm()
 
@@ -688,12 +680,11 @@ Public Class MainForm
         If GlobalOrFormOpen("Relate Parent to Child", False, True) Then
             Exit Sub
         End If
-        Dim _xmlVar As Boolean
         Dim _xml As New Xml.XmlDocument
 
         Try
             ConnectionManager.OpenConnection(mCurrentFile, "FormsFile")
-            _xmlVar = ConnectionManager.GetConnection(_xml, "FormsFile")
+            ConnectionManager.GetConnection(_xml, "FormsFile")
 
 
             Dim RelateChildToParent As New RelateChildToParent
@@ -1169,10 +1160,7 @@ Public Class MainForm
     ''' set to yes, a generation comment, and an beltevan element that holds only the global settings.
     ''' </summary>
     Private Sub CreateTemplateFile(ByVal tempFile As String)
-        Dim _xml As XDocument
-
         Dim _xmlDoc As New Xml.XmlDocument
-        Dim fieldvar As Integer
         Dim pi As Xml.XmlNode
         Dim comment As Xml.XmlNode
         Dim beltevan As Xml.XmlNode
@@ -1193,7 +1181,6 @@ Public Class MainForm
         End With
 
         Dim encoding As String = ConfigurationManager.AppSettings.Get("xmlEncoding")
-        Dim useStandAlone As Boolean = True
 
         pi = _xmlDoc.CreateXmlDeclaration("1.0", encoding, "yes")
         _xmlDoc.AppendChild(pi)
@@ -1491,8 +1478,6 @@ Public Class MainForm
     ''' caller that needs the old name must read it first.
     ''' </summary>
     Private Function CloseCurrent(ByVal GlobalData As GlobalData, ByVal MsgBoxCaption As String, ByVal CheckGlobal As Boolean) As Boolean
-        Dim MsgBoxResult As MsgBoxResult
-
         If GlobalOrFormOpen(MsgBoxCaption, CheckGlobal, True) Then
             Return False
         End If
