@@ -13,7 +13,6 @@ Public Class FormDataEdit
 
   Private WithEvents mFormDataMaint As FormDataMaintenance
   Private mComboFormdata As ComboFormDataList
-  Private mFieldID As Int16
   Private mDesignRefl As Session
   Private mPreviewRefl As Session
   ''' <summary>
@@ -23,7 +22,6 @@ Public Class FormDataEdit
   Private mOutToReflection As String = String.Empty
   Private mFileOut As String = String.Empty
   Private mBackFromReflection As String = String.Empty
-  Private mBFR As String = String.Empty
   ''' <summary>
   ''' An empty thread name means no design session is connected. Save, Exit and navigation all test
   ''' it.
@@ -407,8 +405,6 @@ Public Class FormDataEdit
 
         Dim rowIndex As Integer = mFormDataList.Contains(mFormDataMaint.Name, "Unchanged")
         If rowIndex >= 0 Then
-          Dim listItem As FormDataInfo = mFormDataList.Item(rowIndex)
-          Dim currentRow As Integer = mSortedList.IndexOf(listItem)
           SetPrevNext(True, -1)
         Else
           SetPrevNext(False, 0)
@@ -1505,8 +1501,6 @@ Public Class FormDataEdit
     ApplyAuthorizationRules()
     Dim rowIndex As Integer = mFormDataList.Contains(mFormDataMaint.Name, "Unchanged")
     If rowIndex >= 0 Then
-      Dim listItem As FormDataInfo = mFormDataList.Item(rowIndex)
-      Dim currentRow As Integer = mSortedList.IndexOf(listItem)
       SetPrevNext(True, -1)
     Else
       SetPrevNext(False, 0)
