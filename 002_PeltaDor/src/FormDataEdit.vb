@@ -761,10 +761,10 @@ Public Class FormDataEdit
         With mFormDataMaint.ARBItems(assignedfield)
           convert = "CHAR"
           For Each gItem As GlobalARB In gObject.Globalarblist
-            ' Convert defaults to CHAR. The first global entry with ConversionWay 0 whose
+            ' Convert defaults to CHAR. The first global entry with ConversionWay ScreenToApp whose
             ' ConversionFrom equals the field's type supplies ConversionTo. If no entry matches,
             ' CHAR stays.
-            If gItem.ConversionWay = 0 Then
+            If gItem.ConversionWay = GlobalARB.ConvType.ScreenToApp Then
               If pSelect.Field.Type = gItem.ConversionFrom Then
                 convert = gItem.ConversionTo
                 Exit For
@@ -892,7 +892,7 @@ Public Class FormDataEdit
 
       mDesignRefl = New Session
       With mDesignRefl
-        .OpenSettings(Path.GetDirectoryName(Application.ExecutablePath) & "\Data\BELTEVANSettings.r1w", CType(1, Reflection1.Constants))
+        .OpenSettings(Path.GetDirectoryName(Application.ExecutablePath) & "\Data\BELTEVANSettings.r1w", Reflection1.Constants.rcSettings)
         .Caption = "BELTEVAN Designer - " & mFormDataMaint.Name
         .BlockMode = True
         .LocalEcho = False
@@ -989,7 +989,7 @@ Public Class FormDataEdit
               sender.CloseClientConnection()
             End If
           Catch ex As ScreenDesignException
-            mDesignRefl.MsgBox(ex.Message, 48, "BELTEVAN Designer")
+            mDesignRefl.MsgBox(ex.Message, MsgBoxStyle.Exclamation, "BELTEVAN Designer")
             Dim sb As New System.Text.StringBuilder
             Dim Esc As Int16 = 27
             Dim Ampersand As Int16 = 38
@@ -1003,7 +1003,7 @@ Public Class FormDataEdit
             sb.Append("Y")
             sender.SendData(sb.ToString)
           Catch ex As Exception
-            mDesignRefl.MsgBox(ex.ToString, 48, "BELTEVAN Designer")
+            mDesignRefl.MsgBox(ex.ToString, MsgBoxStyle.Exclamation, "BELTEVAN Designer")
           Finally
             Me.Cursor = Cursors.Default
           End Try
@@ -1215,7 +1215,7 @@ Public Class FormDataEdit
       ' Preview uses the same session settings as design. Only the caption, the status bar and
       ' GenerateDesign(True) differ.
       With mPreviewRefl
-        .OpenSettings(Path.GetDirectoryName(Application.ExecutablePath) & "\Data\BELTEVANSettings.r1w", CType(1, Reflection1.Constants))
+        .OpenSettings(Path.GetDirectoryName(Application.ExecutablePath) & "\Data\BELTEVANSettings.r1w", Reflection1.Constants.rcSettings)
         .Caption = "BELTEVAN Previewer - " & mFormDataMaint.Name
         .BlockMode = True
         .LocalEcho = False
