@@ -1723,9 +1723,9 @@ Public Class MainForm
             Catch ex As System.Net.Sockets.SocketException
                 Select Case ex.ErrorCode
 
-                    ' Socket errors 10013 (no access) and 10048 (in use) ask the user for another
+                    ' Socket errors AccessDenied and AddressAlreadyInUse ask the user for another
                     ' port. Every other socket error is rethrown to the constructor, which shows it.
-                    Case 10013, 10048
+                    Case Net.Sockets.SocketError.AccessDenied, Net.Sockets.SocketError.AddressAlreadyInUse
                         Dim portNumber As String = String.Empty
 
                         portNumber = InputBox("Please input a port number that can be used to" & vbCrLf & _
