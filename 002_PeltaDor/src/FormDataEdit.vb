@@ -13,7 +13,6 @@ Public Class FormDataEdit
 
   Private WithEvents mFormDataMaint As FormDataMaintenance
   Private mComboFormdata As ComboFormDataList
-  Private mFieldID As Int16
   Private mDesignRefl As Session
   Private mPreviewRefl As Session
   ''' <summary>
@@ -23,7 +22,6 @@ Public Class FormDataEdit
   Private mOutToReflection As String = String.Empty
   Private mFileOut As String = String.Empty
   Private mBackFromReflection As String = String.Empty
-  Private mBFR As String = String.Empty
   ''' <summary>
   ''' An empty thread name means no design session is connected. Save, Exit and navigation all test
   ''' it.
@@ -137,8 +135,7 @@ Public Class FormDataEdit
       ' Server events can arrive off the UI thread, so closing the session is marshalled through
       ' Invoke.
       If Me.InvokeRequired Then
-        Dim closeWindow As Object = True
-        Me.Invoke(mCloseDesignReflection, New Object() {closeWindow})
+        Me.Invoke(mCloseDesignReflection, New Object() {True})
       Else
         CloseReflection(True)
       End If
@@ -158,9 +155,7 @@ Public Class FormDataEdit
     ' handed to ProcessScreenInput.
     If mDataReceived.Chars(mDataReceived.Length - 1) = Chr(30) Then
       If Me.InvokeRequired Then
-        Dim parameters As Object()
-        parameters = New Object() {sender, mDataReceived}
-        Me.Invoke(mProcessScreenInput, parameters)
+        Me.Invoke(mProcessScreenInput, New Object() {sender, mDataReceived})
       Else
         ProcessScreenInput(sender, mDataReceived)
       End If
@@ -185,9 +180,7 @@ Public Class FormDataEdit
       ' a design message has been processed.
       Dim message As String = "Command not understood; see file " & mBackFromReflection
       If Me.InvokeRequired Then
-        Dim parameters As Object
-        parameters = message
-        Me.Invoke(mDesignMessage, New Object() {parameters})
+        Me.Invoke(mDesignMessage, New Object() {message})
       Else
         DesignMessage(message)
       End If
@@ -220,8 +213,7 @@ Public Class FormDataEdit
     mClientPreviewThreadName = String.Empty
     If Not mPreviewRefl Is Nothing Then
       If Me.InvokeRequired Then
-        Dim closeWindow As Object = False
-        Me.Invoke(mClosePreviewReflection, New Object() {closeWindow})
+        Me.Invoke(mClosePreviewReflection, New Object() {False})
       Else
         CloseReflection(False)
       End If
@@ -236,9 +228,7 @@ Public Class FormDataEdit
     ' is checked, and nothing of the content is kept.
     If Data.Chars(Data.Length - 1) = Chr(30) Then
       If Me.InvokeRequired Then
-        Dim parameters As Object
-        parameters = sender
-        Me.Invoke(mProcessPreviewInput, New Object() {parameters})
+        Me.Invoke(mProcessPreviewInput, New Object() {sender})
       Else
         ProcessPreviewInput(sender)
       End If
@@ -262,9 +252,7 @@ Public Class FormDataEdit
     Else
       Dim message As String = "Command not understood"
       If Me.InvokeRequired Then
-        Dim parameters As Object
-        parameters = message
-        Me.Invoke(mPreviewMessage, New Object() {parameters})
+        Me.Invoke(mPreviewMessage, New Object() {message})
       Else
         PreviewMessage(message)
       End If
@@ -331,7 +319,7 @@ Public Class FormDataEdit
         mFormDataMaint.ApplyEdit()
         Try
           ' save the object
-          Dim oldFDM As FormDataMaintenance = CType(mFormDataMaint.Clone(), FormDataMaintenance)
+          Dim oldFDM As FormDataMaintenance = mFormDataMaint.Clone()
           mFormDataMaint = oldFDM.Save
         Catch ex As Csla.DataPortalException
           MessageBox.Show(Me, ex.BusinessException.ToString(), "BELTEVAN Designer Error saving", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -417,8 +405,6 @@ Public Class FormDataEdit
 
         Dim rowIndex As Integer = mFormDataList.Contains(mFormDataMaint.Name, "Unchanged")
         If rowIndex >= 0 Then
-          Dim listItem As FormDataInfo = mFormDataList.Item(rowIndex)
-          Dim currentRow As Integer = mSortedList.IndexOf(listItem)
           SetPrevNext(True, -1)
         Else
           SetPrevNext(False, 0)
@@ -775,10 +761,10 @@ Public Class FormDataEdit
         With mFormDataMaint.ARBItems(assignedfield)
           convert = "CHAR"
           For Each gItem As GlobalARB In gObject.Globalarblist
-            ' Convert defaults to CHAR. The first global entry with ConversionWay 0 whose
+            ' Convert defaults to CHAR. The first global entry with ConversionWay ScreenToApp whose
             ' ConversionFrom equals the field's type supplies ConversionTo. If no entry matches,
             ' CHAR stays.
-            If gItem.ConversionWay = 0 Then
+            If gItem.ConversionWay = GlobalARB.ConvType.ScreenToApp Then
               If pSelect.Field.Type = gItem.ConversionFrom Then
                 convert = gItem.ConversionTo
                 Exit For
@@ -876,10 +862,10 @@ Public Class FormDataEdit
     ' Handlers are attached before the session opens so the emulator's connection is seen. They
     ' are removed again if opening fails.
     AddDesignHandlers()
-    Dim p As Screendesign
+    Dim p As ScreenDesign
     Dim counter As Integer
     Try
-      p = New Screendesign(mFormDataMaint.Id)
+      p = New ScreenDesign(mFormDataMaint.Id)
       mOutToReflection = p.GenerateDesign(False)
       p = Nothing
 
@@ -906,7 +892,7 @@ Public Class FormDataEdit
 
       mDesignRefl = New Session
       With mDesignRefl
-        .OpenSettings(Path.GetDirectoryName(Application.ExecutablePath) & "\Data\BELTEVANSettings.r1w", CType(1, Reflection1.Constants))
+        .OpenSettings(Path.GetDirectoryName(Application.ExecutablePath) & "\Data\BELTEVANSettings.r1w", Reflection1.Constants.rcSettings)
         .Caption = "BELTEVAN Designer - " & mFormDataMaint.Name
         .BlockMode = True
         .LocalEcho = False
@@ -970,7 +956,7 @@ Public Class FormDataEdit
             ' part in the redesign. This is why btnDesign saves first.
             Dim oldForm As FormData = FormData.GetFormData(mFormDataMaint.Id, False, True)
 
-            newForm = CType(oldForm.Clone, FormData)
+            newForm = oldForm.Clone
             newForm.LayoutChanging = True
             ' The clone's screen items are emptied and rebuilt from the returned screen. The
             ' untouched oldForm is passed so DeconstructScreen can compare against it.
@@ -1003,13 +989,13 @@ Public Class FormDataEdit
               sender.CloseClientConnection()
             End If
           Catch ex As ScreenDesignException
-            mDesignRefl.MsgBox(ex.Message, 48, "BELTEVAN Designer")
+            mDesignRefl.MsgBox(ex.Message, MsgBoxStyle.Exclamation, "BELTEVAN Designer")
             Dim sb As New System.Text.StringBuilder
             Dim Esc As Int16 = 27
-            Dim M As Int16 = 38
+            Dim Ampersand As Int16 = 38
 
             sb.Append(Chr(Esc) & "H")
-            sb.Append(Chr(Esc) & Chr(M))
+            sb.Append(Chr(Esc) & Chr(Ampersand))
             sb.Append("a")
             sb.Append(ex.Position.ToString)
             sb.Append("c")
@@ -1017,7 +1003,7 @@ Public Class FormDataEdit
             sb.Append("Y")
             sender.SendData(sb.ToString)
           Catch ex As Exception
-            mDesignRefl.MsgBox(ex.ToString, 48, "BELTEVAN Designer")
+            mDesignRefl.MsgBox(ex.ToString, MsgBoxStyle.Exclamation, "BELTEVAN Designer")
           Finally
             Me.Cursor = Cursors.Default
           End Try
@@ -1043,13 +1029,13 @@ Public Class FormDataEdit
   ''' </summary>
   Private Sub ProcessChildForms(ByVal children As FormDataList)
     Dim parentForm As FormData = FormData.GetFormData(mFormDataMaint.Id, False, False)
-    For Each mChild As FormDataInfo In children
-      Using status As New StatusBusy("Processing child " & mChild.Name)
+    For Each child As FormDataInfo In children
+      Using status As New StatusBusy("Processing child " & child.Name)
         Application.DoEvents()
-        Dim newChild As FormData = FormData.GetFormData(mChild.Id, False, True)
+        Dim newChild As FormData = FormData.GetFormData(child.Id, False, True)
         ' The clone is taken before ScreenItems is cleared, so the child's own field settings are
         ' still readable while the layout is rebuilt.
-        Dim cloneChild As FormData = CType(newChild.Clone, FormData)
+        Dim cloneChild As FormData = newChild.Clone
 
         If newChild IsNot Nothing Then
           newChild.MaxFieldId = parentForm.MaxFieldId
@@ -1196,7 +1182,7 @@ Public Class FormDataEdit
     End If
   End Sub
 
-  Private Sub FieldsDataGridView_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvFields.CellContentClick
+  Private Sub dgvFields_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvFields.CellContentClick
     ' Column 0 is the Id link column. The field editor stays blocked while a design session has
     ' field editing switched off.
     If e.ColumnIndex = 0 Then
@@ -1223,13 +1209,13 @@ Public Class FormDataEdit
   Private Function ShowPreviewFormData(ByVal ID As String) As Boolean
     AddPreviewHandlers()
     Try
-      Dim p As New Screendesign(mFormDataMaint.Id)
+      Dim p As New ScreenDesign(mFormDataMaint.Id)
       mOutToReflection = p.GenerateDesign(True)
       mPreviewRefl = New Session
       ' Preview uses the same session settings as design. Only the caption, the status bar and
       ' GenerateDesign(True) differ.
       With mPreviewRefl
-        .OpenSettings(Path.GetDirectoryName(Application.ExecutablePath) & "\Data\BELTEVANSettings.r1w", CType(1, Reflection1.Constants))
+        .OpenSettings(Path.GetDirectoryName(Application.ExecutablePath) & "\Data\BELTEVANSettings.r1w", Reflection1.Constants.rcSettings)
         .Caption = "BELTEVAN Previewer - " & mFormDataMaint.Name
         .BlockMode = True
         .LocalEcho = False
@@ -1515,8 +1501,6 @@ Public Class FormDataEdit
     ApplyAuthorizationRules()
     Dim rowIndex As Integer = mFormDataList.Contains(mFormDataMaint.Name, "Unchanged")
     If rowIndex >= 0 Then
-      Dim listItem As FormDataInfo = mFormDataList.Item(rowIndex)
-      Dim currentRow As Integer = mSortedList.IndexOf(listItem)
       SetPrevNext(True, -1)
     Else
       SetPrevNext(False, 0)
@@ -1552,7 +1536,7 @@ Public Class FormDataEdit
   End Sub
 
   Private Sub UndeleteForm()
-    Dim formId As Int16 = UndeleteFormData.ReinstateForm(NameTextBox.Text)
+    UndeleteFormData.ReinstateForm(NameTextBox.Text)
   End Sub
 
 #End Region

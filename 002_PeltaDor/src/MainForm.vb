@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Configuration
-Imports System.Security.Principal
 Imports JalreNor
 Imports JalreNor.Library
 Imports JalreNor.Library.Security
@@ -69,7 +68,7 @@ Public Class MainForm
     ''' <summary>
     ''' Keeps each window sized to the panel's client area whenever the panel resizes.
     ''' </summary>
-    Private Sub pnlMainWindow_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlPicture.Resize
+    Private Sub pnlPicture_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlPicture.Resize
 
         For Each win As Control In pnlPicture.Controls
             If TypeOf win Is WinPart Then
@@ -82,7 +81,6 @@ Public Class MainForm
     Private Sub DoLogin()
         ' logout 
         PTPrincipal.Logout()
-        Dim prin As IPrincipal = Csla.ApplicationContext.User
         ApplyAuthorizationRules()
         ' tell all winparts to refresh based on principal
         For Each win As Control In pnlPicture.Controls
@@ -205,7 +203,6 @@ Public Class MainForm
             Exit Sub
         End If
 
-        Dim Result As DialogResult
         Dim FileCompile As New FileCompile
         FileCompile.FileName = GetFormFileName()
         ' Shown modeless. GlobalOrFormOpen finds it by its text and blocks other file actions
@@ -300,7 +297,7 @@ Public Class MainForm
                     .NumForms = FormDataList.Count
                     .Save()
                 End With
-                Dim MaxLineLength As Integer = 0, MinLineLength As Integer = 0, TotalLineCnt As Integer = 0
+                Dim FormCnt As Integer = 0
                 ' Forms are processed in ascending name order, so ids run 1, 2, 3 by name and the
                 ' first name becomes the file's first form.
                 Dim formDataInfoCol As Csla.SortedBindingList(Of FormDataInfo) = New Csla.SortedBindingList(Of FormDataInfo)(FormDataList)
@@ -350,9 +347,8 @@ Public Class MainForm
                                     ' an ImportException naming the form and the field.
                                     Dim Success As Boolean = SetAlias(_xmlFormsFile, formnode, FormChild, EdwinImport)
                                     If Not Success Then
-                                        Dim exc As ImportException = New ImportException(formDataInfo.Name, XMLFunctions.GetInteger(FormChild, "id"), _
+                                        Throw New ImportException(formDataInfo.Name, XMLFunctions.GetInteger(FormChild, "id"), _
                                                                         XMLFunctions.GetString(FormChild, "name"), "Could not generate alias")
-                                        Throw exc
                                     End If
 
                                 End If
@@ -381,11 +377,11 @@ Public Class MainForm
                         ' A node from one XmlDocument cannot be appended to another, so the form
                         ' is first deep-copied into the target document.
                         Dim FormsNodeImport As Xml.XmlNode = _xml.ImportNode(formnode, True)
-                        ' Only forms found in the source are counted, so TotalLineCnt can be lower
+                        ' Only forms found in the source are counted, so FormCnt can be lower
                         ' than the FormDataList.Count saved earlier. NumForms is set again from it
                         ' below.
-                        TotalLineCnt = TotalLineCnt + 1
-                        XMLFunctions.SetAttribute(FormsNodeImport, _xml, "id", TotalLineCnt.ToString)
+                        FormCnt = FormCnt + 1
+                        XMLFunctions.SetAttribute(FormsNodeImport, _xml, "id", FormCnt.ToString)
                         XMLFunctions.AddAttribute(FormsNodeImport, _xml, "fields_in_form", FieldCnt.ToString)
                         XMLFunctions.AddAttribute(FormsNodeImport, _xml, "form_buffer_length", BufferLength.ToString)
                         XMLFunctions.AddAttribute(FormsNodeImport, _xml, "field_type_default", "O")
@@ -405,7 +401,7 @@ Public Class MainForm
 
                 _xml.Save(ConnectionManager.GetFilePath("Compile"))
 
-                HoldGlobalData.NumForms = TotalLineCnt
+                HoldGlobalData.NumForms = FormCnt
                 ' globaldata.compiled holds either a 0 - modified but not compiled since last compile
                 ' or
                 ' the date and time in YYYYMMDDHHMM format that the file was last compiled
@@ -512,8 +508,6 @@ Public Class MainForm
     End Sub
 
     Private Sub tsmiFormNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiFormNew.Click
-        Dim Result As DialogResult
-
         ' Refused while any window is open.
         If GlobalOrFormOpen("BELTEVAN Designer", False, True) Then
             Exit Sub
@@ -631,15 +625,13 @@ Public Class MainForm
         Dim _xmlCopyFormsFile As New Xml.XmlDocument
 
 
-        Dim _xmlCopyFormsFileVar As Boolean, _xmlVar As Boolean
-
         Try
             With ofdFormsFile
                 .Filter = "XML files (*.xml)|*.xml|All files|*.*"
                 .Title = "Select Formsfile to copy new form from"
                 If (.ShowDialog() = DialogResult.OK) Then
                     ConnectionManager.OpenConnection(.FileName, ConnectCopyFormsFile)
-                    _xmlCopyFormsFileVar = ConnectionManager.GetConnection(_xmlCopyFormsFile, ConnectCopyFormsFile)
+                    ConnectionManager.GetConnection(_xmlCopyFormsFile, ConnectCopyFormsFile)
 
                     Dim CopyForm As CopyForm = New CopyForm()
 
@@ -664,11 +656,10 @@ Public Class MainForm
 
         Dim ConnectCopyFormsFile As String = "CopyForm"
         Dim _xmlCopyFormsFile As New Xml.XmlDocument
-        Dim _xmlCopyFormsFileVar As Boolean
 
         Try
             ConnectionManager.OpenConnection(mCurrentFile, ConnectCopyFormsFile)
-            _xmlCopyFormsFileVar = ConnectionManager.GetConnection(_xmlCopyFormsFile, ConnectCopyFormsFile)
+            ConnectionManager.GetConnection(_xmlCopyFormsFile, ConnectCopyFormsFile)
 
             Dim CopyForm As CopyForm = New CopyForm()
 
@@ -689,12 +680,11 @@ Public Class MainForm
         If GlobalOrFormOpen("Relate Parent to Child", False, True) Then
             Exit Sub
         End If
-        Dim _xmlVar As Boolean
         Dim _xml As New Xml.XmlDocument
 
         Try
             ConnectionManager.OpenConnection(mCurrentFile, "FormsFile")
-            _xmlVar = ConnectionManager.GetConnection(_xml, "FormsFile")
+            ConnectionManager.GetConnection(_xml, "FormsFile")
 
 
             Dim RelateChildToParent As New RelateChildToParent
@@ -715,7 +705,7 @@ Public Class MainForm
         End Try
     End Sub
 
-    Private Sub tsmiFormRenumber(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmiFormsRenumber.Click
+    Private Sub tsmiFormsRenumber_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmiFormsRenumber.Click
         Dim Result As DialogResult
 
         If GlobalOrFormOpen("Renumber Fields in Form", False, True) Then
@@ -922,9 +912,9 @@ Public Class MainForm
                 TestString = String.Format("field[@alias='{0}']", pString)
                 Console.Write(TestString)
 
-                Dim FoundItems1 As Xml.XmlNodeList = FormNode.SelectNodes(TestString)
+                Dim FoundItems As Xml.XmlNodeList = FormNode.SelectNodes(TestString)
 
-                If FoundItems1.Count <= 0 Then
+                If FoundItems.Count <= 0 Then
                     XMLFunctions.SetAttribute(fieldElement, document, "alias", pString)
                     aliasAvailable = True
                     Exit For
@@ -1170,10 +1160,7 @@ Public Class MainForm
     ''' set to yes, a generation comment, and an beltevan element that holds only the global settings.
     ''' </summary>
     Private Sub CreateTemplateFile(ByVal tempFile As String)
-        Dim _xml As XDocument
-
         Dim _xmlDoc As New Xml.XmlDocument
-        Dim fieldvar As Integer
         Dim pi As Xml.XmlNode
         Dim comment As Xml.XmlNode
         Dim beltevan As Xml.XmlNode
@@ -1194,7 +1181,6 @@ Public Class MainForm
         End With
 
         Dim encoding As String = ConfigurationManager.AppSettings.Get("xmlEncoding")
-        Dim useStandAlone As Boolean = True
 
         pi = _xmlDoc.CreateXmlDeclaration("1.0", encoding, "yes")
         _xmlDoc.AppendChild(pi)
@@ -1492,8 +1478,6 @@ Public Class MainForm
     ''' caller that needs the old name must read it first.
     ''' </summary>
     Private Function CloseCurrent(ByVal GlobalData As GlobalData, ByVal MsgBoxCaption As String, ByVal CheckGlobal As Boolean) As Boolean
-        Dim MsgBoxResult As MsgBoxResult
-
         If GlobalOrFormOpen(MsgBoxCaption, CheckGlobal, True) Then
             Return False
         End If
@@ -1739,9 +1723,9 @@ Public Class MainForm
             Catch ex As System.Net.Sockets.SocketException
                 Select Case ex.ErrorCode
 
-                    ' Socket errors 10013 (no access) and 10048 (in use) ask the user for another
+                    ' Socket errors AccessDenied and AddressAlreadyInUse ask the user for another
                     ' port. Every other socket error is rethrown to the constructor, which shows it.
-                    Case 10013, 10048
+                    Case Net.Sockets.SocketError.AccessDenied, Net.Sockets.SocketError.AddressAlreadyInUse
                         Dim portNumber As String = String.Empty
 
                         portNumber = InputBox("Please input a port number that can be used to" & vbCrLf & _
@@ -1876,7 +1860,7 @@ Public Class MainForm
         Return False
     End Function
 
-    Private Sub tsmiPropertiesOptions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiToolsProperties.Click
+    Private Sub tsmiToolsProperties_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiToolsProperties.Click
 
         For Each win As Control In pnlPicture.Controls
             If TypeOf win Is RegistryDataEdit Then
@@ -1900,7 +1884,7 @@ Public Class MainForm
 
     Private Sub tsmiHelpAbout_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmiHelpAbout.Click
         Dim AboutBox As AboutPeltaDor = New AboutPeltaDor
-        Dim result As DialogResult = AboutBox.ShowDialog
+        AboutBox.ShowDialog()
 
     End Sub
 
