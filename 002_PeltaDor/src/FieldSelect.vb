@@ -31,7 +31,7 @@ Public Class FieldSelect
         mFormDataMaint = FormDataMaint
     End Sub
 
-    Private Sub FormSelect_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FieldSelect_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         DisplayList(JalreNor.Library.FormDataList.GetFormDataList)
 
     End Sub

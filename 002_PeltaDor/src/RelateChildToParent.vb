@@ -15,7 +15,7 @@ Public Class RelateChildToParent
         End Get
     End Property
 
-    Private Sub CopyForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub RelateChildToParent_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Each combo gets its own fetched list and sorted view, so moving the selection in one
         ' does not move the other.
         DisplayParentList(FormDataList.GetFormDataList)
