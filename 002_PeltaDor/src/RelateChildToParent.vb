@@ -43,16 +43,16 @@ Public Class RelateChildToParent
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        Dim vForm As FormData
-        Dim childIndex As Short
-        Dim parentIndex As Short
+        Dim childForm As FormData
+        Dim childId As Short
+        Dim parentId As Short
 
         ' SelectedValue is the form's Id because ValueMember is "Id". Comparing Ids catches the
         ' same form picked in both lists.
-        childIndex = DirectCast(Me.cmbChildForm.SelectedValue, Short)
-        parentIndex = DirectCast(Me.cmbParentForm.SelectedValue, Short)
+        childId = DirectCast(Me.cmbChildForm.SelectedValue, Short)
+        parentId = DirectCast(Me.cmbParentForm.SelectedValue, Short)
 
-        If childIndex.Equals(parentIndex) Then
+        If childId.Equals(parentId) Then
             MessageBox.Show(Me, "Child cannot have same name as parent.", "Relate Child to Parent", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
             ' btnOK has DialogResult OK, which would close the dialog. Resetting it to None keeps
             ' the dialog open for another choice.
@@ -60,13 +60,13 @@ Public Class RelateChildToParent
             Exit Sub
         End If
 
-        vForm = FormData.GetFormData(CShort(Me.cmbChildForm.SelectedValue), False, False)
+        childForm = FormData.GetFormData(CShort(Me.cmbChildForm.SelectedValue), False, False)
         ' A False result means the layouts differ, so nothing is saved and FormID is reset.
-        If vForm.RelateChildToParent(CShort(Me.cmbParentForm.SelectedValue)) Then
-            vForm.Save()
+        If childForm.RelateChildToParent(CShort(Me.cmbParentForm.SelectedValue)) Then
+            childForm.Save()
             ' FormID is set only after Save, so it never names a child whose relation was not
             ' stored.
-            mFormID = vForm.Id.ToString
+            mFormID = childForm.Id.ToString
             Me.Close()
         Else
             MessageBox.Show(Me, "Form layout of child must be the same as parent.", "Relate Child to Parent", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
