@@ -39,12 +39,12 @@ Public Class FormSelect
     Private Sub DisplayList()
 
         ' sort the form list
-        Dim rdr As New SortedBindingList(Of JalreNor.Library.FormDataInfo)(mFormDataList)
+        Dim sortedList As New SortedBindingList(Of JalreNor.Library.FormDataInfo)(mFormDataList)
         ' "Name" must match a property of FormDataInfo.
-        rdr.ApplySort("Name", System.ComponentModel.ListSortDirection.Ascending)
+        sortedList.ApplySort("Name", System.ComponentModel.ListSortDirection.Ascending)
 
         ' set the binding source data source
-        FormDataListBindingSource.DataSource = rdr
+        FormDataListBindingSource.DataSource = sortedList
 
         ' enable the ok button if there are forms to select
         If mFormDataList.Count = 0 Then
