@@ -118,9 +118,9 @@ Public Class GlobalDataEdit
 
             ' Save runs on a clone, so a failed save leaves the bound object and the user's edits
             ' untouched. The object returned by Save then replaces mGlobalData.
-            Dim savedgd As JalreNor.Library.GlobalData = mGlobalData.Clone
+            Dim savedGlobalData As JalreNor.Library.GlobalData = mGlobalData.Clone
             Try
-                mGlobalData = savedgd.Save
+                mGlobalData = savedGlobalData.Save
                 If rebind Then
                     ' Save returns a new instance, so every binding source is pointed at it.
                     ' Clearing the data source first makes the bindings let go of the old object.
