@@ -109,7 +109,7 @@ Partial Class GlobalDataEdit
         Me.MaxFieldsLabel1 = New System.Windows.Forms.Label
         Me.MaxDataLabel1 = New System.Windows.Forms.Label
         Me.IDLabel1 = New System.Windows.Forms.Label
-        Me.CV = New System.Windows.Forms.Label
+        Me.EZVXMLVersionLabel1 = New System.Windows.Forms.Label
         Me.BELTEVAN2XMLVersionLabel1 = New System.Windows.Forms.Label
         Me.Compiled = New System.Windows.Forms.Label
         Me.lblForm = New System.Windows.Forms.Label
@@ -934,7 +934,7 @@ Partial Class GlobalDataEdit
         Me.TabPage5.Controls.Add(IDLabel)
         Me.TabPage5.Controls.Add(Me.IDLabel1)
         Me.TabPage5.Controls.Add(EZVXMLVersionLabel)
-        Me.TabPage5.Controls.Add(Me.CV)
+        Me.TabPage5.Controls.Add(Me.EZVXMLVersionLabel1)
         Me.TabPage5.Controls.Add(BELTEVAN2XMLVersionLabel)
         Me.TabPage5.Controls.Add(Me.BELTEVAN2XMLVersionLabel1)
         Me.TabPage5.Controls.Add(CompiledLabel)
@@ -1001,14 +1001,14 @@ Partial Class GlobalDataEdit
         Me.IDLabel1.Size = New System.Drawing.Size(75, 19)
         Me.IDLabel1.TabIndex = 15
         '
-        'CV
+        'EZVXMLVersionLabel1
         '
-        Me.CV.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.GlobalDataBindingSource, "EZVXMLVersion", True))
-        Me.CV.Location = New System.Drawing.Point(146, 76)
-        Me.CV.Margin = New System.Windows.Forms.Padding(2, 0, 2, 0)
-        Me.CV.Name = "CV"
-        Me.CV.Size = New System.Drawing.Size(93, 19)
-        Me.CV.TabIndex = 5
+        Me.EZVXMLVersionLabel1.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.GlobalDataBindingSource, "EZVXMLVersion", True))
+        Me.EZVXMLVersionLabel1.Location = New System.Drawing.Point(146, 76)
+        Me.EZVXMLVersionLabel1.Margin = New System.Windows.Forms.Padding(2, 0, 2, 0)
+        Me.EZVXMLVersionLabel1.Name = "EZVXMLVersionLabel1"
+        Me.EZVXMLVersionLabel1.Size = New System.Drawing.Size(93, 19)
+        Me.EZVXMLVersionLabel1.TabIndex = 5
         '
         'BELTEVAN2XMLVersionLabel1
         '
@@ -1123,7 +1123,7 @@ Partial Class GlobalDataEdit
     Friend WithEvents MaxFieldsLabel1 As System.Windows.Forms.Label
     Friend WithEvents MaxDataLabel1 As System.Windows.Forms.Label
     Friend WithEvents IDLabel1 As System.Windows.Forms.Label
-    Friend WithEvents CV As System.Windows.Forms.Label
+    Friend WithEvents EZVXMLVersionLabel1 As System.Windows.Forms.Label
     Friend WithEvents BELTEVAN2XMLVersionLabel1 As System.Windows.Forms.Label
     Friend WithEvents Compiled As System.Windows.Forms.Label
     Friend WithEvents btnAddSaveField As System.Windows.Forms.Button
