@@ -207,8 +207,7 @@ Public Class FieldDataEdit
                                                 Optional ByVal Offset As Integer = 0, _
                                                 Optional ByVal ErrorMessage As String = "")
         Dim cmdString As StringBuilder = New StringBuilder
-        Dim CharForward As Int16 = 27
-        Dim ClearToEOL As Int16 = 38
+        Dim Ampersand As Int16 = 38
         Dim index As Int32
 
         ' OpenReflection disables this button, so the handlers are added once per emulator session
@@ -242,10 +241,9 @@ Public Class FieldDataEdit
             End Try
             If ErrorMessage.Length > 0 Then
                 ' Position Cursor to beginning of error message position (x,y)
-                CharForward = 27
-                ClearToEOL = 38
-                .Append(Chr(CharForward))
-                .Append(Chr(ClearToEOL))
+                Ampersand = 38
+                .Append(mEscapeChar)
+                .Append(Chr(Ampersand))
                 .Append("a")
                 ' Same cursor sequence as in UpdateProcSpec. Offset and line are 1-based here and
                 ' sent zero-based.
@@ -525,8 +523,7 @@ Public Class FieldDataEdit
         Dim Error_Offset As Integer = 0
         Dim Data As String
 
-        Dim CharForward As Int16
-        Dim ClearToEOL As Int16
+        Dim Ampersand As Int16
         Dim IsError As Boolean
         Dim j As Integer
         Dim location As Integer
@@ -611,11 +608,10 @@ Public Class FieldDataEdit
                         End With
                         mReflectionHP.MsgBox(ErrorMessage.ToString, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "BELTEVAN Designer")
                         ' Position Cursor to beginning of error message position (x,y)
-                        CharForward = 27
-                        ClearToEOL = 38
+                        Ampersand = 38
                         reply = New StringBuilder
                         With reply
-                            .Append(Chr(CharForward) & Chr(ClearToEOL))
+                            .Append(mEscapeChar & Chr(Ampersand))
                             .Append("a")
                             .Append((Error_Offset - 1).ToString)
                             .Append("c")
