@@ -474,7 +474,7 @@ Public Class FieldDataEdit
     ''' <summary>
     ''' Any property change marks the field as being edited. Only a successful Apply clears mInEdit.
     ''' </summary>
-    Private Sub FormDataIsDirty(ByVal Sender As Object, ByVal e As PropertyChangedEventArgs) Handles mFormField.PropertyChanged
+    Private Sub FormFieldIsDirty(ByVal Sender As Object, ByVal e As PropertyChangedEventArgs) Handles mFormField.PropertyChanged
         mInEdit = True
         SetPrevNext(False)
     End Sub
