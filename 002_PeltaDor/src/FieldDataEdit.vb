@@ -387,7 +387,7 @@ Public Class FieldDataEdit
     End Sub
 
     Private Sub CommandReceived(ByVal sender As JalreNor.Library.TCPServer.ThreadedClient, ByVal Data As String)
-        Dim reply1 As StringBuilder
+        Dim reply As StringBuilder
         If sender.ClientThread.Name.Equals(mClientThreadName) Then
 
             Dim CheckHPResetRequest As String
@@ -401,9 +401,9 @@ Public Class FieldDataEdit
                 sender.CloseClientConnection()
             ElseIf Data.Contains(CheckHPWatControlTest) Then
             Else
-                reply1 = New StringBuilder
-                reply1.Append("Command not understood")
-                Invoke(New MethodInvoker(Sub() MessageBox.Show(Me, reply1.ToString)))
+                reply = New StringBuilder
+                reply.Append("Command not understood")
+                Invoke(New MethodInvoker(Sub() MessageBox.Show(Me, reply.ToString)))
             End If
         End If
     End Sub
@@ -532,19 +532,19 @@ Public Class FieldDataEdit
         ' than two characters makes Remove throw.
         DataReceived = DataReceived.Remove(DataReceived.Length - 2, 2)
 
-        Dim findBlank1 As String = " " & "\n"
+        Dim findBlank As String = " " & "\n"
 
         ' Line breaks become the two-character text "\n", not a newline. The loop then removes
         ' spaces before each break. Example: "AB  " CRLF "C" becomes "AB  \nC", then "AB\nC", then
         ' "AB\nC\n" with location 7.
         Data = DataReceived.Replace(vbCrLf, "\n").ToString
         Data = RTrim(Data)
-        If Data.Contains(findBlank1) Then
+        If Data.Contains(findBlank) Then
             Do
-                DataReceived.Replace(findBlank1, "\n")
+                DataReceived.Replace(findBlank, "\n")
                 Data = DataReceived.ToString
                 Data = RTrim(Data)
-            Loop While Data.Contains(findBlank1)
+            Loop While Data.Contains(findBlank)
         End If
 
         If Data.Length > 0 Then
