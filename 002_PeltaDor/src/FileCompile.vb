@@ -1,13 +1,13 @@
 Public Class FileCompile
 
-    Private Delegate Sub CompileFileDelegate(ByVal sender As Object, ByVal e As JalreNor.Library.ErrorEventArgs)
+    Private Delegate Sub ErrorDetectedDelegate(ByVal sender As Object, ByVal e As JalreNor.Library.ErrorEventArgs)
     Private Delegate Sub CompileProgressDelegate(ByVal sender As Object, ByVal e As JalreNor.Library.ProgressEventArgs)
 
     Dim mFileName As String = String.Empty
 
     Dim WithEvents mCompileFile As JalreNor.Library.FileCompileCO
 
-    Dim mCompileFileDel As CompileFileDelegate
+    Dim mErrorDetectedDel As ErrorDetectedDelegate
     Dim mCompileProgressDel As CompileProgressDelegate
 
     Public Property FileName() As String
@@ -67,8 +67,8 @@ Public Class FileCompile
         If Me.InvokeRequired = True Then
             ' The compile raises events on whatever thread runs it. Invoke re-enters this handler
             ' on the UI thread with the same arguments, because list items may only be added
-            ' there. It depends on mCompileFileDel having been set before the compile starts.
-            Me.Invoke(mCompileFileDel, Sender, e)
+            ' there. It depends on mErrorDetectedDel having been set before the compile starts.
+            Me.Invoke(mErrorDetectedDel, Sender, e)
         Else
             ' The subitem order must match the column order: form, field, line, offset, error, ID.
             ' The Go to Error and double-click handlers read the values back by index 0 to 5.
@@ -208,7 +208,7 @@ Public Class FileCompile
         Windows.Forms.Cursor.Current = Windows.Forms.Cursors.WaitCursor
 
         ' add the delegates for the events.
-        mCompileFileDel = AddressOf Compile_ErrorDetected
+        mErrorDetectedDel = AddressOf Compile_ErrorDetected
         mCompileProgressDel = AddressOf Compile_ProgressNotice
 
         Try
