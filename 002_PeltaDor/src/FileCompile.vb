@@ -131,28 +131,28 @@ Public Class FileCompile
     End Sub
 
     Private Sub GoToForm(ByVal FormName As String, ByVal FieldId As Short, ByVal FieldName As String, ByVal ErrorMessage As String, ByVal LineNumber As Integer, ByVal Offset As Integer)
-        Dim mFormDataList As JalreNor.Library.FormDataList
-        Dim mFormDataInfo As JalreNor.Library.FormDataInfo
-        Dim mFormData As JalreNor.Library.FormData
-        Dim mFormDataId As Short
-        Dim mFormLoc As Integer
+        Dim FormList As JalreNor.Library.FormDataList
+        Dim FormInfo As JalreNor.Library.FormDataInfo
+        Dim FormToOpen As JalreNor.Library.FormData
+        Dim FormId As Short
+        Dim FormIndex As Integer
 
-        mFormDataList = JalreNor.Library.FormDataList.GetFormDataList(FormName)
-        mFormLoc = mFormDataList.Contains(FormName, "Unchanged")
-        mFormDataInfo = mFormDataList.Item(mFormLoc)
-        mFormDataId = mFormDataInfo.Id
-        mFormData = JalreNor.Library.FormData.GetFormData(mFormDataId, False, False)
+        FormList = JalreNor.Library.FormDataList.GetFormDataList(FormName)
+        FormIndex = FormList.Contains(FormName, "Unchanged")
+        FormInfo = FormList.Item(FormIndex)
+        FormId = FormInfo.Id
+        FormToOpen = JalreNor.Library.FormData.GetFormData(FormId, False, False)
 
         If MainForm.GlobalOrFormOpen("Go to Form", False, False) = True Then Exit Sub
 
         'Find of the form is open on the main form
         For Each CurControl As Control In MainForm.pnlPicture.Controls
             If (TypeOf CurControl Is FormDataEdit) Then
-                Dim mFormDataEdit As FormDataEdit = CurControl
+                Dim FormEditor As FormDataEdit = CurControl
                 ' If the form already has an open editor, it is brought forward instead of opening
                 ' a second one.
-                If mFormDataEdit.FormDataMaintenance.Id.Equals(mFormDataId) Then
-                    MainForm.ShowWinPart(mFormDataEdit)
+                If FormEditor.FormDataMaintenance.Id.Equals(FormId) Then
+                    MainForm.ShowWinPart(FormEditor)
                     Exit Sub
                 End If
             End If
@@ -170,15 +170,15 @@ Public Class FileCompile
                 ' FieldId 0 opens the form alone. Any other id opens the form at that field, line
                 ' and offset, then brings that field's editor forward if one is found.
                 If FieldId = 0 Then
-                    MainForm.AddWinPart(New FormDataEdit(JalreNor.Library.FormDataMaintenance.GetFormData(mFormDataId)))
+                    MainForm.AddWinPart(New FormDataEdit(JalreNor.Library.FormDataMaintenance.GetFormData(FormId)))
                 Else
-                    MainForm.AddWinPart(New FormDataEdit(JalreNor.Library.FormDataMaintenance.GetFormData(mFormDataId), FieldId, LineNumber, Offset, ErrorMessage))
+                    MainForm.AddWinPart(New FormDataEdit(JalreNor.Library.FormDataMaintenance.GetFormData(FormId), FieldId, LineNumber, Offset, ErrorMessage))
                     'Find the control
                     For Each CurControl As Control In MainForm.pnlPicture.Controls
                         If (TypeOf CurControl Is FieldDataEdit) Then
-                            Dim mFieldDataEdit As FieldDataEdit = CurControl
-                            If mFieldDataEdit.FormField.Id.Equals(FieldId) Then
-                                MainForm.ShowWinPart(mFieldDataEdit)
+                            Dim FieldEditor As FieldDataEdit = CurControl
+                            If FieldEditor.FormField.Id.Equals(FieldId) Then
+                                MainForm.ShowWinPart(FieldEditor)
                                 Exit Sub
                             End If
                         End If
