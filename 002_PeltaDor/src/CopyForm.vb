@@ -32,7 +32,7 @@ Public Class CopyForm
     End Sub
 
     Private Sub btnCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCopy.Click
-        Call copybutton()
+        Call CopySelectedForm()
         ' Reloading lets the copy just made be chosen as the next source.
         DisplayList(FormDataList.GetCopyFromList)
         ' The designer gives this button DialogResult OK, so resetting it here keeps the dialog
@@ -42,15 +42,15 @@ Public Class CopyForm
 
 
     Private Sub btnCopyEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCopyEdit.Click
-        Call copybutton()
+        Call CopySelectedForm()
 
-        ' copybutton sets None when validation or saving fails; otherwise the designer's OK stands
-        ' and the dialog closes with FormID set.
+        ' CopySelectedForm sets None when validation or saving fails; otherwise the designer's OK
+        ' stands and the dialog closes with FormID set.
         If DialogResult <> Windows.Forms.DialogResult.None Then
             DialogResult = Windows.Forms.DialogResult.OK
         End If
     End Sub
-    Private Sub copybutton()
+    Private Sub CopySelectedForm()
         Dim CurrentCursor As Cursor = Windows.Forms.Cursor.Current
         Try
             If Not FormNameValid(txtFormName.Text) Then
@@ -59,10 +59,10 @@ Public Class CopyForm
             End If
             Cursor = Cursors.WaitCursor
             'get the complete form to copy
-            Dim c As FormData
+            Dim FromForm As FormData
 
             'from section
-            c = FormData.GetFormData(CShort(cmbFromForm.SelectedValue), True, False)
+            FromForm = FormData.GetFormData(CShort(cmbFromForm.SelectedValue), True, False)
 
             'give a new number and names
             Dim g As GlobalData
@@ -77,7 +77,7 @@ Public Class CopyForm
             newform = FormData.NewFormData(g.NumForms)
 
 
-            c.CopyForm(0S, 0S, newform, True)
+            FromForm.CopyForm(0S, 0S, newform, True)
             newform.Name = txtFormName.Text
 
             newform.SetChangeAlias()
