@@ -150,7 +150,7 @@ Public Class CFunctions
     Public Function GoodCall() As Boolean
         Dim i As Integer
         Dim MessageLength As Integer
-        Dim ErrorMessage(ErrorMessageLen) As Byte
+        Dim MessageBuffer(ErrorMessageLen) As Byte
 
         If mEZVC.EVStatus = Status.GoodVStatus Then
             Return True
@@ -158,17 +158,17 @@ Public Class CFunctions
 
         MessageLength = 0
         For i = 0 To 85
-            ErrorMessage(i) = 0
+            MessageBuffer(i) = 0
         Next 'initialize the msg
 
         If (mErrorMessage.Length > 0) Then
             mErrorMessage.Remove(0, mErrorMessage.Length)
         End If
 
-        EZVC.VERRMSG(mEZVC, ErrorMessage, ErrorMessageLen, MessageLength) 'get the message
+        EZVC.VERRMSG(mEZVC, MessageBuffer, ErrorMessageLen, MessageLength) 'get the message
         ' Only the length reported by VERRMSG is copied, so trailing buffer bytes are ignored.
         For i = 0 To MessageLength - 1
-            mErrorMessage.Append(Chr(ErrorMessage(i)))
+            mErrorMessage.Append(Chr(MessageBuffer(i)))
         Next 'form the msg
         Return False
     End Function
