@@ -28,7 +28,7 @@ Partial Class RelateChildToParent
         Me.btnCancel = New System.Windows.Forms.Button
         Me.cmbParentForm = New System.Windows.Forms.ComboBox
         Me.ParentListBindingSource = New System.Windows.Forms.BindingSource(Me.components)
-        Me.lblCopyFrom = New System.Windows.Forms.Label
+        Me.lblParentForm = New System.Windows.Forms.Label
         Me.lblChildForm = New System.Windows.Forms.Label
         Me.cmbChildForm = New System.Windows.Forms.ComboBox
         Me.ChildListBindingSource = New System.Windows.Forms.BindingSource(Me.components)
@@ -78,15 +78,15 @@ Partial Class RelateChildToParent
         '
         Me.ParentListBindingSource.DataSource = GetType(JalreNor.Library.FormDataList)
         '
-        'lblCopyFrom
+        'lblParentForm
         '
-        Me.lblCopyFrom.AutoSize = True
-        Me.lblCopyFrom.Location = New System.Drawing.Point(17, 76)
-        Me.lblCopyFrom.Margin = New System.Windows.Forms.Padding(2, 0, 2, 0)
-        Me.lblCopyFrom.Name = "lblCopyFrom"
-        Me.lblCopyFrom.Size = New System.Drawing.Size(67, 13)
-        Me.lblCopyFrom.TabIndex = 5
-        Me.lblCopyFrom.Text = "Parent Form:"
+        Me.lblParentForm.AutoSize = True
+        Me.lblParentForm.Location = New System.Drawing.Point(17, 76)
+        Me.lblParentForm.Margin = New System.Windows.Forms.Padding(2, 0, 2, 0)
+        Me.lblParentForm.Name = "lblParentForm"
+        Me.lblParentForm.Size = New System.Drawing.Size(67, 13)
+        Me.lblParentForm.TabIndex = 5
+        Me.lblParentForm.Text = "Parent Form:"
         '
         'lblChildForm
         '
@@ -134,7 +134,7 @@ Partial Class RelateChildToParent
         Me.Controls.Add(Me.lblFOrm)
         Me.Controls.Add(Me.cmbChildForm)
         Me.Controls.Add(Me.lblChildForm)
-        Me.Controls.Add(Me.lblCopyFrom)
+        Me.Controls.Add(Me.lblParentForm)
         Me.Controls.Add(Me.cmbParentForm)
         Me.Controls.Add(Me.btnCancel)
         Me.Controls.Add(Me.btnOK)
@@ -153,7 +153,7 @@ Partial Class RelateChildToParent
     Friend WithEvents btnCancel As System.Windows.Forms.Button
     Friend WithEvents ParentListBindingSource As System.Windows.Forms.BindingSource
     Friend WithEvents cmbParentForm As System.Windows.Forms.ComboBox
-    Friend WithEvents lblCopyFrom As System.Windows.Forms.Label
+    Friend WithEvents lblParentForm As System.Windows.Forms.Label
     Friend WithEvents lblChildForm As System.Windows.Forms.Label
     Friend WithEvents cmbChildForm As System.Windows.Forms.ComboBox
     Friend WithEvents ChildListBindingSource As System.Windows.Forms.BindingSource
