@@ -26,7 +26,7 @@ Partial Class FieldSelect
         Me.btnCancel = New System.Windows.Forms.Button
         Me.btnOK = New System.Windows.Forms.Button
         Me.lstFields = New System.Windows.Forms.ListBox
-        Me.lbllFieldlist = New System.Windows.Forms.Label
+        Me.lblFieldList = New System.Windows.Forms.Label
         Me.SuspendLayout()
         '
         'btnCancel
@@ -62,15 +62,15 @@ Partial Class FieldSelect
         Me.lstFields.TabIndex = 9
         Me.lstFields.ValueMember = "Id"
         '
-        'lbllFieldlist
+        'lblFieldList
         '
-        Me.lbllFieldlist.AutoSize = True
-        Me.lbllFieldlist.Location = New System.Drawing.Point(22, 21)
-        Me.lbllFieldlist.Margin = New System.Windows.Forms.Padding(2, 0, 2, 0)
-        Me.lbllFieldlist.Name = "lbllFieldlist"
-        Me.lbllFieldlist.Size = New System.Drawing.Size(151, 13)
-        Me.lbllFieldlist.TabIndex = 12
-        Me.lbllFieldlist.Text = "Fields not yet included in ARB:"
+        Me.lblFieldList.AutoSize = True
+        Me.lblFieldList.Location = New System.Drawing.Point(22, 21)
+        Me.lblFieldList.Margin = New System.Windows.Forms.Padding(2, 0, 2, 0)
+        Me.lblFieldList.Name = "lblFieldList"
+        Me.lblFieldList.Size = New System.Drawing.Size(151, 13)
+        Me.lblFieldList.TabIndex = 12
+        Me.lblFieldList.Text = "Fields not yet included in ARB:"
         '
         'FieldSelect
         '
@@ -78,7 +78,7 @@ Partial Class FieldSelect
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.AutoScroll = True
         Me.ClientSize = New System.Drawing.Size(410, 514)
-        Me.Controls.Add(Me.lbllFieldlist)
+        Me.Controls.Add(Me.lblFieldList)
         Me.Controls.Add(Me.btnCancel)
         Me.Controls.Add(Me.btnOK)
         Me.Controls.Add(Me.lstFields)
@@ -93,5 +93,5 @@ Partial Class FieldSelect
     Friend WithEvents btnCancel As System.Windows.Forms.Button
     Friend WithEvents btnOK As System.Windows.Forms.Button
     Friend WithEvents lstFields As System.Windows.Forms.ListBox
-    Friend WithEvents lbllFieldlist As System.Windows.Forms.Label
+    Friend WithEvents lblFieldList As System.Windows.Forms.Label
 End Class

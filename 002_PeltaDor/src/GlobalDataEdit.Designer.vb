@@ -55,7 +55,7 @@ Partial Class GlobalDataEdit
         Me.chkWAInverse = New System.Windows.Forms.CheckBox
         Me.chkWAUnderline = New System.Windows.Forms.CheckBox
         Me.gpbWindowAttributes = New System.Windows.Forms.GroupBox
-        Me.gbpFieldAttributes = New System.Windows.Forms.GroupBox
+        Me.gpbFieldAttributes = New System.Windows.Forms.GroupBox
         Me.chkFABlink = New System.Windows.Forms.CheckBox
         Me.chkFAHalfbright = New System.Windows.Forms.CheckBox
         Me.chkFAInverse = New System.Windows.Forms.CheckBox
@@ -65,7 +65,7 @@ Partial Class GlobalDataEdit
         Me.chkEAHalfbright = New System.Windows.Forms.CheckBox
         Me.chkEAInverse = New System.Windows.Forms.CheckBox
         Me.chkEAUnderline = New System.Windows.Forms.CheckBox
-        Me.gbpErrorAttributes = New System.Windows.Forms.GroupBox
+        Me.gpbErrorAttributes = New System.Windows.Forms.GroupBox
         Me.WindowLineNumericUpDown = New System.Windows.Forms.NumericUpDown
         Me.TabControl1 = New System.Windows.Forms.TabControl
         Me.TabPage1 = New System.Windows.Forms.TabPage
@@ -133,8 +133,8 @@ Partial Class GlobalDataEdit
         CType(Me.FunctionkeylistBindingSource, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.GlobalFieldListBindingSource, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.gpbWindowAttributes.SuspendLayout()
-        Me.gbpFieldAttributes.SuspendLayout()
-        Me.gbpErrorAttributes.SuspendLayout()
+        Me.gpbFieldAttributes.SuspendLayout()
+        Me.gpbErrorAttributes.SuspendLayout()
         CType(Me.WindowLineNumericUpDown, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.TabControl1.SuspendLayout()
         Me.TabPage1.SuspendLayout()
@@ -417,21 +417,21 @@ Partial Class GlobalDataEdit
         Me.gpbWindowAttributes.TabStop = False
         Me.gpbWindowAttributes.Text = "Window Attributes"
         '
-        'gbpFieldAttributes
+        'gpbFieldAttributes
         '
-        Me.gbpFieldAttributes.Controls.Add(Me.chkFABlink)
-        Me.gbpFieldAttributes.Controls.Add(Me.chkFAHalfbright)
-        Me.gbpFieldAttributes.Controls.Add(Me.chkFAInverse)
-        Me.gbpFieldAttributes.Controls.Add(Me.chkFASecurity)
-        Me.gbpFieldAttributes.Controls.Add(Me.chkFAUnderline)
-        Me.gbpFieldAttributes.Location = New System.Drawing.Point(320, 73)
-        Me.gbpFieldAttributes.Margin = New System.Windows.Forms.Padding(2)
-        Me.gbpFieldAttributes.Name = "gbpFieldAttributes"
-        Me.gbpFieldAttributes.Padding = New System.Windows.Forms.Padding(2)
-        Me.gbpFieldAttributes.Size = New System.Drawing.Size(134, 138)
-        Me.gbpFieldAttributes.TabIndex = 71
-        Me.gbpFieldAttributes.TabStop = False
-        Me.gbpFieldAttributes.Text = "Field Attributes"
+        Me.gpbFieldAttributes.Controls.Add(Me.chkFABlink)
+        Me.gpbFieldAttributes.Controls.Add(Me.chkFAHalfbright)
+        Me.gpbFieldAttributes.Controls.Add(Me.chkFAInverse)
+        Me.gpbFieldAttributes.Controls.Add(Me.chkFASecurity)
+        Me.gpbFieldAttributes.Controls.Add(Me.chkFAUnderline)
+        Me.gpbFieldAttributes.Location = New System.Drawing.Point(320, 73)
+        Me.gpbFieldAttributes.Margin = New System.Windows.Forms.Padding(2)
+        Me.gpbFieldAttributes.Name = "gpbFieldAttributes"
+        Me.gpbFieldAttributes.Padding = New System.Windows.Forms.Padding(2)
+        Me.gpbFieldAttributes.Size = New System.Drawing.Size(134, 138)
+        Me.gpbFieldAttributes.TabIndex = 71
+        Me.gpbFieldAttributes.TabStop = False
+        Me.gpbFieldAttributes.Text = "Field Attributes"
         '
         'chkFABlink
         '
@@ -523,20 +523,20 @@ Partial Class GlobalDataEdit
         Me.chkEAUnderline.TabIndex = 78
         Me.chkEAUnderline.Text = "Underline"
         '
-        'gbpErrorAttributes
+        'gpbErrorAttributes
         '
-        Me.gbpErrorAttributes.Controls.Add(Me.chkEAHalfbright)
-        Me.gbpErrorAttributes.Controls.Add(Me.chkEABlink)
-        Me.gbpErrorAttributes.Controls.Add(Me.chkEAUnderline)
-        Me.gbpErrorAttributes.Controls.Add(Me.chkEAInverse)
-        Me.gbpErrorAttributes.Location = New System.Drawing.Point(174, 73)
-        Me.gbpErrorAttributes.Margin = New System.Windows.Forms.Padding(2)
-        Me.gbpErrorAttributes.Name = "gbpErrorAttributes"
-        Me.gbpErrorAttributes.Padding = New System.Windows.Forms.Padding(2)
-        Me.gbpErrorAttributes.Size = New System.Drawing.Size(134, 116)
-        Me.gbpErrorAttributes.TabIndex = 79
-        Me.gbpErrorAttributes.TabStop = False
-        Me.gbpErrorAttributes.Text = "Error Attributes"
+        Me.gpbErrorAttributes.Controls.Add(Me.chkEAHalfbright)
+        Me.gpbErrorAttributes.Controls.Add(Me.chkEABlink)
+        Me.gpbErrorAttributes.Controls.Add(Me.chkEAUnderline)
+        Me.gpbErrorAttributes.Controls.Add(Me.chkEAInverse)
+        Me.gpbErrorAttributes.Location = New System.Drawing.Point(174, 73)
+        Me.gpbErrorAttributes.Margin = New System.Windows.Forms.Padding(2)
+        Me.gpbErrorAttributes.Name = "gpbErrorAttributes"
+        Me.gpbErrorAttributes.Padding = New System.Windows.Forms.Padding(2)
+        Me.gpbErrorAttributes.Size = New System.Drawing.Size(134, 116)
+        Me.gpbErrorAttributes.TabIndex = 79
+        Me.gpbErrorAttributes.TabStop = False
+        Me.gpbErrorAttributes.Text = "Error Attributes"
         '
         'WindowLineNumericUpDown
         '
@@ -1046,8 +1046,8 @@ Partial Class GlobalDataEdit
         Me.Controls.Add(Me.TabControl1)
         Me.Controls.Add(WindowLineLabel)
         Me.Controls.Add(Me.WindowLineNumericUpDown)
-        Me.Controls.Add(Me.gbpErrorAttributes)
-        Me.Controls.Add(Me.gbpFieldAttributes)
+        Me.Controls.Add(Me.gpbErrorAttributes)
+        Me.Controls.Add(Me.gpbFieldAttributes)
         Me.Controls.Add(Me.gpbWindowAttributes)
         Me.Controls.Add(FirstFormLabel)
         Me.Controls.Add(Me.FirstFormTextBox)
@@ -1061,8 +1061,8 @@ Partial Class GlobalDataEdit
         CType(Me.FunctionkeylistBindingSource, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.GlobalFieldListBindingSource, System.ComponentModel.ISupportInitialize).EndInit()
         Me.gpbWindowAttributes.ResumeLayout(False)
-        Me.gbpFieldAttributes.ResumeLayout(False)
-        Me.gbpErrorAttributes.ResumeLayout(False)
+        Me.gpbFieldAttributes.ResumeLayout(False)
+        Me.gpbErrorAttributes.ResumeLayout(False)
         CType(Me.WindowLineNumericUpDown, System.ComponentModel.ISupportInitialize).EndInit()
         Me.TabControl1.ResumeLayout(False)
         Me.TabPage1.ResumeLayout(False)
@@ -1095,7 +1095,7 @@ Partial Class GlobalDataEdit
     Friend WithEvents chkWAUnderline As System.Windows.Forms.CheckBox
     Friend WithEvents FirstFormTextBox As System.Windows.Forms.TextBox
     Friend WithEvents gpbWindowAttributes As System.Windows.Forms.GroupBox
-    Friend WithEvents gbpFieldAttributes As System.Windows.Forms.GroupBox
+    Friend WithEvents gpbFieldAttributes As System.Windows.Forms.GroupBox
     Friend WithEvents chkFABlink As System.Windows.Forms.CheckBox
     Friend WithEvents chkFAHalfbright As System.Windows.Forms.CheckBox
     Friend WithEvents chkFAInverse As System.Windows.Forms.CheckBox
@@ -1105,7 +1105,7 @@ Partial Class GlobalDataEdit
     Friend WithEvents chkEAHalfbright As System.Windows.Forms.CheckBox
     Friend WithEvents chkEAInverse As System.Windows.Forms.CheckBox
     Friend WithEvents chkEAUnderline As System.Windows.Forms.CheckBox
-    Friend WithEvents gbpErrorAttributes As System.Windows.Forms.GroupBox
+    Friend WithEvents gpbErrorAttributes As System.Windows.Forms.GroupBox
     Friend WithEvents FunctionkeylistBindingSource As System.Windows.Forms.BindingSource
     Friend WithEvents WindowLineNumericUpDown As System.Windows.Forms.NumericUpDown
     Friend WithEvents TabControl1 As System.Windows.Forms.TabControl

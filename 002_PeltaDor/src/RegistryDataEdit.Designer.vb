@@ -36,7 +36,7 @@
         Me.chkWAInverse = New System.Windows.Forms.CheckBox
         Me.chkWAUnderline = New System.Windows.Forms.CheckBox
         Me.gpbWindowAttributes = New System.Windows.Forms.GroupBox
-        Me.gbpFieldAttributes = New System.Windows.Forms.GroupBox
+        Me.gpbFieldAttributes = New System.Windows.Forms.GroupBox
         Me.chkFABlink = New System.Windows.Forms.CheckBox
         Me.chkFAHalfbright = New System.Windows.Forms.CheckBox
         Me.chkFAInverse = New System.Windows.Forms.CheckBox
@@ -46,7 +46,7 @@
         Me.chkEAHalfbright = New System.Windows.Forms.CheckBox
         Me.chkEAInverse = New System.Windows.Forms.CheckBox
         Me.chkEAUnderline = New System.Windows.Forms.CheckBox
-        Me.gbpErrorAttributes = New System.Windows.Forms.GroupBox
+        Me.gpbErrorAttributes = New System.Windows.Forms.GroupBox
         Me.lblForm = New System.Windows.Forms.Label
         Me.XMLFileBackupCheckBox = New System.Windows.Forms.CheckBox
         Me.MRUFileListNumericUpDown = New System.Windows.Forms.NumericUpDown
@@ -63,8 +63,8 @@
         CType(Me.ErrorProvider1, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.RegistryDataBindingSource, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.gpbWindowAttributes.SuspendLayout()
-        Me.gbpFieldAttributes.SuspendLayout()
-        Me.gbpErrorAttributes.SuspendLayout()
+        Me.gpbFieldAttributes.SuspendLayout()
+        Me.gpbErrorAttributes.SuspendLayout()
         CType(Me.MRUFileListNumericUpDown, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.BELTEVANTraceLevelNumericUpDown, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.PortNumericUpDown, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -205,21 +205,21 @@
         Me.gpbWindowAttributes.TabStop = False
         Me.gpbWindowAttributes.Text = "Window Attributes"
         '
-        'gbpFieldAttributes
+        'gpbFieldAttributes
         '
-        Me.gbpFieldAttributes.Controls.Add(Me.chkFABlink)
-        Me.gbpFieldAttributes.Controls.Add(Me.chkFAHalfbright)
-        Me.gbpFieldAttributes.Controls.Add(Me.chkFAInverse)
-        Me.gbpFieldAttributes.Controls.Add(Me.chkFASecurity)
-        Me.gbpFieldAttributes.Controls.Add(Me.chkFAUnderline)
-        Me.gbpFieldAttributes.Location = New System.Drawing.Point(475, 80)
-        Me.gbpFieldAttributes.Margin = New System.Windows.Forms.Padding(2)
-        Me.gbpFieldAttributes.Name = "gbpFieldAttributes"
-        Me.gbpFieldAttributes.Padding = New System.Windows.Forms.Padding(2)
-        Me.gbpFieldAttributes.Size = New System.Drawing.Size(134, 138)
-        Me.gbpFieldAttributes.TabIndex = 71
-        Me.gbpFieldAttributes.TabStop = False
-        Me.gbpFieldAttributes.Text = "Field Attributes"
+        Me.gpbFieldAttributes.Controls.Add(Me.chkFABlink)
+        Me.gpbFieldAttributes.Controls.Add(Me.chkFAHalfbright)
+        Me.gpbFieldAttributes.Controls.Add(Me.chkFAInverse)
+        Me.gpbFieldAttributes.Controls.Add(Me.chkFASecurity)
+        Me.gpbFieldAttributes.Controls.Add(Me.chkFAUnderline)
+        Me.gpbFieldAttributes.Location = New System.Drawing.Point(475, 80)
+        Me.gpbFieldAttributes.Margin = New System.Windows.Forms.Padding(2)
+        Me.gpbFieldAttributes.Name = "gpbFieldAttributes"
+        Me.gpbFieldAttributes.Padding = New System.Windows.Forms.Padding(2)
+        Me.gpbFieldAttributes.Size = New System.Drawing.Size(134, 138)
+        Me.gpbFieldAttributes.TabIndex = 71
+        Me.gpbFieldAttributes.TabStop = False
+        Me.gpbFieldAttributes.Text = "Field Attributes"
         '
         'chkFABlink
         '
@@ -311,20 +311,20 @@
         Me.chkEAUnderline.TabIndex = 78
         Me.chkEAUnderline.Text = "Underline"
         '
-        'gbpErrorAttributes
+        'gpbErrorAttributes
         '
-        Me.gbpErrorAttributes.Controls.Add(Me.chkEAHalfbright)
-        Me.gbpErrorAttributes.Controls.Add(Me.chkEABlink)
-        Me.gbpErrorAttributes.Controls.Add(Me.chkEAUnderline)
-        Me.gbpErrorAttributes.Controls.Add(Me.chkEAInverse)
-        Me.gbpErrorAttributes.Location = New System.Drawing.Point(328, 80)
-        Me.gbpErrorAttributes.Margin = New System.Windows.Forms.Padding(2)
-        Me.gbpErrorAttributes.Name = "gbpErrorAttributes"
-        Me.gbpErrorAttributes.Padding = New System.Windows.Forms.Padding(2)
-        Me.gbpErrorAttributes.Size = New System.Drawing.Size(134, 116)
-        Me.gbpErrorAttributes.TabIndex = 79
-        Me.gbpErrorAttributes.TabStop = False
-        Me.gbpErrorAttributes.Text = "Error Attributes"
+        Me.gpbErrorAttributes.Controls.Add(Me.chkEAHalfbright)
+        Me.gpbErrorAttributes.Controls.Add(Me.chkEABlink)
+        Me.gpbErrorAttributes.Controls.Add(Me.chkEAUnderline)
+        Me.gpbErrorAttributes.Controls.Add(Me.chkEAInverse)
+        Me.gpbErrorAttributes.Location = New System.Drawing.Point(328, 80)
+        Me.gpbErrorAttributes.Margin = New System.Windows.Forms.Padding(2)
+        Me.gpbErrorAttributes.Name = "gpbErrorAttributes"
+        Me.gpbErrorAttributes.Padding = New System.Windows.Forms.Padding(2)
+        Me.gpbErrorAttributes.Size = New System.Drawing.Size(134, 116)
+        Me.gpbErrorAttributes.TabIndex = 79
+        Me.gpbErrorAttributes.TabStop = False
+        Me.gpbErrorAttributes.Text = "Error Attributes"
         '
         'lblForm
         '
@@ -432,8 +432,8 @@
         Me.Controls.Add(XMLFileBackupLabel)
         Me.Controls.Add(Me.XMLFileBackupCheckBox)
         Me.Controls.Add(Me.lblForm)
-        Me.Controls.Add(Me.gbpErrorAttributes)
-        Me.Controls.Add(Me.gbpFieldAttributes)
+        Me.Controls.Add(Me.gpbErrorAttributes)
+        Me.Controls.Add(Me.gpbFieldAttributes)
         Me.Controls.Add(Me.gpbWindowAttributes)
         Me.Controls.Add(Me.CancelButton)
         Me.Controls.Add(Me.ApplyButton)
@@ -443,8 +443,8 @@
         CType(Me.ErrorProvider1, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.RegistryDataBindingSource, System.ComponentModel.ISupportInitialize).EndInit()
         Me.gpbWindowAttributes.ResumeLayout(False)
-        Me.gbpFieldAttributes.ResumeLayout(False)
-        Me.gbpErrorAttributes.ResumeLayout(False)
+        Me.gpbFieldAttributes.ResumeLayout(False)
+        Me.gpbErrorAttributes.ResumeLayout(False)
         CType(Me.MRUFileListNumericUpDown, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.BELTEVANTraceLevelNumericUpDown, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.PortNumericUpDown, System.ComponentModel.ISupportInitialize).EndInit()
@@ -462,7 +462,7 @@
     Friend WithEvents chkWAInverse As System.Windows.Forms.CheckBox
     Friend WithEvents chkWAUnderline As System.Windows.Forms.CheckBox
     Friend WithEvents gpbWindowAttributes As System.Windows.Forms.GroupBox
-    Friend WithEvents gbpFieldAttributes As System.Windows.Forms.GroupBox
+    Friend WithEvents gpbFieldAttributes As System.Windows.Forms.GroupBox
     Friend WithEvents chkFABlink As System.Windows.Forms.CheckBox
     Friend WithEvents chkFAHalfbright As System.Windows.Forms.CheckBox
     Friend WithEvents chkFAInverse As System.Windows.Forms.CheckBox
@@ -472,7 +472,7 @@
     Friend WithEvents chkEAHalfbright As System.Windows.Forms.CheckBox
     Friend WithEvents chkEAInverse As System.Windows.Forms.CheckBox
     Friend WithEvents chkEAUnderline As System.Windows.Forms.CheckBox
-    Friend WithEvents gbpErrorAttributes As System.Windows.Forms.GroupBox
+    Friend WithEvents gpbErrorAttributes As System.Windows.Forms.GroupBox
     Friend WithEvents lblForm As System.Windows.Forms.Label
     Friend WithEvents RegistryDataBindingSource As System.Windows.Forms.BindingSource
     Friend WithEvents MRUFileListNumericUpDown As System.Windows.Forms.NumericUpDown

@@ -32,7 +32,7 @@ Partial Class RelateChildToParent
         Me.lblChildForm = New System.Windows.Forms.Label
         Me.cmbChildForm = New System.Windows.Forms.ComboBox
         Me.ChildListBindingSource = New System.Windows.Forms.BindingSource(Me.components)
-        Me.lblFOrm = New System.Windows.Forms.Label
+        Me.lblForm = New System.Windows.Forms.Label
         CType(Me.ParentListBindingSource, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.ChildListBindingSource, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -116,22 +116,22 @@ Partial Class RelateChildToParent
         '
         Me.ChildListBindingSource.DataSource = GetType(JalreNor.Library.FormDataList)
         '
-        'lblFOrm
+        'lblForm
         '
-        Me.lblFOrm.AutoSize = True
-        Me.lblFOrm.Location = New System.Drawing.Point(17, 0)
-        Me.lblFOrm.Margin = New System.Windows.Forms.Padding(2, 0, 2, 0)
-        Me.lblFOrm.Name = "lblFOrm"
-        Me.lblFOrm.Size = New System.Drawing.Size(46, 13)
-        Me.lblFOrm.TabIndex = 6
-        Me.lblFOrm.Text = "BELTEVAN030"
+        Me.lblForm.AutoSize = True
+        Me.lblForm.Location = New System.Drawing.Point(17, 0)
+        Me.lblForm.Margin = New System.Windows.Forms.Padding(2, 0, 2, 0)
+        Me.lblForm.Name = "lblForm"
+        Me.lblForm.Size = New System.Drawing.Size(46, 13)
+        Me.lblForm.TabIndex = 6
+        Me.lblForm.Text = "BELTEVAN030"
         '
         'RelateChildToParent
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(334, 192)
-        Me.Controls.Add(Me.lblFOrm)
+        Me.Controls.Add(Me.lblForm)
         Me.Controls.Add(Me.cmbChildForm)
         Me.Controls.Add(Me.lblChildForm)
         Me.Controls.Add(Me.lblParentForm)
@@ -157,5 +157,5 @@ Partial Class RelateChildToParent
     Friend WithEvents lblChildForm As System.Windows.Forms.Label
     Friend WithEvents cmbChildForm As System.Windows.Forms.ComboBox
     Friend WithEvents ChildListBindingSource As System.Windows.Forms.BindingSource
-    Friend WithEvents lblFOrm As System.Windows.Forms.Label
+    Friend WithEvents lblForm As System.Windows.Forms.Label
 End Class
