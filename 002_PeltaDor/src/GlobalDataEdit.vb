@@ -18,7 +18,7 @@ Public Class GlobalDataEdit
 
         ' Broken rules are only reported here; the form still opens for editing.
         If Not mGlobalData.IsValid Then
-            MessageBox.Show(Me, CStr(mGlobalData.BrokenRulesCollection.ToString), _
+            MessageBox.Show(Me, mGlobalData.BrokenRulesCollection.ToString, _
              "BELTEVAN Designer", _
              MessageBoxButtons.OK, MessageBoxIcon.Warning, _
              MessageBoxDefaultButton.Button1)
@@ -95,7 +95,7 @@ Public Class GlobalDataEdit
     Private Function SaveForm(ByVal rebind As Boolean) As Boolean
 
         If Not mGlobalData.IsValid Then
-            MessageBox.Show("Global Data is not valid " + CStr(mGlobalData.BrokenRulesCollection.ToString), "Save Global Data", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+            MessageBox.Show("Global Data is not valid " + mGlobalData.BrokenRulesCollection.ToString, "Save Global Data", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
             Return False
         End If
 
