@@ -20,7 +20,7 @@ Public Class CopyForm
 
         Dim dataview As SortedBindingList(Of FormDataInfo) = _
             New SortedBindingList(Of FormDataInfo) _
-                (CType(list, IList(Of FormDataInfo)))
+                (list)
         dataview.ApplySort( _
             "Name", ListSortDirection.Ascending)
 
