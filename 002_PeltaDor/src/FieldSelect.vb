@@ -93,9 +93,7 @@ Public Class BELTEVANListDictionary
     ''' </summary>
     Default Property Item(ByVal FieldName As String) As BELTEVANListItem
         Get
-            Dim I As BELTEVANListItem
-            I = Dictionary.Item(FieldName)
-            Return I
+            Return Dictionary.Item(FieldName)
         End Get
 
         Set(ByVal value As BELTEVANListItem)
