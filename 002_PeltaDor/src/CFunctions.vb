@@ -157,7 +157,7 @@ Public Class CFunctions
         End If
 
         MessageLength = 0
-        For i = 0 To 85
+        For i = 0 To ErrorMessageLen - 1
             MessageBuffer(i) = 0
         Next 'initialize the msg
 
