@@ -393,7 +393,7 @@ Public Class FieldDataEdit
             Dim CheckHPResetRequest As String
             Dim CheckHPWatControlTest As String
             CheckHPWatControlTest = Chr(255) & Chr(251) & ChrW(&H3)
-            CheckHPResetRequest = ChrW(&H1B) & "w"
+            CheckHPResetRequest = mEscapeChar & "w"
 
             ' ESC w closes the connection. The second sequence is ignored silently. Anything else
             ' is reported to the user.
