@@ -218,7 +218,7 @@ Public Class FileCompile
             mCompileFile = New JalreNor.Library.FileCompileCO(mFileName, System.Windows.Forms.Application.ExecutablePath, System.Windows.Forms.Application.CompanyName, System.Windows.Forms.Application.ProductVersion, Me.chkIndividualCompile.Checked, Me.chkFirstErrorOnly.Checked)
             mCompileFile.CompileFile()
 
-            If mCompileFile.Status = 0 Then
+            If mCompileFile.Status = Status.GoodVStatus Then
                 MessageBox.Show("Compile successful", "Formsfile Compile", MessageBoxButtons.OK, MessageBoxIcon.Information)
             ElseIf mCompileFile.ErrorMessage.Length > 0 Then
                 MessageBox.Show("Compile Failed: " & vbCrLf & vbCrLf & mCompileFile.ErrorMessage, "Formsfile Compile", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -239,9 +239,9 @@ Public Class FileCompile
 
             FCStatusLabel.Text = "Click 'Compile' to start compiling"
             Me.CompileProgress.ProgressBar.Value = 0
-            ' Status 0 means success, as at the check above. A successful run closes the dialog.
-            ' Otherwise the buttons come back so the user can pick an error.
-            If Me.mCompileFile.Status = 0 Then
+            ' Status.GoodVStatus means success, as at the check above. A successful run closes the
+            ' dialog. Otherwise the buttons come back so the user can pick an error.
+            If Me.mCompileFile.Status = Status.GoodVStatus Then
                 mCompileFile = Nothing
                 Close()
             Else
