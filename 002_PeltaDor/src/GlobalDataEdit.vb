@@ -196,7 +196,7 @@ Public Class GlobalDataEdit
                         MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
     End Sub
 
-#Region "New Code for Datagrid"
+#Region "Datagrid"
 
     Private Sub dgvGlobalFieldList_EditControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs) _
                  Handles dgvGlobalFieldList.EditingControlShowing
