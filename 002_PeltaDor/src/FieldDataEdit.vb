@@ -207,8 +207,7 @@ Public Class FieldDataEdit
                                                 Optional ByVal Offset As Integer = 0, _
                                                 Optional ByVal ErrorMessage As String = "")
         Dim cmdString As StringBuilder = New StringBuilder
-        Dim CharForward As Int16 = 27
-        Dim ClearToEOL As Int16 = 38
+        Dim Ampersand As Int16 = 38
         Dim index As Int32
 
         ' OpenReflection disables this button, so the handlers are added once per emulator session
@@ -242,10 +241,9 @@ Public Class FieldDataEdit
             End Try
             If ErrorMessage.Length > 0 Then
                 ' Position Cursor to beginning of error message position (x,y)
-                CharForward = 27
-                ClearToEOL = 38
-                .Append(Chr(CharForward))
-                .Append(Chr(ClearToEOL))
+                Ampersand = 38
+                .Append(mEscapeChar)
+                .Append(Chr(Ampersand))
                 .Append("a")
                 ' Same cursor sequence as in UpdateProcSpec. Offset and line are 1-based here and
                 ' sent zero-based.
@@ -389,13 +387,13 @@ Public Class FieldDataEdit
     End Sub
 
     Private Sub CommandReceived(ByVal sender As JalreNor.Library.TCPServer.ThreadedClient, ByVal Data As String)
-        Dim reply1 As StringBuilder
+        Dim reply As StringBuilder
         If sender.ClientThread.Name.Equals(mClientThreadName) Then
 
             Dim CheckHPResetRequest As String
             Dim CheckHPWatControlTest As String
             CheckHPWatControlTest = Chr(255) & Chr(251) & ChrW(&H3)
-            CheckHPResetRequest = ChrW(&H1B) & "w"
+            CheckHPResetRequest = mEscapeChar & "w"
 
             ' ESC w closes the connection. The second sequence is ignored silently. Anything else
             ' is reported to the user.
@@ -403,9 +401,9 @@ Public Class FieldDataEdit
                 sender.CloseClientConnection()
             ElseIf Data.Contains(CheckHPWatControlTest) Then
             Else
-                reply1 = New StringBuilder
-                reply1.Append("Command not understood")
-                Invoke(New MethodInvoker(Sub() MessageBox.Show(Me, reply1.ToString)))
+                reply = New StringBuilder
+                reply.Append("Command not understood")
+                Invoke(New MethodInvoker(Sub() MessageBox.Show(Me, reply.ToString)))
             End If
         End If
     End Sub
@@ -476,7 +474,7 @@ Public Class FieldDataEdit
     ''' <summary>
     ''' Any property change marks the field as being edited. Only a successful Apply clears mInEdit.
     ''' </summary>
-    Private Sub FormDataIsDirty(ByVal Sender As Object, ByVal e As PropertyChangedEventArgs) Handles mFormField.PropertyChanged
+    Private Sub FormFieldIsDirty(ByVal Sender As Object, ByVal e As PropertyChangedEventArgs) Handles mFormField.PropertyChanged
         mInEdit = True
         SetPrevNext(False)
     End Sub
@@ -525,8 +523,7 @@ Public Class FieldDataEdit
         Dim Error_Offset As Integer = 0
         Dim Data As String
 
-        Dim CharForward As Int16
-        Dim ClearToEOL As Int16
+        Dim Ampersand As Int16
         Dim IsError As Boolean
         Dim j As Integer
         Dim location As Integer
@@ -535,19 +532,19 @@ Public Class FieldDataEdit
         ' than two characters makes Remove throw.
         DataReceived = DataReceived.Remove(DataReceived.Length - 2, 2)
 
-        Dim findBlank1 As String = " " & "\n"
+        Dim findBlank As String = " " & "\n"
 
         ' Line breaks become the two-character text "\n", not a newline. The loop then removes
         ' spaces before each break. Example: "AB  " CRLF "C" becomes "AB  \nC", then "AB\nC", then
         ' "AB\nC\n" with location 7.
         Data = DataReceived.Replace(vbCrLf, "\n").ToString
         Data = RTrim(Data)
-        If Data.Contains(findBlank1) Then
+        If Data.Contains(findBlank) Then
             Do
-                DataReceived.Replace(findBlank1, "\n")
+                DataReceived.Replace(findBlank, "\n")
                 Data = DataReceived.ToString
                 Data = RTrim(Data)
-            Loop While Data.Contains(findBlank1)
+            Loop While Data.Contains(findBlank)
         End If
 
         If Data.Length > 0 Then
@@ -611,11 +608,10 @@ Public Class FieldDataEdit
                         End With
                         mReflectionHP.MsgBox(ErrorMessage.ToString, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "BELTEVAN Designer")
                         ' Position Cursor to beginning of error message position (x,y)
-                        CharForward = 27
-                        ClearToEOL = 38
+                        Ampersand = 38
                         reply = New StringBuilder
                         With reply
-                            .Append(Chr(CharForward) & Chr(ClearToEOL))
+                            .Append(mEscapeChar & Chr(Ampersand))
                             .Append("a")
                             .Append((Error_Offset - 1).ToString)
                             .Append("c")

@@ -31,7 +31,7 @@ Public Class FieldSelect
         mFormDataMaint = FormDataMaint
     End Sub
 
-    Private Sub FormSelect_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FieldSelect_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         DisplayList(JalreNor.Library.FormDataList.GetFormDataList)
 
     End Sub
@@ -93,9 +93,7 @@ Public Class BELTEVANListDictionary
     ''' </summary>
     Default Property Item(ByVal FieldName As String) As BELTEVANListItem
         Get
-            Dim I As BELTEVANListItem
-            I = Dictionary.Item(FieldName)
-            Return I
+            Return Dictionary.Item(FieldName)
         End Get
 
         Set(ByVal value As BELTEVANListItem)

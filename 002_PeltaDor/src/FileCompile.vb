@@ -1,13 +1,13 @@
 Public Class FileCompile
 
-    Private Delegate Sub CompileFileDelegate(ByVal sender As Object, ByVal e As JalreNor.Library.ErrorEventArgs)
+    Private Delegate Sub ErrorDetectedDelegate(ByVal sender As Object, ByVal e As JalreNor.Library.ErrorEventArgs)
     Private Delegate Sub CompileProgressDelegate(ByVal sender As Object, ByVal e As JalreNor.Library.ProgressEventArgs)
 
     Dim mFileName As String = String.Empty
 
     Dim WithEvents mCompileFile As JalreNor.Library.FileCompileCO
 
-    Dim mCompileFileDel As CompileFileDelegate
+    Dim mErrorDetectedDel As ErrorDetectedDelegate
     Dim mCompileProgressDel As CompileProgressDelegate
 
     Public Property FileName() As String
@@ -67,8 +67,8 @@ Public Class FileCompile
         If Me.InvokeRequired = True Then
             ' The compile raises events on whatever thread runs it. Invoke re-enters this handler
             ' on the UI thread with the same arguments, because list items may only be added
-            ' there. It depends on mCompileFileDel having been set before the compile starts.
-            Me.Invoke(mCompileFileDel, Sender, e)
+            ' there. It depends on mErrorDetectedDel having been set before the compile starts.
+            Me.Invoke(mErrorDetectedDel, Sender, e)
         Else
             ' The subitem order must match the column order: form, field, line, offset, error, ID.
             ' The Go to Error and double-click handlers read the values back by index 0 to 5.
@@ -131,28 +131,28 @@ Public Class FileCompile
     End Sub
 
     Private Sub GoToForm(ByVal FormName As String, ByVal FieldId As Short, ByVal FieldName As String, ByVal ErrorMessage As String, ByVal LineNumber As Integer, ByVal Offset As Integer)
-        Dim mFormDataList As JalreNor.Library.FormDataList
-        Dim mFormDataInfo As JalreNor.Library.FormDataInfo
-        Dim mFormData As JalreNor.Library.FormData
-        Dim mFormDataId As Short
-        Dim mFormLoc As Integer
+        Dim FormList As JalreNor.Library.FormDataList
+        Dim FormInfo As JalreNor.Library.FormDataInfo
+        Dim FormToOpen As JalreNor.Library.FormData
+        Dim FormId As Short
+        Dim FormIndex As Integer
 
-        mFormDataList = JalreNor.Library.FormDataList.GetFormDataList(FormName)
-        mFormLoc = mFormDataList.Contains(FormName, "Unchanged")
-        mFormDataInfo = mFormDataList.Item(mFormLoc)
-        mFormDataId = mFormDataInfo.Id
-        mFormData = JalreNor.Library.FormData.GetFormData(mFormDataId, False, False)
+        FormList = JalreNor.Library.FormDataList.GetFormDataList(FormName)
+        FormIndex = FormList.Contains(FormName, "Unchanged")
+        FormInfo = FormList.Item(FormIndex)
+        FormId = FormInfo.Id
+        FormToOpen = JalreNor.Library.FormData.GetFormData(FormId, False, False)
 
         If MainForm.GlobalOrFormOpen("Go to Form", False, False) = True Then Exit Sub
 
         'Find of the form is open on the main form
         For Each CurControl As Control In MainForm.pnlPicture.Controls
             If (TypeOf CurControl Is FormDataEdit) Then
-                Dim mFormDataEdit As FormDataEdit = CurControl
+                Dim FormEditor As FormDataEdit = CurControl
                 ' If the form already has an open editor, it is brought forward instead of opening
                 ' a second one.
-                If mFormDataEdit.FormDataMaintenance.Id.Equals(mFormDataId) Then
-                    MainForm.ShowWinPart(mFormDataEdit)
+                If FormEditor.FormDataMaintenance.Id.Equals(FormId) Then
+                    MainForm.ShowWinPart(FormEditor)
                     Exit Sub
                 End If
             End If
@@ -170,15 +170,15 @@ Public Class FileCompile
                 ' FieldId 0 opens the form alone. Any other id opens the form at that field, line
                 ' and offset, then brings that field's editor forward if one is found.
                 If FieldId = 0 Then
-                    MainForm.AddWinPart(New FormDataEdit(JalreNor.Library.FormDataMaintenance.GetFormData(mFormDataId)))
+                    MainForm.AddWinPart(New FormDataEdit(JalreNor.Library.FormDataMaintenance.GetFormData(FormId)))
                 Else
-                    MainForm.AddWinPart(New FormDataEdit(JalreNor.Library.FormDataMaintenance.GetFormData(mFormDataId), FieldId, LineNumber, Offset, ErrorMessage))
+                    MainForm.AddWinPart(New FormDataEdit(JalreNor.Library.FormDataMaintenance.GetFormData(FormId), FieldId, LineNumber, Offset, ErrorMessage))
                     'Find the control
                     For Each CurControl As Control In MainForm.pnlPicture.Controls
                         If (TypeOf CurControl Is FieldDataEdit) Then
-                            Dim mFieldDataEdit As FieldDataEdit = CurControl
-                            If mFieldDataEdit.FormField.Id.Equals(FieldId) Then
-                                MainForm.ShowWinPart(mFieldDataEdit)
+                            Dim FieldEditor As FieldDataEdit = CurControl
+                            If FieldEditor.FormField.Id.Equals(FieldId) Then
+                                MainForm.ShowWinPart(FieldEditor)
                                 Exit Sub
                             End If
                         End If
@@ -208,7 +208,7 @@ Public Class FileCompile
         Windows.Forms.Cursor.Current = Windows.Forms.Cursors.WaitCursor
 
         ' add the delegates for the events.
-        mCompileFileDel = AddressOf Compile_ErrorDetected
+        mErrorDetectedDel = AddressOf Compile_ErrorDetected
         mCompileProgressDel = AddressOf Compile_ProgressNotice
 
         Try
@@ -218,7 +218,7 @@ Public Class FileCompile
             mCompileFile = New JalreNor.Library.FileCompileCO(mFileName, System.Windows.Forms.Application.ExecutablePath, System.Windows.Forms.Application.CompanyName, System.Windows.Forms.Application.ProductVersion, Me.chkIndividualCompile.Checked, Me.chkFirstErrorOnly.Checked)
             mCompileFile.CompileFile()
 
-            If mCompileFile.Status = 0 Then
+            If mCompileFile.Status = Status.GoodVStatus Then
                 MessageBox.Show("Compile successful", "Formsfile Compile", MessageBoxButtons.OK, MessageBoxIcon.Information)
             ElseIf mCompileFile.ErrorMessage.Length > 0 Then
                 MessageBox.Show("Compile Failed: " & vbCrLf & vbCrLf & mCompileFile.ErrorMessage, "Formsfile Compile", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -239,9 +239,9 @@ Public Class FileCompile
 
             FCStatusLabel.Text = "Click 'Compile' to start compiling"
             Me.CompileProgress.ProgressBar.Value = 0
-            ' Status 0 means success, as at the check above. A successful run closes the dialog.
-            ' Otherwise the buttons come back so the user can pick an error.
-            If Me.mCompileFile.Status = 0 Then
+            ' Status.GoodVStatus means success, as at the check above. A successful run closes the
+            ' dialog. Otherwise the buttons come back so the user can pick an error.
+            If Me.mCompileFile.Status = Status.GoodVStatus Then
                 mCompileFile = Nothing
                 Close()
             Else

@@ -18,7 +18,7 @@ Public Class GlobalDataEdit
 
         ' Broken rules are only reported here; the form still opens for editing.
         If Not mGlobalData.IsValid Then
-            MessageBox.Show(Me, CStr(mGlobalData.BrokenRulesCollection.ToString), _
+            MessageBox.Show(Me, mGlobalData.BrokenRulesCollection.ToString, _
              "BELTEVAN Designer", _
              MessageBoxButtons.OK, MessageBoxIcon.Warning, _
              MessageBoxDefaultButton.Button1)
@@ -95,7 +95,7 @@ Public Class GlobalDataEdit
     Private Function SaveForm(ByVal rebind As Boolean) As Boolean
 
         If Not mGlobalData.IsValid Then
-            MessageBox.Show("Global Data is not valid " + CStr(mGlobalData.BrokenRulesCollection.ToString), "Save Global Data", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+            MessageBox.Show("Global Data is not valid " + mGlobalData.BrokenRulesCollection.ToString, "Save Global Data", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
             Return False
         End If
 
@@ -118,9 +118,9 @@ Public Class GlobalDataEdit
 
             ' Save runs on a clone, so a failed save leaves the bound object and the user's edits
             ' untouched. The object returned by Save then replaces mGlobalData.
-            Dim savedgd As JalreNor.Library.GlobalData = mGlobalData.Clone
+            Dim savedGlobalData As JalreNor.Library.GlobalData = mGlobalData.Clone
             Try
-                mGlobalData = savedgd.Save
+                mGlobalData = savedGlobalData.Save
                 If rebind Then
                     ' Save returns a new instance, so every binding source is pointed at it.
                     ' Clearing the data source first makes the bindings let go of the old object.
@@ -196,7 +196,7 @@ Public Class GlobalDataEdit
                         MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
     End Sub
 
-#Region "New Code for Datagrid"
+#Region "Datagrid"
 
     Private Sub dgvGlobalFieldList_EditControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs) _
                  Handles dgvGlobalFieldList.EditingControlShowing

@@ -28,11 +28,11 @@ Partial Class RelateChildToParent
         Me.btnCancel = New System.Windows.Forms.Button
         Me.cmbParentForm = New System.Windows.Forms.ComboBox
         Me.ParentListBindingSource = New System.Windows.Forms.BindingSource(Me.components)
-        Me.lblCopyFrom = New System.Windows.Forms.Label
+        Me.lblParentForm = New System.Windows.Forms.Label
         Me.lblChildForm = New System.Windows.Forms.Label
         Me.cmbChildForm = New System.Windows.Forms.ComboBox
         Me.ChildListBindingSource = New System.Windows.Forms.BindingSource(Me.components)
-        Me.lblFOrm = New System.Windows.Forms.Label
+        Me.lblForm = New System.Windows.Forms.Label
         CType(Me.ParentListBindingSource, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.ChildListBindingSource, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -78,15 +78,15 @@ Partial Class RelateChildToParent
         '
         Me.ParentListBindingSource.DataSource = GetType(JalreNor.Library.FormDataList)
         '
-        'lblCopyFrom
+        'lblParentForm
         '
-        Me.lblCopyFrom.AutoSize = True
-        Me.lblCopyFrom.Location = New System.Drawing.Point(17, 76)
-        Me.lblCopyFrom.Margin = New System.Windows.Forms.Padding(2, 0, 2, 0)
-        Me.lblCopyFrom.Name = "lblCopyFrom"
-        Me.lblCopyFrom.Size = New System.Drawing.Size(67, 13)
-        Me.lblCopyFrom.TabIndex = 5
-        Me.lblCopyFrom.Text = "Parent Form:"
+        Me.lblParentForm.AutoSize = True
+        Me.lblParentForm.Location = New System.Drawing.Point(17, 76)
+        Me.lblParentForm.Margin = New System.Windows.Forms.Padding(2, 0, 2, 0)
+        Me.lblParentForm.Name = "lblParentForm"
+        Me.lblParentForm.Size = New System.Drawing.Size(67, 13)
+        Me.lblParentForm.TabIndex = 5
+        Me.lblParentForm.Text = "Parent Form:"
         '
         'lblChildForm
         '
@@ -116,25 +116,25 @@ Partial Class RelateChildToParent
         '
         Me.ChildListBindingSource.DataSource = GetType(JalreNor.Library.FormDataList)
         '
-        'lblFOrm
+        'lblForm
         '
-        Me.lblFOrm.AutoSize = True
-        Me.lblFOrm.Location = New System.Drawing.Point(17, 0)
-        Me.lblFOrm.Margin = New System.Windows.Forms.Padding(2, 0, 2, 0)
-        Me.lblFOrm.Name = "lblFOrm"
-        Me.lblFOrm.Size = New System.Drawing.Size(46, 13)
-        Me.lblFOrm.TabIndex = 6
-        Me.lblFOrm.Text = "BELTEVAN030"
+        Me.lblForm.AutoSize = True
+        Me.lblForm.Location = New System.Drawing.Point(17, 0)
+        Me.lblForm.Margin = New System.Windows.Forms.Padding(2, 0, 2, 0)
+        Me.lblForm.Name = "lblForm"
+        Me.lblForm.Size = New System.Drawing.Size(46, 13)
+        Me.lblForm.TabIndex = 6
+        Me.lblForm.Text = "BELTEVAN030"
         '
         'RelateChildToParent
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(334, 192)
-        Me.Controls.Add(Me.lblFOrm)
+        Me.Controls.Add(Me.lblForm)
         Me.Controls.Add(Me.cmbChildForm)
         Me.Controls.Add(Me.lblChildForm)
-        Me.Controls.Add(Me.lblCopyFrom)
+        Me.Controls.Add(Me.lblParentForm)
         Me.Controls.Add(Me.cmbParentForm)
         Me.Controls.Add(Me.btnCancel)
         Me.Controls.Add(Me.btnOK)
@@ -153,9 +153,9 @@ Partial Class RelateChildToParent
     Friend WithEvents btnCancel As System.Windows.Forms.Button
     Friend WithEvents ParentListBindingSource As System.Windows.Forms.BindingSource
     Friend WithEvents cmbParentForm As System.Windows.Forms.ComboBox
-    Friend WithEvents lblCopyFrom As System.Windows.Forms.Label
+    Friend WithEvents lblParentForm As System.Windows.Forms.Label
     Friend WithEvents lblChildForm As System.Windows.Forms.Label
     Friend WithEvents cmbChildForm As System.Windows.Forms.ComboBox
     Friend WithEvents ChildListBindingSource As System.Windows.Forms.BindingSource
-    Friend WithEvents lblFOrm As System.Windows.Forms.Label
+    Friend WithEvents lblForm As System.Windows.Forms.Label
 End Class
