@@ -150,7 +150,7 @@ Public Class FileCompileCO
         Dim ErrLine As Integer
         Dim ErrPosition As Integer
         Dim CF As New CFunctions
-        Dim gdata As GlobalData = GlobalData.GetGlobalData()
+        GlobalData.GetGlobalData()
         Dim sb As New System.Text.StringBuilder
         Dim p As Short
 
