@@ -173,6 +173,9 @@ Public Class SettingsTests
         Try
             Dim menu As ToolStripItemCollection = CType(main.Controls.Find("MenuStrip1", True)(0), MenuStrip).Items
             menu("tsmiGlobalSettings").Enabled = True
+            ' Opened a second time, the window shows the values on its later tabs too.
+            menu("tsmiGlobalSettings").PerformClick()
+            Click(main, "CancelButton")
             menu("tsmiGlobalSettings").PerformClick()
             CType(menu("tsmiTools"), ToolStripMenuItem).DropDownItems("tsmiToolsProperties").PerformClick()
             Assert.Equal("BELTEVAN Designer - Registry Data", main.Text)
@@ -180,6 +183,7 @@ Public Class SettingsTests
             Assert.Equal("BELTEVAN Designer - Global Data", main.Text)
             Dim panel As Control = main.Controls.Find("pnlPicture", True)(0)
             Assert.IsType(Of PeltaDor.GlobalDataEdit)(panel.Controls(0))
+            Assert.Equal({"15", "0"}, {panel.Controls.Find("GlobalFieldNameLengthLabel1", True)(0).Text, panel.Controls.Find("Compiled", True)(0).Text})
             Dim documents As ToolStripMenuItem = CType(menu("tsmiDocuments"), ToolStripMenuItem)
             documents.ShowDropDown()
             Assert.Equal({"Global Data", "Registry Data"}, documents.DropDownItems.Cast(Of ToolStripItem).Select(Function(item) item.Text))

@@ -822,6 +822,10 @@ Public Class MainForm
     Public Sub AddWinPart(ByVal part As WinPart)
         AddHandler part.CloseWinPart, AddressOf CloseWinPart
         part.BackColor = MenuStrip1.BackColor
+        ' Handing the window the binding context binds every control in it, those on tab pages not
+        ' yet shown too. Under Mono, once a window has been open the panel keeps the context, and a
+        ' later window would pass it on only to the controls that first asked for it.
+        part.BindingContext = Me.BindingContext
         pnlPicture.Controls.Add(part)
         tsmiDocuments.Enabled = True
         part.Dock = DockStyle.Fill
