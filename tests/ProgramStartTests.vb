@@ -10,7 +10,7 @@ Public Class ProgramStartTests
     Public Sub MainFormServesTheConfiguredPortUntilItCloses()
         Dim main As PeltaDor.MainForm = StartMain()
         Dim port As Integer = RegistryData.GetRegistryData.PortNumber
-        Using client As New TcpClient("127.0.0.1", port)
+        Using client As TcpClient = Connect(port)
             Assert.True(client.Connected)
         End Using
         main.Close()
@@ -46,7 +46,7 @@ Public Class ProgramStartTests
         Try
             Assert.NotNull(main.gTelnetServer)
             Assert.Equal(port, RegistryData.GetRegistryData.PortNumber)
-            Using client As New TcpClient("127.0.0.1", port)
+            Using client As TcpClient = Connect(port)
                 Assert.True(client.Connected)
             End Using
         Finally

@@ -11,22 +11,6 @@ Public Class TcpServerTests
 
     Private Shared ReadOnly Latin1 As Encoding = Encoding.GetEncoding(28591)
 
-    ' The server opens its listener on its own thread, so the first tries may be refused.
-    Private Shared Function Connect(ByVal port As Integer) As TcpClient
-        Dim giveUp As DateTime = DateTime.UtcNow.AddSeconds(5)
-        Do
-            Try
-                Dim client As New TcpClient()
-                client.Connect(IPAddress.Loopback, port)
-                client.ReceiveTimeout = 5000
-                Return client
-            Catch ex As SocketException
-                If DateTime.UtcNow > giveUp Then Throw
-                Thread.Sleep(50)
-            End Try
-        Loop
-    End Function
-
     Private Shared Sub Send(ByVal client As TcpClient, ByVal text As String)
         Dim bytes As Byte() = Latin1.GetBytes(text)
         client.GetStream.Write(bytes, 0, bytes.Length)

@@ -54,6 +54,22 @@ Public Module TestEnvironment
         Return port
     End Function
 
+    ' The server opens its listener on its own thread, so the first tries may be refused.
+    Public Function Connect(ByVal port As Integer) As TcpClient
+        Dim giveUp As DateTime = DateTime.UtcNow.AddSeconds(5)
+        Do
+            Try
+                Dim client As New TcpClient()
+                client.Connect(IPAddress.Loopback, port)
+                client.ReceiveTimeout = 5000
+                Return client
+            Catch ex As SocketException
+                If DateTime.UtcNow > giveUp Then Throw
+                Threading.Thread.Sleep(50)
+            End Try
+        Loop
+    End Function
+
     ''' <summary>My.Forms, whose MainForm is the program's main window and the one its windows reach.</summary>
     Private ReadOnly Property MyForms() As Object
         Get
